@@ -1,0 +1,6 @@
+Public Class UserSelection
+
+    Private Sub UserSelection_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+    End Sub
+End Class
