@@ -1,0 +1,51 @@
+' Part of the data service stand-in: rewrites the T-SQL forms that MariaDB reads otherwise.
+' The given SQL of the parts stays as written; only these forms change on the way to the server.
+Imports System.Globalization
+Imports System.Text.RegularExpressions
+
+Namespace RSObjectModel
+
+    Public Module SqlRewrite
+
+        Public Function ToMariaDb(sql As String) As String
+            sql = TopToLimit(sql)
+            sql = BooleanLiterals(sql)
+            sql = DateLiterals(sql)
+            sql = UpdateFromJoin(sql)
+            Return sql
+        End Function
+
+        ''' <summary>SELECT TOP n ... becomes SELECT ... LIMIT n.</summary>
+        Private Function TopToLimit(sql As String) As String
+            Dim m = Regex.Match(sql, "^(\s*select\s+(?:distinct\s+)?)top\s+\(?(\d+)\)?\s+", RegexOptions.IgnoreCase)
+            If Not m.Success Then Return sql
+            Return m.Groups(1).Value & sql.Substring(m.Length).TrimEnd().TrimEnd(";"c) & " LIMIT " & m.Groups(2).Value
+        End Function
+
+        ''' <summary>'True' / 'False' given for a BOOLEAN column become 1 / 0.</summary>
+        Private Function BooleanLiterals(sql As String) As String
+            Return Regex.Replace(sql, "(=|<>|!=)\s*'(true|false)'", Function(m) m.Groups(1).Value & " " & If(m.Groups(2).Value.ToLowerInvariant = "true", "1", "0"), RegexOptions.IgnoreCase)
+        End Function
+
+        ''' <summary>A date literal such as '1 Jan 2019' or '01 January 2019 14:00' becomes '2019-01-01 ...'.</summary>
+        Private Function DateLiterals(sql As String) As String
+            Return Regex.Replace(sql, "'(\d{1,2} [A-Za-z]{3,9} \d{4})( \d{1,2}:\d{2}(:\d{2})?)?'",
+                Function(m)
+                    Dim d As Date
+                    If Not Date.TryParse(m.Groups(1).Value & m.Groups(2).Value, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then Return m.Value
+                    Return "'" & d.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
+                End Function)
+        End Function
+
+        ''' <summary>UPDATE t SET ... FROM t JOIN ... [WHERE ...] becomes UPDATE t JOIN ... SET ... [WHERE ...].</summary>
+        Private Function UpdateFromJoin(sql As String) As String
+            Dim m = Regex.Match(sql, "^\s*update\s+(\w+)\s+set\s+(.+?)\s+from\s+(\w+)\s+(.+?)(\s+where\s+.+)?$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            If Not m.Success Then Return sql
+            Dim target = m.Groups(1).Value
+            Dim sets = Regex.Replace(m.Groups(2).Value, "(^|,)\s*(\w+)\s*=", "$1 " & target & ".$2 =")
+            Return "UPDATE " & m.Groups(3).Value & " " & m.Groups(4).Value & " SET " & sets.Trim() & m.Groups(5).Value
+        End Function
+
+    End Module
+
+End Namespace
