@@ -32,6 +32,9 @@ Public Module Ui
         Db.Create()
         Dim t As New Thread(
             Sub()
+                ' An exception a part lets escape fails the running test instead of ending the UI thread.
+                System.Windows.Forms.Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+                AddHandler System.Windows.Forms.Application.ThreadException, Sub(s, e) If Not IsPlatformLimit(e.Exception) Then handlerFailure = e.Exception
                 host = New HostWindow
                 Dim failed = HostWindow.LoadParts(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "parts.txt"))
                 If failed.Count > 0 Then Console.Error.WriteLine(String.Join(vbLf, failed))
@@ -98,6 +101,11 @@ Public Module Ui
         Next
     End Sub
 
+    ''' <summary>What Mono cannot do on this machine (the Windows event log's overflow policy), which the host reports and goes on.</summary>
+    Private Function IsPlatformLimit(ex As Exception) As Boolean
+        Return TypeOf ex Is NotSupportedException AndAlso ex.StackTrace.Contains("EventLog")
+    End Function
+
     Private Function MessageText(f As Form) As String
         Dim field = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         Return If(field Is Nothing, f.Text, CStr(field.GetValue(f)))
@@ -124,12 +132,15 @@ End Module
 
 ''' <summary>The test database on the MariaDB stand-in, made afresh from stubs/db/schema.sql.</summary>
 Public Module Db
+    ''' <summary>The test database: RS_TEST_DB, else rs_test.</summary>
+    Private ReadOnly Name As String = HostSettings.Value("RS_TEST_DB", "rs_test")
+
     Friend Sub Create()
-        Environment.SetEnvironmentVariable("RS_DB_NAME", "rs_test")
+        Environment.SetEnvironmentVariable("RS_DB_NAME", Name)
         Dim schema = IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "schema.sql"))
-        Using cn As New MySqlConnector.MySqlConnection(HostSettings.ConnectionString.Replace("Database=rs_test;", ""))
+        Using cn As New MySqlConnector.MySqlConnection(HostSettings.ConnectionString.Replace("Database=" & Name & ";", ""))
             cn.Open()
-            Using cmd As New MySqlConnector.MySqlCommand("DROP DATABASE IF EXISTS rs_test; CREATE DATABASE rs_test; USE rs_test; " & schema, cn)
+            Using cmd As New MySqlConnector.MySqlCommand(String.Format("DROP DATABASE IF EXISTS {0}; CREATE DATABASE {0}; USE {0}; ", Name) & schema, cn)
                 cmd.ExecuteNonQuery()
             End Using
         End Using

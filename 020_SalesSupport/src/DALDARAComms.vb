@@ -157,6 +157,15 @@ Public Class DALDARAComms
     Return Nothing
   End Function
 
+  Public Sub SelectAll()
+    DataGridView1.SelectAll()
+  End Sub
+
+  Public Sub ToClipboard()
+    Clipboard.SetDataObject(DataGridView1.GetClipboardContent())
+    DataGridView1.ClearSelection()
+  End Sub
+
   Public Sub CloseDown()
 
   End Sub

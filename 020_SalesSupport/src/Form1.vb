@@ -32,8 +32,8 @@ Public Class Form1
     End Sub
     Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' Date.DayOfWeek counts Sunday as 0, so on a Wednesday (3) this steps back 2 days to
-        ' Monday.
-        startDate = Date.Today.AddDays(-Date.Today.DayOfWeek + 1)
+        ' Monday, and on a Sunday 6 days.
+        startDate = Date.Today.AddDays(-(Date.Today.DayOfWeek + 6) Mod 7)
         ' The default period ends six days after the start, a full seven-day week.
         endDate = startDate.AddDays(6)
         ComboBox1.Value = startDate.ToString("dd MMM yyyy")
@@ -45,7 +45,6 @@ Public Class Form1
         Button1.Checked = True
         If Campaign Is Nothing Then
             Campaign = New RecruitCampaign
-            activeReport = Campaign
             With Campaign
                 ' A Form must have TopLevel set to False before it can be added to Panel1's
                 ' controls; it is built once and reused.
@@ -57,6 +56,7 @@ Public Class Form1
             Panel1.Controls.Add(Campaign)
         End If
         Campaign.Show()
+        activeReport = Campaign
         Campaign.BringToFront()
         ' This report runs without the selected start and end dates.
         Campaign.Run()
@@ -66,7 +66,6 @@ Public Class Form1
         Button4.Checked = True
         If DALDARABook Is Nothing Then
             DALDARABook = New DALDARABookings
-            activeReport = DALDARABook
             With DALDARABook
                 .TopLevel = False
                 .Location = New System.Drawing.Point(0, 0)
@@ -76,6 +75,7 @@ Public Class Form1
             Panel1.Controls.Add(DALDARABook)
         End If
         DALDARABook.Show()
+        activeReport = DALDARABook
         DALDARABook.BringToFront()
 
         ' Run is called on every activation, so the report reflects the dates selected now.
@@ -139,7 +139,6 @@ Public Class Form1
         Button7.Checked = True
         If DALDARACom Is Nothing Then
             DALDARACom = New DALDARAComms
-            activeReport = DALDARACom
             With DALDARACom
                 .TopLevel = False
                 .Location = New System.Drawing.Point(0, 0)
@@ -149,6 +148,7 @@ Public Class Form1
             Panel1.Controls.Add(DALDARACom)
         End If
         DALDARACom.Show()
+        activeReport = DALDARACom
         DALDARACom.BringToFront()
         DALDARACom.Run(startDate, endDate)
     End Sub
@@ -159,7 +159,6 @@ Public Class Form1
         Button8.Checked = True
         If Targets Is Nothing Then
             Targets = New TargetList
-            activeReport = Targets
             With Targets
                 .TopLevel = False
                 .Location = New System.Drawing.Point(0, 0)
@@ -169,6 +168,7 @@ Public Class Form1
             Panel1.Controls.Add(Targets)
         End If
         Targets.Show()
+        activeReport = Targets
         Targets.BringToFront()
         Targets.Run(startDate, endDate)
     End Sub

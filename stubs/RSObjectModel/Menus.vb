@@ -62,8 +62,10 @@ Namespace RSObjectModel
         Inherits List(Of Document)
         Public Event DocumentAdded As EventHandler
 
+        ''' <summary>The new document is the active one at once: the Inspector that the caller constructs next reads ActiveDocument.</summary>
         Public Function [New](title As String, name As String, id As String) As Document
-            Return New Document With {.Title = title, .Name = name, .Id = id}
+            Application.ActiveDocument = New Document With {.Title = title, .Name = name, .Id = id}
+            Return Application.ActiveDocument
         End Function
 
         Public Shadows Sub Add(doc As Document)
