@@ -165,6 +165,8 @@ Public Class SqlRewriteTests
     <InlineData("UPDATE Contracts2 SET Sector = Companies.Sector FROM Contracts2 INNER JOIN Companies ON Contracts2.CompanyId = Companies.CompanyId WHERE Contracts2.Sector IS NULL",
                 "UPDATE Contracts2 INNER JOIN Companies ON Contracts2.CompanyId = Companies.CompanyId SET Contracts2.Sector = Companies.Sector WHERE Contracts2.Sector IS NULL")>
     <InlineData("Select Name From Teams Where Name = 'Topaz'", "Select Name From Teams Where Name = 'Topaz'")>
+    <InlineData("SELECT Username, Type='Client', Name FROM A WHERE Type='x' Union SELECT Username, Type ='RS Log In' , '' FROM B",
+                "SELECT Username, 'Client' AS Type, Name FROM A WHERE Type='x' Union SELECT Username, 'RS Log In' AS Type , '' FROM B")>
     Public Sub TSqlFormsAreRewrittenForMariaDb(tsql As String, expected As String)
         Assert.Equal(expected, RSObjectModel.SqlRewrite.ToMariaDb(tsql))
     End Sub

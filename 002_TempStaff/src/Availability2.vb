@@ -572,7 +572,7 @@ Public Class Availability2
             If String.Equals(booking.Assignation, "Booked") Then
                 ' Any answer other than No goes ahead with the delete.
                 If MessageBox.Show("Are you sure want to DELETE the booking for " & booking.CompanyName & " ?", "Delete Booking", MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.No Then
-                    DeleteTimeAndRateRecords(booking.ContactId)
+                    DeleteTimeAndRateRecords(booking.ContractId)
                     DeleteBookingOnServer(booking.ContractId)
                     DeleteAvailabilityRecord(booking.AvailabilityId, booking.ContractId)
                     delList.Add(booking)
@@ -760,10 +760,10 @@ Public Class Availability2
         MakeAssignment(selectedDayObj, "Available-AM", currentCellDate)
     End Sub
     Private Sub AvailablePMToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AvailablePMToolStripMenuItem.Click
-        MakeAssignment(selectedDayObj, "AvailablePM", currentCellDate)
+        MakeAssignment(selectedDayObj, "Available-PM", currentCellDate)
     End Sub
     Private Sub AvailableNTToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AvailableNTToolStripMenuItem.Click
-        MakeAssignment(selectedDayObj, "AvailableNT", currentCellDate)
+        MakeAssignment(selectedDayObj, "Available-NT", currentCellDate)
     End Sub
 
     Private Sub UnavailableToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UnavailableToolStripMenuItem.Click

@@ -52,7 +52,7 @@ Public Class ContractModel
     Public Function GetContract(ByVal contractId As String) As Contract
 
         Dim sql As String = "SELECT Contracts2.*, Contacts.DisplayName AS Operative " & _
-            "FROM Contacts INNER JOIN  Contracts2 ON Contacts.ContactId = Contracts2.OperativeId " & _
+            "FROM Contacts RIGHT JOIN  Contracts2 ON Contacts.ContactId = Contracts2.OperativeId " & _
             " Where ContractId='{0}'"
 
         Dim dt As DataTable = RSObjectModel.Application.DataService.DataServer.SQLQuery(String.Format(sql, SqlText(contractId)))

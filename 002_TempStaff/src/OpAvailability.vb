@@ -8,10 +8,10 @@ Public Class OpAvailability
     Private colNumber As Integer
 
     Public Sub New()
-        InitializeComponent()
         ' The controller comes from the active document, and WeekEnding is read from it on load
         ' and on every list change.
         activeController = RSObjectModel.Application.ActiveDocument.DataObject
+        InitializeComponent()
     End Sub
     Private Sub OpAvailability_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         BindingSource1.DataSource = OpControl.DataTable

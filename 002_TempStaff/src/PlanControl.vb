@@ -207,9 +207,8 @@ Public Class PlanControl
             Application.DataService.Datasave.SQLNonQuery(String.Format("Update Contracts2 Set EndDate = '{0}T00:00:00' " +
             "Where (ContractId = '{1}')", newDate.ToString("yyyy-MM-dd"), Replace(contractId, "'", "''")))
 
-            ' The booking's Availability row shares its id with the contract, so both end dates
-            ' move together.
-            Application.DataService.Datasave.SQLNonQuery(String.Format("Update Availability Set EndDate = '{0}T00:00:00' Where (AvailabilityId = '{1}')", newDate.ToString("yyyy-MM-dd"), Replace(contractId, "'", "''")))
+            ' The booking's Availability rows carry the contract id, so both end dates move together.
+            Application.DataService.Datasave.SQLNonQuery(String.Format("Update Availability Set EndDate = '{0}T00:00:00' Where (ContractId = '{1}')", newDate.ToString("yyyy-MM-dd"), Replace(contractId, "'", "''")))
 
             PlanModel.SaveData()
             Cursor.Current = Cursors.Default
@@ -318,7 +317,7 @@ Public Class PlanControl
     Public Sub ClearAvailable(ByVal contactId As String, ByVal dt As Date)
         ' Booking rows are kept; only other availability lying wholly within that one day is
         ' removed.
-        Dim strAvailable As String = "Delete From Availability Where (Designator <> 'Booking') AND (OperativeId = '{0}') " +
+        Dim strAvailable As String = "Delete From Availability Where (Designator <> 'Booked') AND (OperativeId = '{0}') " +
             "AND (StartDate >= '{1}T00:00:00') AND (EndDate <= '{1}T23:59:59')"
         Application.DataService.Datasave.SQLNonQuery(String.Format(strAvailable, Replace(contactId, "'", "''"), dt.ToString("yyyy-MM-dd"), dt.ToString("yyyy-MM-dd")))
     End Sub
@@ -358,7 +357,7 @@ Public Class PlanControl
 
     Public Sub SetNonWorkItem(ByVal contactId As String, ByVal dt As Date, ByVal item As String)
 
-        Dim rows As DataRow() = PlanModel1.ModelDataSet.Tables("Availability").Select(String.Format("OperativeId = '{0}' AND DateAvailable = '{1}T00:00:00'", contactId, dt.ToString("yyyy-MM-dd")))
+        Dim rows As DataRow() = PlanModel1.ModelDataSet.Tables("Availability").Select(String.Format("OperativeId = '{0}' AND DateAvailable = '{1}T00:00:00' AND AllocatedTo = 0", contactId, dt.ToString("yyyy-MM-dd")))
         ' Keeps one Availability row per operative per day: an existing row gets the new
         ' designator, otherwise a row is added.
         If rows.Length > 0 Then
@@ -386,8 +385,8 @@ Public Class PlanControl
 
     Public Sub ClearDay(ByVal contactId As String, ByVal dt As Date)
 
-        Dim rows As DataRow() = PlanModel1.ModelDataSet.Tables("Availability").Select(String.Format("DateAvailable = '{0}T00:00:00' AND OperativeId = '{1}'", dt.ToString("yyyy-MM-dd"), contactId))
-        ' Removes every row for that day, bookings included; the deletions reach the database only
+        Dim rows As DataRow() = PlanModel1.ModelDataSet.Tables("Availability").Select(String.Format("DateAvailable = '{0}T00:00:00' AND OperativeId = '{1}' AND AllocatedTo = 0", dt.ToString("yyyy-MM-dd"), contactId))
+        ' Removes every personal entry for that day; the deletions reach the database only
         ' through SaveData.
         For n As Integer = 0 To rows.Length - 1
             rows(n).Delete()

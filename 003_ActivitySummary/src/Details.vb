@@ -291,7 +291,7 @@ Public Class Details
 
         t.Append("(")
 
-        For Each val In tags
+        For Each val As Integer In tags
           t.Append(String.Format("OR Tag = {0} ", val))
         Next
         t.Append(")")

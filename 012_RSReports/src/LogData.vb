@@ -81,7 +81,7 @@ Public Class LogData
     ' Index 0 to 3 gives colour indexes 8 to 11.
     dbRow("BarColourIndex") = 8 + index
     dbRow("Value") = logCount
-    dbRow("Text") = "Logs - " & ObjectModel1(index)
+    dbRow("Text") = "Logs - " & ObjectModel1.LogText(index)
     If ObjectModel1.AllConsultants = True Then
       dbRow("AddToIndex") = True
       dbRow("BarLabel") = ObjectModel1.UserTable(user)

@@ -93,8 +93,8 @@ Public Class Form1
                 If Date.Today.Month - 1 = 2 AndAlso Date.IsLeapYear(Date.Today.Year) Then
                     last_day = "29"
                 End If
-                startDate = Date.Parse("1 " & (Date.Today.Month - 1).ToString & " " & Date.Today.Year.ToString)
-                endDate = Date.Parse(last_day & " " & (Date.Today.Month - 1).ToString & " " & Date.Today.Year.ToString)
+                startDate = New Date(Date.Today.Year, Date.Today.Month - 1, 1)
+                endDate = New Date(Date.Today.Year, Date.Today.Month - 1, CInt(last_day))
             End If
 
             BarEditItem1.EditValue = startDate
@@ -301,6 +301,35 @@ Public Class Form1
             Cursor.Current = Cursors.Default
         End Try
 
+    End Sub
+
+    Private Sub BarButtonItem5_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem5.ItemClick
+        ' Writes what the form shows to a new workbook, as 022 does: consultant and period in row 1,
+        ' the five overall ratios in rows 3 and 4, then the listing with its headers from row 6.
+        Try
+            Dim oxcel As Excel.Application = CType(CreateObject("Excel.Application"), Excel.Application)
+            Dim osheet As Excel.Worksheet = CType(oxcel.Workbooks.Add(System.Reflection.Missing.Value).Sheets(1), Excel.Worksheet)
+            osheet.Name = "KPI Ratios"
+            osheet.Cells(1, 1) = Label1.Text
+            osheet.Cells(1, 2) = "Start Date   " & startDate.ToString("dd MMM yyyy")
+            osheet.Cells(1, 3) = "End Date   " & endDate.ToString("dd MMM yyyy")
+            Dim ratios = {Label2, TextBox2, Label3, TextBox3, Label4, TextBox4, Label5, TextBox1, Label6, TextBox5}
+            For i = 0 To ratios.Length - 1 Step 2
+                osheet.Cells(3, i \ 2 + 1) = ratios(i).Text
+                osheet.Cells(4, i \ 2 + 1) = ratios(i + 1).Text
+            Next
+            For Each c As DataGridViewColumn In DataGridView1.Columns
+                osheet.Cells(6, c.Index + 1) = c.HeaderText
+            Next
+            For Each r As DataGridViewRow In DataGridView1.Rows
+                For Each c As DataGridViewCell In r.Cells
+                    osheet.Cells(7 + r.Index, c.ColumnIndex + 1) = c.FormattedValue
+                Next
+            Next
+            oxcel.Visible = True
+        Catch ex As Exception
+            MessageBox.Show(ex.ToString)
+        End Try
     End Sub
 
     Private Function GetInterviewsCount(jobNumber As String) As Integer

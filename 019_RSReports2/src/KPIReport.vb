@@ -304,6 +304,34 @@ Public Class KPIReport
     End Sub
 
     ''' <summary>
+    ''' "To Excel": the KPI grid as shown (visible columns, their headers) to a new workbook, the
+    ''' period in row 1, the headers in row 3 and the rows from row 4; team and total rows in bold.
+    ''' </summary>
+    Public Sub OnKPIToExcel()
+        Try
+            Dim oxcel As Excel.Application = CType(CreateObject("Excel.Application"), Excel.Application)
+            Dim osheet As Excel.Worksheet = CType(oxcel.Workbooks.Add(System.Reflection.Missing.Value).Sheets(1), Excel.Worksheet)
+            osheet.Name = "KPI Report"
+            osheet.Cells(1, 1) = "Start Date   " & Controller.StartDate.ToString("dd MMM yyyy")
+            osheet.Cells(1, 2) = "End Date   " & Controller.EndDate.ToString("dd MMM yyyy")
+            Dim cols = DataGridView1.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).ToList
+            For i = 0 To cols.Count - 1
+                osheet.Cells(3, i + 1) = cols(i).HeaderText
+            Next
+            osheet.Range(osheet.Cells(3, 1), osheet.Cells(3, cols.Count)).Font.Bold = True
+            For Each r As DataGridViewRow In DataGridView1.Rows
+                For i = 0 To cols.Count - 1
+                    osheet.Cells(4 + r.Index, i + 1) = r.Cells(cols(i).Index).FormattedValue
+                Next
+                If CBool(BindingSource1.Item(r.Index).Item("IsTeamName")) Then osheet.Range(osheet.Cells(4 + r.Index, 1), osheet.Cells(4 + r.Index, cols.Count)).Font.Bold = True
+            Next
+            oxcel.Visible = True
+        Catch ex As Exception
+            MessageBox.Show(ex.ToString())
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' TeamsList order is the order the teams print in. Names from the Teams table are sorted
     ''' alphabetically. With no teams configured, or none found, everyone falls under the single
     ''' "All Consultants" group.

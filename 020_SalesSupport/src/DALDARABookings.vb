@@ -5,9 +5,9 @@
 ''' </summary>
 Public Class DALDARABookings
     Inherits Form
-    Private WithEvents DataGridView1 As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False,
+    Private WithEvents DataGridView1 As New DataGridView With {.Name = "DataGridView1", .Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False,
         .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
-    Private DataGridView2 As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False,
+    Private DataGridView2 As New DataGridView With {.Name = "DataGridView2", .Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False,
         .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill,
         .ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText}
     Private BindingSource2 As New BindingSource

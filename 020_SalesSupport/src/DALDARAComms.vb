@@ -58,7 +58,7 @@ Public Class DALDARAComms
     If dt IsNot Nothing Then
       Dim distinctContacts As Dictionary(Of String, Integer)
       distinctContacts = UniqueContacts(dt)
-      BindingSource2.DataSource = distinctContacts
+      BindingSource2.DataSource = distinctContacts.ToList
       With DataGridView2
         .DataSource = BindingSource2
         ' Key and Value are the property names of the bound dictionary entries.

@@ -648,7 +648,7 @@ Public Class Form1
                     DataModel1.DeleteContactNoReply(BindingSource1(gridRow.Index).Item("ContactId"), BindingSource1(gridRow.Index).Item("Name").ToString)
 
                 Else
-                    DataModel1.DeleteContact(BindingSource1(gridRow.Index).Item("EventId"))
+                    DataModel1.DeleteContact(BindingSource1(gridRow.Index).Item("EventId"), BindingSource1(gridRow.Index).Item("ContactId"))
                 End If
             Next
 

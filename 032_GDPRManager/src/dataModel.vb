@@ -134,7 +134,7 @@ Public Class DataModel
         Return Nothing
     End Function
 
-    Public Sub DeleteContact(eventId As String)
+    Public Sub DeleteContact(eventId As String, contactId As String)
 
         ' Single quotes in the id are doubled so the value stays inside the SQL string literal.
         Dim statusUpdateQuery = "Update Journal Set Value=1 Where Event=43 AND EventId = '{0}'"
@@ -144,7 +144,7 @@ Public Class DataModel
             ' The two statements run separately. If the second throws, the first stays applied and
             ' only the message box reports it.
             RSObjectModel.Application.DataService.Datasave.SQLNonQuery(String.Format(statusUpdateQuery, Replace(eventId, "'", "''")))
-            RSObjectModel.Application.DataService.Datasave.SQLNonQuery(String.Format(contactUpdateQuery, Replace(eventId, "'", "''")))
+            RSObjectModel.Application.DataService.Datasave.SQLNonQuery(String.Format(contactUpdateQuery, Replace(contactId, "'", "''")))
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         Finally

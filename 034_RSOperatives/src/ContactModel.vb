@@ -28,7 +28,7 @@ Public Class ContactModel
 
     Public Sub GetContactData(ByVal Id As String)
         Dim strSQLMain As String = "Select * from Contacts Where ContactId='{0}'"
-        Dim strSQLCandidate As String = "Select Contactid, DoB, NINumber From Candidates Where ContactId='{0}'"
+        Dim strSQLCandidate As String = "Select * From Candidates Where ContactId='{0}'"
         Dim strSQLBankdetails As String = "Select * From BankDetails Where BankDetailsId='{0}'"
         Dim strSQLLogs As String = "Select * From LogItems Where ItemId='{0}' Order By LogDate DESC"
         Dim dt As DataTable

@@ -40,8 +40,23 @@ Namespace RSObjectModel
             Using cn = DataService.Open(), cmd = DataService.Command(cn, sql, values), da As New MySqlDataAdapter(cmd)
                 Dim t As New DataTable
                 da.Fill(t)
-                Return t
+                Return BitColumns(t)
             End Using
+        End Function
+
+        ''' <summary>The schema's only TINYINT columns are BOOLEAN; a UNION widens them to TINYINT(4), which
+        ''' arrives as SByte, so such columns are made Boolean again.</summary>
+        Private Shared Function BitColumns(t As DataTable) As DataTable
+            Dim bits = t.Columns.Cast(Of DataColumn).Where(Function(c) c.DataType Is GetType(SByte)).ToList
+            If bits.Count = 0 Then Return t
+            Dim b = t.Clone
+            For Each c In bits
+                b.Columns(c.Ordinal).DataType = GetType(Boolean)
+            Next
+            For Each r As DataRow In t.Rows
+                b.ImportRow(r)
+            Next
+            Return b
         End Function
 
         Public Function SelectFromTable(table As String, where As String) As DataTable

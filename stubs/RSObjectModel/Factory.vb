@@ -12,7 +12,7 @@ Namespace RSObjectModel
         End Function
 
         Public Function GetDataObject() As Object
-            Return New DataObject
+            Return New DocumentData
         End Function
 
         Public Sub ShowContact(contactId As Object, displayName As Object, descriptor As Object)
@@ -26,6 +26,12 @@ Namespace RSObjectModel
         Public Sub ShowVacancy(jobNumber As Object, company As Object)
             Show("Vacancy", jobNumber, company)
         End Sub
+
+        ''' <summary>The host's SMS sender: records "SMS|number|text" and returns the sent receipt.</summary>
+        Public Function SendSMS(mobile As String, text As String) As String
+            Opened.Add("SMS|" & mobile & "|" & text)
+            Return "SMS sent to " & mobile & ": " & text
+        End Function
 
         Public Function GetLogItem2(logItemId As String, editable As Boolean, caption As String) As Form
             Opened.Add("LogItem|" & logItemId & "|" & caption)
@@ -62,7 +68,7 @@ Namespace RSObjectModel
     End Class
 
     ''' <summary>The data object the host hands a document: its DataSet holds every table's schema.</summary>
-    Public Class DataObject
+    Public Class DocumentData
         Private _ds As DataSet
         Public Function GetDataset() As DataSet
             If _ds Is Nothing Then _ds = Application.DataService.DataServer.GetEmptyDataSet()
@@ -147,6 +153,7 @@ Namespace RSObjectModel
 
         Public Sub Recipient(contactId As String, email As String)
             Recipients.Add(contactId & "|" & email)
+            Application.Factory.Opened.Add("Recipient|" & contactId & "|" & email)
         End Sub
 
         Public Sub AddRecipients(contactId As String, email As String, title As String, name As String, firstName As String, lastName As String)

@@ -90,6 +90,9 @@ Namespace RSObjectModel
             If inspector IsNot Nothing AndAlso inspector.GetType.GetMethod("CloseQuery") IsNot Nothing Then
                 If Not CBool(CallByName(inspector, "CloseQuery", CallType.Method)) Then Return False
             End If
+            ' The page's controls go first, so the focus leaves it while it is still there: Mono's TabControl fails
+            ' when the page removed holds the focus and was the last one.
+            page.Controls.Clear()
             DocumentTabs.TabPages.Remove(page)
             Application.Tabs.Remove(tab)
             Application.Documents.Remove(tab.Document)

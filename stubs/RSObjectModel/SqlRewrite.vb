@@ -9,9 +9,11 @@ Namespace RSObjectModel
 
         Public Function ToMariaDb(sql As String) As String
             sql = TopToLimit(sql)
+            sql = AliasEquals(sql)
             sql = BooleanLiterals(sql)
             sql = DateLiterals(sql)
             sql = UpdateFromJoin(sql)
+            sql = Regex.Replace(sql, "\bcount\s+\(", "COUNT(", RegexOptions.IgnoreCase) ' Count (*): no space before a function's bracket
             Return sql
         End Function
 
@@ -22,9 +24,18 @@ Namespace RSObjectModel
             Return m.Groups(1).Value & sql.Substring(m.Length).TrimEnd().TrimEnd(";"c) & " LIMIT " & m.Groups(2).Value
         End Function
 
-        ''' <summary>'True' / 'False' given for a BOOLEAN column become 1 / 0.</summary>
+        ''' <summary>A select-list alias written Name='text' becomes 'text' AS Name.</summary>
+        Private Function AliasEquals(sql As String) As String
+            Return Regex.Replace(sql, "\bselect\b.*?\bfrom\b",
+                Function(m) Regex.Replace(m.Value, ",\s*(\w+)\s*=\s*('[^']*')(?=\s*,|\s+from\b)", ", $2 AS $1", RegexOptions.IgnoreCase),
+                RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        End Function
+
+        ''' <summary>'True' / 'False' given for a BOOLEAN column, compared or as a whole item of a VALUES list, become 1 / 0.</summary>
         Private Function BooleanLiterals(sql As String) As String
-            Return Regex.Replace(sql, "(=|<>|!=)\s*'(true|false)'", Function(m) m.Groups(1).Value & " " & If(m.Groups(2).Value.ToLowerInvariant = "true", "1", "0"), RegexOptions.IgnoreCase)
+            Dim bit As MatchEvaluator = Function(m) m.Groups(1).Value & " " & If(m.Groups(2).Value.ToLowerInvariant = "true", "1", "0")
+            sql = Regex.Replace(sql, "(=|<>|!=)\s*'(true|false)'", bit, RegexOptions.IgnoreCase)
+            Return Regex.Replace(sql, "(?<=\bvalues\s*\(.*)([(,])\s*'(true|false)'(?=\s*[,)])", bit, RegexOptions.IgnoreCase Or RegexOptions.Singleline)
         End Function
 
         ''' <summary>A date literal such as '1 Jan 2019' or '01 January 2019 14:00' becomes '2019-01-01 ...'.</summary>

@@ -1,0 +1,17 @@
+Imports RSObjectModel
+
+Public Class VacanciesSummaryLauncher
+    Public Sub New()
+        Dim m As RSObjectModel.Menu = RSObjectModel.Application.Menus(2)
+        RSObjectModel.Application.MainMenuItems.Add(New MainMenuItem("VacanciesSummary", "Vacancies Summary", m.Tag, Me))
+        AddHandler RSObjectModel.Application.MainMenuItems.OnClick, AddressOf Startup
+    End Sub
+
+    Private Sub Startup(item As MainMenuItem, source As Object)
+        If item.Name = "VacanciesSummary" Then
+            Dim doc As Document = RSObjectModel.Application.Documents.New("Vacancies Summary", "VacanciesSummary", "")
+            doc.Inspector = New Form1
+            RSObjectModel.Application.Documents.Add(doc)
+        End If
+    End Sub
+End Class
