@@ -139,7 +139,7 @@ Public Class TS2ReportsTests
         Dim rows = Report(Open(), "BarButtonItem1")
         CloseTab()
         Assert.Equal(2, rows.Count)
-        Assert.Equal({"jo", "Op One", "North School", "Primary"}, {"Consultant", "Operative", "Company", "Sector"}.Select(Function(c) rows(0)(c)))
+        Assert.Equal({"jo", "Op One", "School", "Primary"}, {"Consultant", "Operative", "Company", "Sector"}.Select(Function(c) rows(0)(c)))
         Assert.Equal(40D, CDec(rows(0)("Margin")))
         Assert.Equal(2D, CDec(rows(1)("Days")))
     End Sub
@@ -161,7 +161,7 @@ Public Class TS2ReportsTests
                 "('p1','jo','ann',1,1500,'2024-03-31 12:00'), ('p2','jo','ann',0,NULL,'2024-03-05'), ('p3','bo','ann',1,900,'2024-04-01')")
         Dim rows = Report(Open(), "BarButtonItem5")
         CloseTab()
-        Assert.Equal({"jo|ann|1500"}, rows.Select(Function(r) String.Join("|", r("Username"), r("CandidateProvider"), CDec(r("InvoiceTotal")))))
+        Assert.Equal({"jo|ann|1500"}, rows.Select(Function(r) String.Join("|", r("Username"), r("CandidateProvider"), CInt(r("InvoiceTotal")))))
     End Sub
 
     <Fact>

@@ -86,6 +86,8 @@ Public Module Ui
                 f.DialogResult = If(Answers.Count > 0, Answers.Dequeue, DialogResult.OK)
             ElseIf handlers.Count > 0 Then
                 seen.Add(f)
+                ' A closed dialog may be shown again (Mono's file dialogs keep their form): answer it again then.
+                AddHandler f.VisibleChanged, Sub() If Not f.Visible Then seen.Remove(f)
                 Dim handler = handlers.Dequeue
                 ' Posted, not run inside Tick, so the timer goes on answering the dialogs the handler opens.
                 f.BeginInvoke(New Action(Sub()

@@ -50,6 +50,7 @@ Public Class Availability2
         RemoveHandler controller.CalendarDeleteCurrentContract, AddressOf OnDeleteBooking
         RemoveHandler controller.CalendarBack, AddressOf OnCalendarBack
         RemoveHandler controller.CalendarForward, AddressOf OnCalendarForward
+        RemoveHandler controller.UpdateCalendar, AddressOf OnRefresh
 
         controller.CalendarClosing()
         controller.RefreshAvailability()

@@ -1,9 +1,9 @@
 ''' <summary>
 ''' One bar chart of the GP charts tab: a bar per ChartData row of Function 1, scaled to the highest
 ''' value and labelled with its BarLabel and value, a legend of the Text of each colour, the title,
-''' the period and the banner ("Forecast"). Chart 0 owns the period: shown for a new start it sets
-''' PeriodEnd to the end of that month and asks TSGPControl for the data; clicking the left or
-''' right edge moves it a month back or forward.
+''' the period of the active chart and the banner ("Forecast"). Chart 0 owns the period: shown for
+''' a new start it sets PeriodEnd to the end of that month and asks TSGPControl for the data;
+''' clicking the left or right edge moves it a month back or forward.
 ''' </summary>
 Public Class BarCharts
     Inherits Control
@@ -81,7 +81,8 @@ Public Class BarCharts
         Dim g = e.Graphics
         Using big As New Font(Font.FontFamily, 13), fore As New SolidBrush(ForeColor)
             g.DrawString(Title & If(Banner = "", "", "  (" & Banner & ")"), big, fore, 30, 4)
-            g.DrawString(StartDate.ToString("dd MMM yy") & "  To  " & EndDate.ToString("dd MMM yy"), Font, fore, 30, 30)
+            Dim period = If(controller.ActiveChartObject, Me)
+            g.DrawString(period.StartDate.ToString("dd MMM yy") & "  To  " & period.EndDate.ToString("dd MMM yy"), Font, fore, 30, 30)
             g.DrawString("<", big, fore, 4, Height \ 2)
             g.DrawString(">", big, fore, Width - 22, Height \ 2)
             Dim bars = data.Select("Function = 1")

@@ -114,6 +114,7 @@ Public Class Compliance
         ' These column names must match the SELECT columns exactly. Columns(name) returns Nothing
         ' for an unknown name, so renaming a column in SQL fails here.
         With DataGridView1
+            .DataSource = Nothing
             .DataSource = BindingSource1
 
             .Columns("ContactId").Visible = False

@@ -91,6 +91,12 @@ Public Class Controller
         RaiseEvent ShowInForm()
     End Sub
 
+    ''' <summary>The status the compliance lists show and bookings require.</summary>
+    Public Sub SetClearanceStatus(status As String)
+        StatusInClearances = status
+        RaiseEvent ClearanceStatusChanged()
+    End Sub
+
     Public Sub MoveCalendar(months As Integer)
         If months > 0 Then RaiseEvent CalendarForward() Else RaiseEvent CalendarBack()
     End Sub
@@ -177,10 +183,14 @@ Public Class Controller
         TabControl.SelectedTab = page
     End Sub
 
-    ''' <summary>Closes a tab when its view agrees (CloseRequested); False when it refuses.</summary>
+    ''' <summary>Closes a tab when its view agrees (CloseRequested, else CloseForm); False when it refuses.</summary>
     Public Function CloseTab(page As TabPage) As Boolean
         Dim view = CType(page.Tag, TabItem).ItemInstance
-        If Not CBool(CallByName(view, "CloseRequested", CallType.Method)) Then Return False
+        If view.GetType.GetMethod("CloseRequested") Is Nothing Then
+            CallByName(view, "CloseForm", CallType.Method)
+        ElseIf Not CBool(CallByName(view, "CloseRequested", CallType.Method)) Then
+            Return False
+        End If
         TabControl.TabPages.Remove(page)
         CType(view, Form).Dispose()
         Return True

@@ -467,7 +467,7 @@ Public Class GetGPData
 
         dCol = New DataColumn
         dCol.DataType = System.Type.GetType("System.String")
-        dCol.ColumnName = "Displayname"
+        dCol.ColumnName = "DisplayName"
         transferTable.Columns.Add(dCol)
 
         dCol = New DataColumn

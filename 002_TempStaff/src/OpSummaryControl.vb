@@ -15,8 +15,8 @@ Public Class OpSummaryControl
     Private Sub GetData()
         DataTable.Clear()
         DataTable.Merge(RSObjectModel.Application.DataService.DataServer.SQLQuery(
-            "SELECT Contracts2.OperativeId, Contracts2.CompanyName, Contacts.DisplayName, Contracts2.Description, Rates.RateName, " &
-            "Rates.PayRate, Rates.ChargeRate, Contracts2.StartDate, Contracts2.EndDate FROM Contracts2 " &
+            "SELECT Contracts2.OperativeId, Contracts2.CompanyName, Contacts.DisplayName, Contracts2.Description, Rates.RateName AS ratename, " &
+            "Rates.PayRate AS payrate, Rates.ChargeRate AS chargerate, Contracts2.StartDate AS startdate, Contracts2.EndDate AS enddate FROM Contracts2 " &
             "INNER JOIN Contacts ON Contracts2.OperativeId = Contacts.ContactId " &
             "INNER JOIN RateInstances ON Contracts2.ContractId = RateInstances.ContractId " &
             "INNER JOIN Rates ON RateInstances.RateId = Rates.RateId WHERE Contracts2.Username LIKE @p0",

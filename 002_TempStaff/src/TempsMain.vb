@@ -9,6 +9,7 @@ Public Class TempsMain
     Private ReadOnly Tabs As New TabControl With {.Name = "Tabs", .Dock = DockStyle.Fill}
     Private ReadOnly Tools As New ToolStrip With {.Name = "Tools"}
     Private ReadOnly calendarTools As New List(Of ToolStripItem)
+    Private ReadOnly Status As New ToolStripComboBox With {.Name = "Status", .DropDownStyle = ComboBoxStyle.DropDownList}
     Private controller As Controller
 
     Public Sub New()
@@ -26,6 +27,13 @@ Public Class TempsMain
         calendarTools.Add(AddButton("Month Forward", Sub() controller.MoveCalendar(1)))
         calendarTools.Add(AddButton("Delete Booking", Sub() controller.DeleteCalendarBooking()))
         CalendarButtons(False)
+        Dim compliance As New ToolStripDropDownButton("Compliance") With {.Name = "Compliance"}
+        For Each item In {("DBS3", "DBS over 3 years"), ("DBS1", "DBS over 11 months"), ("Barred List", "Barred List checks"), ("VisaExpiry", "Visas expiring"), ("VisaCheck", "Visa checks")}
+            Dim code = item.Item1
+            compliance.DropDownItems.Add(New ToolStripMenuItem(item.Item2, Nothing, Sub() ShowCompliance(code)) With {.Name = code})
+        Next
+        Tools.Items.Add(compliance)
+        Tools.Items.Add(Status)
     End Sub
 
     Private Function AddButton(caption As String, action As Action) As ToolStripButton
@@ -40,8 +48,27 @@ Public Class TempsMain
         RSObjectModel.Application.ActiveDocument.DataObject = controller
         controller.ShowTab("Week View", New PlanForm)
         controller.ShowTab("Availability", New OpAvailability)
+        controller.ShowTab("Placements", New OpSummary)
+        controller.ShowTab("Pending", New PendingForm)
+        controller.ShowTab("Accounts", New Accounts)
+        controller.ShowTab("Compliance", New Compliance)
+        controller.ShowTab("GP Charts", New TSGPForm)
         Tabs.SelectedIndex = 0
+        Status.Items.Add(controller.StatusInClearances)
+        For Each r As DataRow In RSObjectModel.Application.DataService.DataServer.SQLQuery(
+                "SELECT DISTINCT ContactStatus FROM Contacts WHERE Descriptor = 2 AND ContactStatus IS NOT NULL ORDER BY ContactStatus").Rows
+            Status.Items.Add(r(0).ToString)
+        Next
+        Status.SelectedIndex = 0
+        AddHandler Status.SelectedIndexChanged, Sub() controller.SetClearanceStatus(Status.Text)
         AddHandler Tabs.SelectedIndexChanged, Sub() controller.TabShown()
+    End Sub
+
+    ''' <summary>Shows the compliance tab listing the clearance chosen.</summary>
+    Private Sub ShowCompliance(clearance As String)
+        Dim page = Tabs.TabPages.Cast(Of TabPage).First(Function(p) CType(p.Tag, TabItem).ItemId = "Compliance")
+        Tabs.SelectedTab = page
+        CType(CType(page.Tag, TabItem).ItemInstance, Compliance).ItemSearch(clearance)
     End Sub
 
     ''' <summary>The month and delete buttons act on open calendars only.</summary>

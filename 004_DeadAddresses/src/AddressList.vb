@@ -56,8 +56,6 @@ Public Class AddressList
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
 
-        ' This throws away any log rows from an earlier run that were not yet saved.
-        dsData.Clear()   'Make sure the active list is cleared
         'Get the spreadsheet from the specified location
         OpenFileDialog1.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         OpenFileDialog1.Filter = "Excel Files|*.xls;*.xlsx;*.csv"
@@ -220,8 +218,8 @@ Public Class AddressList
         drLog.EndEdit()
         dsData.Tables("LogItems").Rows.Add(drLog)
 
-        ' With no text in column 1, the item has no LogData and HasLogData stays False.
-        If String.IsNullOrEmpty(dr(1).ToString) Then
+        ' With no column 1 in the sheet (Done follows the address) or no text in it, the item has no LogData and HasLogData stays False.
+        If dr.Table.Columns.Count < 3 OrElse String.IsNullOrEmpty(dr(1).ToString) Then
             drLog("HasLogData") = False
             drLog.EndEdit()
             Exit Sub

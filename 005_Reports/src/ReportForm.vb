@@ -180,13 +180,12 @@ Public Class ReportForm
                 Me.startDate = Me.selectedDate
                 Me.endDate = Me.startDate
             ElseIf strResults = "monthly" Then
-                ' The string is built day first, as "1/month/year", and the end date as
-                ' "lastday/month/year", so both parse to the intended days only under a
-                ' day-before-month culture. For a 30-day month the range runs from day 1 to day
-                ' 30.
-                Me.startDate = Date.Parse(String.Format("1/{0}/{1}", Me.selectedDate.Month.ToString, Me.selectedDate.Year.ToString))
+                ' The strings are built year first, as "year-month-1" and "year-month-lastday",
+                ' which parse alike under every culture. For a 30-day month the range runs from
+                ' day 1 to day 30.
+                Me.startDate = Date.Parse(String.Format("{1}-{0}-1", Me.selectedDate.Month.ToString, Me.selectedDate.Year.ToString))
                 Dim daysInMonth As Integer = System.DateTime.DaysInMonth(selectedDate.Year, selectedDate.Month)
-                Me.endDate = Date.Parse(String.Format("{0}/{1}/{2}", daysInMonth.ToString, Me.selectedDate.Month.ToString, Me.selectedDate.Year.ToString))
+                Me.endDate = Date.Parse(String.Format("{2}-{1}-{0}", daysInMonth.ToString, Me.selectedDate.Month.ToString, Me.selectedDate.Year.ToString))
             Else 'assumes that weekly is clicked
                 Dim startWeek As Integer
                 ' Weeks run Monday to Sunday. Each day steps back to its Monday, so a Wednesday

@@ -123,6 +123,7 @@ Public Class Form1
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         ' The control allows values from 1 to 20.
         timedOutLimit = Convert.ToInt32(NumericUpDown1.Value)
+        count = 0
         For Each item As SMSObj In SMSList
             item.ContactId = FindMobileTel(item.MobileTel)
 
@@ -141,6 +142,8 @@ Public Class Form1
             End If
         Next
 
+        ' Numbers cleared now no longer match, so a later Run does not overwrite their ImportKey with ''.
+        GetContacts()
         MessageBox.Show("Complete. " & count.ToString & " mobile tels removed")
     End Sub
 

@@ -152,10 +152,10 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Runs for every item on the strip, which is how Refresh reloads the list.
+    ''' Refresh reloads the list.
     ''' </summary>
     Private Sub ToolStrip1_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ToolStrip1.ItemClicked
-        RefreshList()
+        If e.ClickedItem Is ToolStripButton2 Then RefreshList()
     End Sub
 
     Private Sub DataGridView1_DragEnter(sender As Object, e As DragEventArgs) Handles DataGridView1.DragEnter

@@ -42,6 +42,13 @@ Namespace Kobush.Windows.Forms
             End Set
         End Property
 
+        ''' <summary>The top-left day: the month view shows all six weeks and never scrolls.</summary>
+        Public Shadows ReadOnly Property FirstDisplayedCell As DataGridViewCell
+            Get
+                Return Rows(0).Cells(0)
+            End Get
+        End Property
+
         Protected Overrides Sub OnSizeChanged(e As EventArgs)
             MyBase.OnSizeChanged(e)
             Dim h = Math.Max(20, (ClientSize.Height - ColumnHeadersHeight) \ 6)

@@ -51,9 +51,13 @@ Namespace RSObjectModel
             Return New ColumnSelectorDialog(columns)
         End Function
 
+        ''' <summary>The e-mail tab opened last, with what it was handed.</summary>
+        Public Property EmailTab As MailTab
+
         Public Function OpenEmailTab() As MailTab
             Dim tab As New MailTab
             Opened.Add("EmailTab")
+            EmailTab = tab
             Return tab
         End Function
 

@@ -308,7 +308,9 @@ CREATE TABLE Offers (
   DateOffered DATETIME,
   Username VARCHAR(100),
   CandidateId VARCHAR(64),
-  Position VARCHAR(255)
+  Position VARCHAR(255),
+  Salary DECIMAL(12,2),
+  Currency VARCHAR(10)
 );
 
 CREATE TABLE PendingContracts (
@@ -341,7 +343,8 @@ CREATE TABLE Placements (
   Company VARCHAR(255),
   ClientName VARCHAR(255),
   Position VARCHAR(255),
-  Salary DECIMAL(12,2)
+  Salary DECIMAL(12,2),
+  Currency VARCHAR(10)
 );
 
 CREATE TABLE ProfileInstances (
