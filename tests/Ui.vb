@@ -53,13 +53,23 @@ Public Module Ui
     ''' <summary>Runs an action on the UI thread and waits for it; a failure in a dialog handler fails it too.</summary>
     Public Sub Run(action As Action)
         Dim failure As Exception = Nothing
-        Window.Invoke(Sub()
-                          Try
-                              action()
-                          Catch ex As Exception
-                              failure = ex
-                          End Try
-                      End Sub)
+        Dim result = Window.BeginInvoke(New Action(Sub()
+                                                       Try
+                                                           action()
+                                                       Catch ex As Exception
+                                                           failure = ex
+                                                       End Try
+                                                   End Sub))
+        ' A dialog nobody answers would hang the whole run: close the open dialogs and fail instead.
+        If Not result.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(90)) Then
+            Window.BeginInvoke(New Action(Sub()
+                                              For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                                  f.Close()
+                                              Next
+                                          End Sub))
+            result.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(30))
+            If failure Is Nothing Then failure = New TimeoutException("A dialog was left open")
+        End If
         If failure Is Nothing Then failure = handlerFailure
         handlerFailure = Nothing
         handlers.Clear()

@@ -229,6 +229,14 @@ Public Class Report
                     totalsRow("Interviews") += CInt(consultantResults.Item("Interviews"))
                     consultantResults.Item("ShortListed") = GetShortListed(currUser)
                     totalsRow("ShortListed") += CInt(consultantResults.Item("ShortListed"))
+                    consultantResults.Item("CVsReceived") = GetCVsReceived(currUser, drv("ShortUser").ToString)
+                    totalsRow("CVsReceived") += CInt(consultantResults.Item("CVsReceived"))
+                    consultantResults.Item("Starters") = GetPlacementsCount(currUser)
+                    totalsRow("Starters") += CInt(consultantResults.Item("Starters"))
+                    consultantResults.Item("Roles") = GetVacancies(currUser)
+                    totalsRow("Roles") += CInt(consultantResults.Item("Roles"))
+                    consultantResults.Item("EmailsSent") = GetEmailsCount(currUser)
+                    totalsRow("EmailsSent") += CInt(consultantResults.Item("EmailsSent"))
                     ' Lead is not one of the fixed columns, so this needs a visible Id 233
                     ' setting named Lead.
                     consultantResults.Item("Lead") = GetLeads(currUser)

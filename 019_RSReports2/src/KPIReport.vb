@@ -47,7 +47,7 @@ Public Class KPIReport
     "(ItemDate<= '{1}T23:59:59' OR RegDate <= '{1}T23:59:59') "
     Dim getClients As String = "Select Username, DisplayName, Company, ContactId, JobTitle, ContactStatus,  RegDate, Descriptor From Contacts where (Descriptor = 1) AND (Username = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
     Dim getCandidates As String = "Select Username, DisplayName,  ContactId, JobTitle, ContactStatus,  RegDate, Descriptor From Contacts where (Descriptor = 2) AND (Username = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
-    Dim getCompanies As String = "Select Owner, CompanyName, CompanyStatus, Regdate, CompanyId From Companies Where (Owner = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
+    Dim getCompanies As String = "Select Owner, CompanyName, CompanyStatus, RegDate, CompanyId From Companies Where (Owner = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
     Dim getVacancies As String = "Select Username, JobNumber, Company, DisplayName, JobTitle, JobStatus, RegDate From Vacancies Where (Username = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
     Dim getInterviews As String = "Select Username, InterviewId, CandidateId, Company,InterviewDate, Job, CandidateName,ClientName, Status From Interviews Where (Username = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
     Dim getPlacements As String = "Select Username, PlacementId, ContactId, DisplayName, Company, DatePlaced, StartDate, Position From Placements Where (Username = '{0}') AND (DatePlaced>='{1}T00:00:00') AND (DatePlaced<= '{2}T23:59:59')"
@@ -815,7 +815,7 @@ Public Class KPIReport
                 .MultiSelect = True
                 .ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
 
-                .Columns.Item("UserName").HeaderText = "Team/Consultant"
+                .Columns.Item("Username").HeaderText = "Team/Consultant"
                 .Columns.Item("IsTeamName").Visible = False
                 .Columns.Item("RegMeetings").HeaderText = "Reg Meetings"
                 .Columns.Item("RegInterviews").HeaderText = "Reg Interviews"

@@ -16,7 +16,7 @@ Public Class NewItems
     ''' </summary>
     Dim getClients As String = "Select Username, DisplayName, Company, ContactId, JobTitle, ContactStatus,  RegDate, Descriptor From Contacts where (Descriptor = 1) AND (Username = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
     Dim getCandidates As String = "Select Username, DisplayName,  ContactId, JobTitle, ContactStatus,  RegDate, Descriptor From Contacts where (Descriptor = 2) AND (Username = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
-    Dim getCompanies As String = "Select Owner, CompanyName, CompanyStatus, Regdate, CompanyId From Companies Where (Owner = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
+    Dim getCompanies As String = "Select Owner, CompanyName, CompanyStatus, RegDate, CompanyId From Companies Where (Owner = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
     Dim getVacancies As String = "Select Username, JobNumber, Company, DisplayName, JobTitle, JobStatus, RegDate From Vacancies Where (Username = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
     Dim getInterviews As String = "Select Username, InterviewId, CandidateId, Company,InterviewDate, Job, CandidateName,ClientName, Status From Interviews Where (Username = '{0}') AND (RegDate>='{1}T00:00:00') AND (RegDate<= '{2}T23:59:59')"
     Dim getPlacements As String = "Select Username, PlacementId, ContactId, DisplayName, Company, DatePlaced, StartDate, Position From Placements Where (Username = '{0}') AND (DatePlaced>='{1}T00:00:00') AND (DatePlaced<= '{2}T23:59:59')"

@@ -57,6 +57,7 @@ Public Class SelectCols
         If CheckBox1.Checked = True Then
             ' FileMode.Create replaces any earlier file. Each line is "name,True" or "name,False",
             ' and columns with empty names are skipped.
+            Directory.CreateDirectory(folder)
             Dim fs1 As New FileStream(folder & filename1, FileMode.Create, IO.FileAccess.ReadWrite)
             Dim write1 As New StreamWriter(fs1)
             For Each f As KeyValuePair(Of String, Boolean) In listOfColumns

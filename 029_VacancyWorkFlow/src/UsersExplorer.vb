@@ -18,7 +18,7 @@ Public Class UsersExplorer
                 BindingSource1.DataSource = RSObjectModel.Application.CustomTables
                 BindingSource1.DataMember = "Users"
                 ' Items are added in binding order, so this sort makes the list alphabetical.
-                BindingSource1.Sort = "UserName ASC"
+                BindingSource1.Sort = "Username ASC"
                 Dim row As DataRowView
                 ' A user counts as active when the Suspended column is missing or null.
                 For Each row In BindingSource1

@@ -63,9 +63,12 @@ Namespace RSObjectModel
 
         Private Sub ShowDocument(sender As Object, e As EventArgs)
             Dim doc = CType(sender, Document)
-            Dim page As New TabPage(doc.Title)
+            Dim page As New TabPage(doc.Title) With {.Size = DocumentTabs.DisplayRectangle.Size} ' the Inspector lays out at its tab's size
             Dim tab As New Tab With {.Name = doc.Name, .Document = doc, .Page = page}
             page.Tag = tab
+            ' The page joins the tabs before its Inspector is shown: Mono overflows the stack when a tab whose
+            ' Inspector shows child forms of its own (019) is added after the Inspector was shown.
+            DocumentTabs.TabPages.Add(page)
             Dim f = TryCast(doc.Inspector, Form)
             If f IsNot Nothing Then
                 f.TopLevel = False
@@ -77,7 +80,6 @@ Namespace RSObjectModel
                 CType(doc.Inspector, Control).Dock = DockStyle.Fill
                 page.Controls.Add(CType(doc.Inspector, Control))
             End If
-            DocumentTabs.TabPages.Add(page)
             Application.Tabs.Add(tab)
             tab.Show()
         End Sub

@@ -417,6 +417,21 @@ CREATE TABLE Skills (
   SkillType INT
 );
 
+CREATE TABLE StaffDays (
+  StaffDailyId VARCHAR(64) NOT NULL PRIMARY KEY,
+  UserId VARCHAR(64),
+  TeamId VARCHAR(64),
+  TeamName VARCHAR(255),
+  Username VARCHAR(100),
+  CreatedBy VARCHAR(100),
+  UpdatedBy VARCHAR(100),
+  ItemDate DATETIME,
+  CallsDuration INT,
+  CallsCount INT,
+  AttendanceStatus VARCHAR(50),
+  LastUpdate DATETIME
+);
+
 CREATE TABLE Status (
   StatusId VARCHAR(64) NOT NULL PRIMARY KEY,
   StatusType INT,
