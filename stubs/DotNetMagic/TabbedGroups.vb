@@ -76,7 +76,6 @@ Namespace Crownwood.DotNetMagic.Controls
         Friend Groups As TabbedGroups
         Public ReadOnly Property TabPages As TabPageCollection
         Public Property SelectedTab As TabPage
-        Public Event SelectionChanged As EventHandler
 
         Public Sub New()
             TabPages = New TabPageCollection(Me)
@@ -123,7 +122,6 @@ Namespace Crownwood.DotNetMagic.Controls
             Next
             SelectedTab = page
             page.BringToFront()
-            RaiseEvent SelectionChanged(Me, EventArgs.Empty)
             If Groups IsNot Nothing Then Groups.OnPageChanged(page)
         End Sub
     End Class

@@ -18,9 +18,6 @@ Namespace Divelements.SandRibbon
         Public Property OwnerForm As Form
         Public Property Renderer As New Rendering.RibbonRenderer
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(container As IContainer)
             container.Add(Me)
         End Sub
@@ -48,7 +45,6 @@ Namespace Divelements.SandRibbon
                 Return _toolBar
             End Get
             Set(value As QuickAccessToolBar)
-                If _toolBar IsNot Nothing Then header.Controls.Remove(_toolBar.View)
                 _toolBar = value
                 If value IsNot Nothing Then
                     header.Controls.Add(value.View)
@@ -58,7 +54,7 @@ Namespace Divelements.SandRibbon
         End Property
 
         ''' <summary>The tab whose chunks are shown.</summary>
-        Public Property SelectedTab As RibbonTab
+        Private SelectedTab As RibbonTab
 
         Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
             MyBase.OnControlAdded(e)
@@ -102,8 +98,9 @@ Namespace Divelements.SandRibbon
     Public Class StatusBar
         Inherits Control
         Private ReadOnly panel As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False}
-        Private _main, _extended As StatusBarStrip
+        Private _main As StatusBarStrip
         Public Property Manager As RibbonManager
+        Public Property ExtendedStrip As StatusBarStrip
 
         Public Sub New()
             Dock = DockStyle.Bottom
@@ -116,25 +113,10 @@ Namespace Divelements.SandRibbon
                 Return _main
             End Get
             Set(value As StatusBarStrip)
-                Show(_main, value)
                 _main = value
+                If value IsNot Nothing Then panel.Controls.Add(value.View)
             End Set
         End Property
-
-        Public Property ExtendedStrip As StatusBarStrip
-            Get
-                Return _extended
-            End Get
-            Set(value As StatusBarStrip)
-                Show(_extended, value)
-                _extended = value
-            End Set
-        End Property
-
-        Private Overloads Sub Show(old As StatusBarStrip, strip As StatusBarStrip)
-            If old IsNot Nothing Then panel.Controls.Remove(old.View)
-            If strip IsNot Nothing Then panel.Controls.Add(strip.View)
-        End Sub
     End Class
 
 End Namespace

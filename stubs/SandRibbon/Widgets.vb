@@ -52,18 +52,16 @@ Namespace Divelements.SandRibbon
     Public Class WidgetCollection
         Inherits Collection(Of WidgetBase)
         Private ReadOnly added As Action(Of Integer, WidgetBase)
-        Private ReadOnly removed As Action(Of WidgetBase)
 
-        Friend Sub New(added As Action(Of Integer, WidgetBase), removed As Action(Of WidgetBase))
+        Friend Sub New(added As Action(Of Integer, WidgetBase))
             Me.added = added
-            Me.removed = removed
         End Sub
 
         Friend Sub New(panel As Control)
             Me.New(Sub(i, w)
                        panel.Controls.Add(w.View)
                        panel.Controls.SetChildIndex(w.View, i)
-                   End Sub, Sub(w) panel.Controls.Remove(w.View))
+                   End Sub)
         End Sub
 
         Public Sub AddRange(items As WidgetBase())
@@ -76,18 +74,6 @@ Namespace Divelements.SandRibbon
             MyBase.InsertItem(index, item)
             item.Owner = Me
             added(index, item)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            removed(Me(index))
-            MyBase.RemoveItem(index)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each w In Me
-                removed(w)
-            Next
-            MyBase.ClearItems()
         End Sub
     End Class
 
@@ -304,10 +290,6 @@ Namespace Divelements.SandRibbon
                 Sub(i, w)
                     box.Items.Insert(i, w.Text)
                     AddHandler CType(w, Button).Activate, AddressOf ItemActivated
-                End Sub,
-                Sub(w)
-                    box.Items.Remove(w.Text)
-                    RemoveHandler CType(w, Button).Activate, AddressOf ItemActivated
                 End Sub)
             AddHandler box.SelectionChangeCommitted, Sub() If box.SelectedIndex >= 0 Then CType(Items(box.SelectedIndex), Button).PerformActivate()
         End Sub
