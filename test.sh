@@ -7,4 +7,17 @@ out=${RS_OUT:-$PWD}
 bash stubs/db/start-db.sh
 dotnet build RS.slnx -nologo -v q
 export MONO_IOMAP=all
-xvfb-run -a mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" "$out/bin/Tests.dll" -noshadow "$@"
+log=$(mktemp)
+xvfb-run -a mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" "$out/bin/Tests.dll" -noshadow "$@" > "$log" 2>&1 &
+runner=$!
+# Mono's WinForms thread sometimes keeps the runner from exiting after the last test: once the
+# run has finished, give it a minute, then stop it and judge the run by its own report.
+for _ in $(seq 1 3600); do
+  grep -q "Finished: *Tests" "$log" && break
+  kill -0 $runner 2>/dev/null || break
+  sleep 1
+done
+for _ in $(seq 1 60); do kill -0 $runner 2>/dev/null || break; sleep 1; done
+kill -0 $runner 2>/dev/null && { pkill -P $runner || true; kill $runner 2>/dev/null || true; }
+cat "$log"
+grep -q "Finished: *Tests" "$log" && ! grep -q "\[FAIL\]" "$log"
