@@ -12,6 +12,8 @@ Public Class RSOperativesTests
         Assert.Single(tabs)
         Assert.Equal("RS Operatives V4.1", tabs(0).Document.Title)
         Assert.Equal("RSOpsMain", ActiveInspector.GetType.Name)
+        ' The tab goes, so the next test loads its operatives into a new one.
+        Run(Sub() Window.CloseDocument(tabs(0).Page))
     End Sub
 
     <Fact>

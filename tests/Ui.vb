@@ -63,7 +63,7 @@ Public Module Ui
         ' A dialog nobody answers would hang the whole run: close the open dialogs and fail instead.
         If Not result.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(90)) Then
             Window.BeginInvoke(New Action(Sub()
-                                              For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                                              For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).Reverse.ToList
                                                   f.Close()
                                               Next
                                           End Sub))
