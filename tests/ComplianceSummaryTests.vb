@@ -20,10 +20,6 @@ Public Class ComplianceSummaryTests
         Return f
     End Function
 
-    Private Shared Sub CloseTab()
-        Run(Sub() Window.CloseDocument(Window.DocumentTabs.SelectedTab))
-    End Sub
-
     Private Shared Function Grid(f As Form) As DataGridView
         Return Find(Of DataGridView)(f, "DataGridView1")
     End Function

@@ -46,10 +46,6 @@ Public Class GDPRManagerTests
         Next
     End Sub
 
-    Private Shared Sub CloseTab()
-        Run(Sub() Window.CloseDocument(Window.DocumentTabs.SelectedTab))
-    End Sub
-
     <Theory>
     <InlineData("BarButtonItem1", "Cat Agreed,Eve Silent")>
     <InlineData("BarButtonItem2", "Bob Manual,Jon Manual")>

@@ -25,10 +25,6 @@ Public Class KPIRatiosTests
         Return f
     End Function
 
-    Private Shared Sub CloseTab()
-        Run(Sub() Window.CloseDocument(Window.DocumentTabs.SelectedTab))
-    End Sub
-
     ''' <summary>Picks a consultant in the host's user picker through Select Consultant.</summary>
     Private Shared Sub SelectConsultant(f As Form, name As String)
         OnDialog(Sub(d)

@@ -50,10 +50,6 @@ Public Class TS2ReportsTests
         Return rows
     End Function
 
-    Private Shared Sub CloseTab()
-        Run(Sub() Window.CloseDocument(Window.DocumentTabs.SelectedTab))
-    End Sub
-
     <Fact>
     Public Sub ConsultantPerformance_DaysBySectorAndShiftWithDayWeightedMarginsForTheTeam()
         Seed()

@@ -136,6 +136,11 @@ Public Module Ui
         Return owner.GetType.GetField(name, flags).GetValue(owner)
     End Function
 
+    ''' <summary>Closes the document tab shown, as the host's Close Tab does.</summary>
+    Public Sub CloseTab()
+        Run(Sub() Window.CloseDocument(Window.DocumentTabs.SelectedTab))
+    End Sub
+
     ''' <summary>The Inspector form of the document tab most recently opened.</summary>
     Public Function ActiveInspector() As Form
         Return CType(RSObjectModel.Application.ActiveDocument.Inspector, Form)

@@ -31,10 +31,6 @@ Public Class VacanciesSummaryTests
         Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("JobNumber").Value.ToString & "|" & r.Cells("Status").Value.ToString).ToList
     End Function
 
-    Private Shared Sub CloseTab()
-        Run(Sub() Window.CloseDocument(Window.DocumentTabs.SelectedTab))
-    End Sub
-
     <Fact>
     Public Sub ShowResults_OnLoadListsThisMonthsOpenVacanciesWithTheirCounts()
         Seed()
