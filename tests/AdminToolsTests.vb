@@ -62,29 +62,31 @@ Public Class RecoverDeletedItemsTests
                 "('j1','2024-01-02',17,'admin',1,'c1'), ('j2','2024-01-02',17,'admin',2,'c2'), ('j3','2024-01-02',19,'admin',0,'co1'), ('j4','2024-01-02',39,'admin',0,'v1')")
     End Sub
 
+    ''' <summary>Clicks a list button; returns the grid's visible columns, then the listed names.</summary>
     Private Shared Function Listed(f As Form, button As String) As List(Of String)
         Find(Of Button)(f, button).PerformClick()
         Dim grid = Find(Of DataGridView)(f, "DataGridView1")
         Dim column = If(button = "Button2", "Position", "Name")
-        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(column).Value.ToString).ToList
+        Dim columns = String.Join(" ", grid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.Name))
+        Return {columns}.Concat(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(column).Value.ToString)).ToList
     End Function
 
     <Fact>
-    Public Sub ListButtons_ShowTheDeletedItemsOfEachKind()
+    Public Sub ListButtons_ShowTheDeletedItemsOfEachKind_OneAfterAnother()
         Deleted()
         Dim lists As New List(Of List(Of String))
-        ' One opening a list: Mono's grid does not rebuild its columns when the bound list changes shape.
-        For Each b In {"Button1", "Button4", "Button3", "Button2"}
-            OnDialog(Sub(f)
+        OnDialog(Sub(f)
+                     For Each b In {"Button1", "Button4", "Button3", "Button2", "Button1"}
                          lists.Add(Listed(f, b))
-                         f.Close()
-                     End Sub)
-            ClickMenu("RecoverDeletedItems")
-        Next
-        Assert.Equal({"Ann Client"}, lists(0))
-        Assert.Equal({"Bob Candidate"}, lists(1))
-        Assert.Equal({"Gone Ltd"}, lists(2))
-        Assert.Equal({"Welder"}, lists(3))
+                     Next
+                     f.Close()
+                 End Sub)
+        ClickMenu("RecoverDeletedItems")
+        Assert.Equal({"Name Company JobTitle Owner DeletedBy DateDeleted EventId", "Ann Client"}, lists(0))
+        Assert.Equal({"Name JobTitle Owner DeletedBy DateDeleted EventId", "Bob Candidate"}, lists(1))
+        Assert.Equal({"Name Owner DeletedBy DateDeleted EventId", "Gone Ltd"}, lists(2))
+        Assert.Equal({"Company Position Client Owner DeletedBy DateDeleted EventId", "Welder"}, lists(3))
+        Assert.Equal(lists(0), lists(4))
     End Sub
 
     <Fact>
