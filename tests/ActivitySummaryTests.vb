@@ -4,7 +4,7 @@ Imports Xunit
 
 Public Class ActivitySummaryTests
     ''' <summary>Team Alpha (jo); bo without a team; a "Lead" column (log tag 34); jo's and bo's work in the
-    ''' week of 4 March 2024 and jo's spec CV of 12 March, outside it.</summary>
+    ''' week of 4 March 2024 (a DTP log among it) and jo's spec CV of 12 March, outside it.</summary>
     Private Shared Sub Seed()
         Db.Reset("Teams", "Settings", "Contacts", "Journal", "DiaryTable", "Interviews", "CandidatesList2", "Leads", "LogItems", "Placements", "Vacancies")
         Db.Exec("DELETE FROM Users WHERE Username <> 'admin'")
@@ -22,7 +22,7 @@ Public Class ActivitySummaryTests
         Db.Exec("INSERT INTO Interviews (InterviewId, Username, CandidateId, ClientId, Company, Job, InterviewDate, InterviewNo) VALUES ('i1','jo','cand','cli','Acme','Welder','2024-03-07',1)")
         Db.Exec("INSERT INTO CandidatesList2 (ShortListId, Username, RegDate, Company, Position, DisplayName) VALUES ('sl1','jo','2024-03-08','Acme','Welder','Cara Cand')")
         Db.Exec("INSERT INTO Leads (LeadId, Username1, LeadDate, Company, Position, HiringClient, Source, Status) VALUES ('le1','jo','2024-03-08','Acme','Fitter','Clive Client','Call','Open')")
-        Db.Exec("INSERT INTO LogItems (LogItemId, ItemId, ShortUser, Tag, LogDate, Subject) VALUES ('l1','cli','JO',34,'2024-03-09','lead log')")
+        Db.Exec("INSERT INTO LogItems (LogItemId, ItemId, ShortUser, Tag, LogDate, Subject) VALUES ('l1','cli','JO',34,'2024-03-09','lead log'), ('l2','cli','JO',15,'2024-03-06','dtp log')")
     End Sub
 
     ''' <summary>Opens the tab afresh and picks 4-10 March 2024 through the two date items.</summary>
@@ -94,36 +94,42 @@ Public Class ActivitySummaryTests
         Assert.Equal({"0 0 0 0", "0 0 0 1", "1 1 1 1", "1 1 1 2"}, counted)
     End Sub
 
+    ''' <summary>The details grid's columns, then the named cells of each row.</summary>
+    Private Shared Function Listed(d As DataGridView, ParamArray cells() As String) As List(Of String)
+        Dim columns = String.Join(" ", d.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name))
+        Return {columns}.Concat(d.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", cells.Select(Function(c) r.Cells(c).Value)))).ToList
+    End Function
+
     <Fact>
-    Public Sub ShowDetails_ListsTheRowsBehindTheSelectedCell()
+    Public Sub ShowDetails_ListsTheRowsBehindEachSelectedCellInTurn()
         Seed()
         Dim f = Open()
-        Dim listed As List(Of String) = Nothing
+        Dim specs, dtp As List(Of String)
         Run(Sub()
                 Field(f, "BarButtonItem1").PerformClick()
-                Dim d = Details(f, "jo", "SpecCVs")
-                listed = d.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Consultant").Value & " " & r.Cells("Candidate").Value & " " & r.Cells("Client").Value)).ToList
+                specs = Listed(Details(f, "jo", "SpecCVs"), "Consultant", "Candidate", "Client")
+                dtp = Listed(Details(f, "jo", "DTP"), "Contact", "Subject")
             End Sub)
-        Assert.Equal({"jo Cara Cand Clive Client"}, listed)
+        Assert.Equal({"DateSent Consultant Text Candidate Client", "jo Cara Cand Clive Client"}, specs)
+        Assert.Equal({"LogDate Contact Company JobTitle ContactStatus Subject", "Clive Client dtp log"}, dtp)
     End Sub
 
     <Fact>
-    Public Sub LeadDetails_FromTheLogsOrFromTheLeadsTracker()
+    Public Sub LeadDetails_FromTheLogsOrFromTheLeadsTrackerAndBack()
         Seed()
         Dim f = Open()
-        Dim fromLogs, fromLeads As List(Of String)
+        Dim fromLogs, fromLeads, back As List(Of String)
         Run(Sub()
                 Field(f, "BarButtonItem1").PerformClick()
-                fromLogs = Details(f, "jo", "Lead").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Contact").Value & " " & r.Cells("Subject").Value)).ToList
-            End Sub)
-        f = Open()
-        Run(Sub()
+                fromLogs = Listed(Details(f, "jo", "Lead"), "Contact", "Subject")
                 Field(f, "BarCheckItem2").PerformClick()
-                Field(f, "BarButtonItem1").PerformClick()
-                fromLeads = Details(f, "jo", "Lead").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Consultant").Value & " " & r.Cells("Company").Value & " " & r.Cells("Position").Value)).ToList
+                fromLeads = Listed(Details(f, "jo", "Lead"), "Consultant", "Company", "Position")
+                Field(f, "BarCheckItem1").PerformClick()
+                back = Listed(Details(f, "jo", "Lead"), "Contact", "Subject")
             End Sub)
-        Assert.Equal({"Clive Client lead log"}, fromLogs)
-        Assert.Equal({"jo Acme Fitter"}, fromLeads)
+        Assert.Equal({"LogDate Contact Company JobTitle ContactStatus Subject", "Clive Client lead log"}, fromLogs)
+        Assert.Equal({"LeadDate Consultant Company Position HiringClient Source Status", "jo Acme Fitter"}, fromLeads)
+        Assert.Equal(fromLogs, back)
     End Sub
 
     <Fact>
