@@ -13,9 +13,8 @@ Public Class StaffRegisterTests
         Db.Exec("INSERT INTO Settings (Id, StrValue2) VALUES (56,'Leeds')")
     End Sub
 
-    ''' <summary>The grid's rows; Mono's grid keeps a blank row after each row added through the binding, so only as many as are bound.</summary>
     Private Shared Function Shown(f As Form) As List(Of String)
-        Return Find(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Where(Function(r) r.Index < CType(Field(f, "BindingSource1"), BindingSource).Count).Select(Function(r) CStr(r.Cells("Username").Value & "|" & r.Cells("AttendanceStatus").Value)).ToList
+        Return Find(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Username").Value & "|" & r.Cells("AttendanceStatus").Value)).ToList
     End Function
 
     Private Shared Function PreviousWeekday() As Date
@@ -93,6 +92,22 @@ Public Class StaffRegisterTests
         Assert.Equal("This value must be numeric", Messages.Last)
         Assert.Equal({"ann|Attended|Sales|admin", "bob|Holiday||admin"}, Saved(Date.Today))
         Assert.Equal(12, Db.Query("SELECT CallsCount FROM StaffDays WHERE Username='ann'").Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub ContextMenu_OnADayJustCreated_SelectAttendanceColumnThenHolidaySetsEveryRow()
+        Office()
+        Dim shown As List(Of String) = Nothing
+        OnDialog(Sub(f)
+                     Find(Of Button)(f, "Button1").PerformClick()
+                     CType(Field(f, "SelectAttendanceColumnToolStripMenuItem"), ToolStripItem).PerformClick()
+                     CType(Field(f, "HolidayToolStripMenuItem"), ToolStripItem).PerformClick()
+                     shown = StaffRegisterTests.Shown(f)
+                     Find(Of Button)(f, "Button3").PerformClick()
+                 End Sub)
+        ClickMenu("StaffRegister")
+        Assert.Equal({"ann|Holiday", "bob|Holiday"}, shown)
+        Assert.Equal({"ann|Holiday|Sales|admin", "bob|Holiday||admin"}, Saved(PreviousWeekday()))
     End Sub
 
     <Fact>
