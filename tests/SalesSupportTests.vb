@@ -98,14 +98,17 @@ Public Class SalesSupportTests
         Db.Exec("INSERT INTO CandidatesList2 (ShortListId, JobNumber, RegDate, LastUpdate, CVSent, Rejected) VALUES " &
                 "('a1','v1','2024-02-01','2024-03-01',0,NULL), ('a2','v1','2024-02-01','2024-03-09',1,NULL), ('a3','v1','2024-02-01','2024-03-01',1,1)")
         Db.Exec("INSERT INTO Interviews (InterviewId, VacancyId, RegDate) VALUES ('i1','v1','2024-02-05')")
-        Dim owners, all, active As List(Of String)
+        Dim owners, first, all, active As List(Of String)
         Dim counted As Object() = Nothing
+        Dim subSectorShown As Boolean
         Run(Sub()
                 Dim f = Open()
                 Press(f, "Button1")
                 Dim r = Report(f, "Campaign")
                 owners = Cells(Find(Of DataGridView)(r, "DataGridView2"), "Owner")
                 Dim grid = Find(Of DataGridView)(r, "DataGridView1")
+                first = Cells(grid, "Role")
+                subSectorShown = grid.Columns("SubSector").Visible
                 ClickRow(Find(Of DataGridView)(r, "DataGridView2"), "Owner", "ann")
                 all = Cells(grid, "Role")
                 counted = {grid.Rows(0).Cells("PromCV").Value, grid.Rows(0).Cells("LiveCVs").Value, grid.Rows(0).Cells("Interviews").Value, grid.Rows(0).Cells("LastUpdate").Value}
@@ -114,7 +117,10 @@ Public Class SalesSupportTests
                 CType(Field(r, "ContextMenuStrip1"), ContextMenuStrip).Items.Cast(Of ToolStripItem).First(Function(i) i.Text = "Show All").PerformClick()
                 ClickRow(grid, "Role", "Welder", "OnDoubleClick")
             End Sub)
+        Assert.Empty(Messages)
         Assert.Equal({"ann", "bob"}, owners)
+        Assert.Empty(first)
+        Assert.False(subSectorShown)
         Assert.Equal({"Welder"}, all)
         Assert.Empty(active)
         Assert.Equal({1, 1, 1, #3/9/2024#}, counted)

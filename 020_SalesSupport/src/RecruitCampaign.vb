@@ -195,7 +195,7 @@ Public Class RecruitCampaign
                 ' double-click handler read them.
                 .Columns("VacancyId").Visible = False
                 .Columns("CampaignOwner").Visible = False
-                .Columns("Subsector").Visible = False
+                .Columns("SubSector").Visible = False
                 .Show()
             End With
             '
