@@ -98,7 +98,7 @@ Public Class SalesSupportTests
         Db.Exec("INSERT INTO CandidatesList2 (ShortListId, JobNumber, RegDate, LastUpdate, CVSent, Rejected) VALUES " &
                 "('a1','v1','2024-02-01','2024-03-01',0,NULL), ('a2','v1','2024-02-01','2024-03-09',1,NULL), ('a3','v1','2024-02-01','2024-03-01',1,1)")
         Db.Exec("INSERT INTO Interviews (InterviewId, VacancyId, RegDate) VALUES ('i1','v1','2024-02-05')")
-        Dim owners, first, all, active As List(Of String)
+        Dim owners, atStart, all, active As List(Of String)
         Dim counted As Object() = Nothing
         Dim subSectorShown As Boolean
         Run(Sub()
@@ -107,7 +107,7 @@ Public Class SalesSupportTests
                 Dim r = Report(f, "Campaign")
                 owners = Cells(Find(Of DataGridView)(r, "DataGridView2"), "Owner")
                 Dim grid = Find(Of DataGridView)(r, "DataGridView1")
-                first = Cells(grid, "Role")
+                atStart = Cells(grid, "Role")
                 subSectorShown = grid.Columns("SubSector").Visible
                 ClickRow(Find(Of DataGridView)(r, "DataGridView2"), "Owner", "ann")
                 all = Cells(grid, "Role")
@@ -119,7 +119,7 @@ Public Class SalesSupportTests
             End Sub)
         Assert.Empty(Messages)
         Assert.Equal({"ann", "bob"}, owners)
-        Assert.Empty(first)
+        Assert.Empty(atStart)
         Assert.False(subSectorShown)
         Assert.Equal({"Welder"}, all)
         Assert.Empty(active)
