@@ -335,6 +335,104 @@ Public Class TempStaffTests
         Assert.Equal({nextMonday.ToString("dd MMM yyyy") & " to " & WeekEnd.AddDays(7).ToString("dd MMM yyyy"), "1", "Mon/" & nextMonday.ToString("dd")}, shown)
     End Sub
 
+    ''' <summary>Bob's temp op2 (Ben Temp) on his hot list, booked on c4 at Acme; bob's unfilled c5.</summary>
+    Private Shared Sub BobsBookings()
+        Db.Exec("INSERT INTO Contacts (ContactId, Descriptor, DisplayName, LastName, ContactStatus) VALUES ('op2',2,'Ben Temp','Temp','Cleared')")
+        Db.Exec("INSERT INTO HotLists VALUES ('h2','op2',4,'bob')")
+        Db.Exec("INSERT INTO Contracts2 (ContractId, CompanyName, CompanyId, OperativeId, Username, Description, StartDate, EndDate, PayPlan, WorkMon, WorkTue, WorkWed, WorkThu, WorkFri, WorkSat, WorkSun) " &
+                "VALUES ('c4','Acme Ltd','co1','op2','bob','Cook',@p0,'2000-01-01',1,1,1,1,1,1,0,0), ('c5','Acme Ltd','co1',NULL,'bob','Porter',@p0,'2000-01-01',1,1,1,1,1,1,0,0)", Monday)
+        Db.Exec("INSERT INTO RateInstances VALUES ('ri4','c4','r1','op2','2000-01-01','2030-01-01')")
+    End Sub
+
+    Private Shared Function Names(grid As DataGridView) As String
+        Return String.Join(",", grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("DisplayName").Value.ToString).OrderBy(Function(n) n))
+    End Function
+
+    <Fact>
+    Public Sub Consultant_AManagerSwitchesThePlanAvailabilityAndPlacementsToAnotherConsultant()
+        Seed()
+        Booking()
+        BobsBookings()
+        Db.Exec("DELETE FROM Users WHERE Username <> 'admin'")
+        Db.Exec("INSERT INTO Users (UserId, Username, Suspended) VALUES ('u2','bob',0)")
+        Dim main = Open()
+        Dim shown As New List(Of String)
+        OnDialog(Sub(d)
+                     CObj(d).Users.SelectedItem = "bob"
+                     d.Controls.OfType(Of Button).First.PerformClick()
+                 End Sub)
+        Run(Sub() Click(main, "Consultant"))
+        Run(Sub()
+                shown.Add(Names(Plan(main)))
+                shown.Add(Names(Find(Of DataGridView)(View(main, "Availability"), "DataGridView1")))
+                shown.Add(Names(Find(Of DataGridView)(View(main, "Placements"), "DataGridView1")))
+            End Sub)
+        CloseWorkspace()
+        Assert.Equal({"Ben Temp,To be assigned", "Ben Temp", "Ben Temp"}, shown)
+    End Sub
+
+    <Fact>
+    Public Sub AllOperatives_ShowsEveryUsersOperativesInThePlanAndAvailability()
+        Seed()
+        Booking()
+        BobsBookings()
+        Dim main = Open()
+        Dim shown As New List(Of String)
+        Run(Sub()
+                Click(main, "AllOperatives")
+                shown.Add(Names(Plan(main)))
+                shown.Add(Names(Find(Of DataGridView)(View(main, "Availability"), "DataGridView1")))
+            End Sub)
+        CloseWorkspace()
+        Assert.Equal({"Ann Temp,Ben Temp,To be assigned", "Ann Temp,Ben Temp"}, shown)
+    End Sub
+
+    <Fact>
+    Public Sub WeekEnding_APickedDateMovesThePlanAndTheAccountsToItsWeek()
+        Seed()
+        Dim main = Open()
+        Dim shown As New List(Of String)
+        Run(Sub()
+                CType(CType(Find(Of ToolStrip)(main, "Tools").Items("WeekEnding"), ToolStripControlHost).Control, DateTimePicker).Value = Monday.AddDays(16)
+                shown.Add(Field(View(main, "Week View"), "ToolStripTextBox1").Text)
+                Find(Of TabControl)(main, "Tabs").SelectedIndex = 4
+                shown.Add(Field(View(main, "Accounts"), "ToolStripTextBox1").Text)
+            End Sub)
+        CloseWorkspace()
+        Dim week = Monday.AddDays(14).ToString("dd MMM yyyy") & " to " & WeekEnd.AddDays(14).ToString("dd MMM yyyy")
+        Assert.Equal({week, week}, shown)
+    End Sub
+
+    <Fact>
+    Public Sub WeekForward_OnAnotherTabMovesTheWeekViewToo()
+        Seed()
+        Dim main = Open()
+        Dim shown As String = ""
+        Run(Sub()
+                Find(Of TabControl)(main, "Tabs").SelectedIndex = 1
+                Click(main, "WeekForward")
+                Find(Of TabControl)(main, "Tabs").SelectedIndex = 0
+                shown = Field(View(main, "Week View"), "ToolStripTextBox1").Text
+            End Sub)
+        CloseWorkspace()
+        Assert.Equal(Monday.AddDays(7).ToString("dd MMM yyyy") & " to " & WeekEnd.AddDays(7).ToString("dd MMM yyyy"), shown)
+    End Sub
+
+    <Fact>
+    Public Sub WeekPlan_HoursOnAPrePaidCompanyDeductItsDaysAndWarnUnderFive()
+        Seed()
+        Booking()
+        Db.Exec("UPDATE Companies SET PrePaidDays = 6")
+        Dim main = Open()
+        Run(Sub()
+                Plan(main).Rows(0).Cells("Tue").Value = 1.5D
+                Plan(main).Rows(0).Cells("Tue").Value = 2D
+            End Sub)
+        CloseWorkspace()
+        Assert.Equal(4D, CDec(Db.Query("SELECT PrePaidDays FROM Companies").Rows(0)(0)))
+        Assert.Equal({"This company has " & 4.5D.ToString("F2") & " pre-Paid left", "This company has " & 4D.ToString("F2") & " pre-Paid left"}, Messages)
+    End Sub
+
     <Fact>
     Public Sub Placements_ListsTheBookingsRunningThisWeekWithOpenEndedShown()
         Seed()

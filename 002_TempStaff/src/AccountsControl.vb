@@ -511,7 +511,7 @@ Public Class AccountsControl
 
     Private Sub OnRefresh()
         ' Week changes are ignored unless the active tab's ItemId starts with "Accou". After a
-        ' change made on another tab, this control's week can differ from the controller's.
+        ' change made on another tab, the controller's SetWeekEnd brings this week in step when shown.
         If Me.Controller.ActiveTab.ItemId.StartsWith("Accou") Then
             GetData()
         End If

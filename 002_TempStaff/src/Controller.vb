@@ -45,6 +45,7 @@ Public Class Controller
         TabControl = tabs
         TempDataSet = RSObjectModel.Application.DataService.DataProperties.GetSubDataSet(New ArrayList From {"Shifts", "Availability", "Contracts2"})
         HasBlacklist = RSObjectModel.Application.DataService.DataProperties.GetSubDataSet(New ArrayList From {"Blacklists"}) IsNot Nothing
+        HasPrePaidDays = If(RSObjectModel.Application.DataService.DataProperties.GetSubDataSet(New ArrayList From {"Companies"})?.Tables(0).Columns.Contains("PrePaidDays"), False)
     End Sub
 
     Public Function GetWeekEnding(d As Date) As Date
@@ -72,6 +73,26 @@ Public Class Controller
         RaiseEvent RefreshLists()
     End Sub
 
+    ''' <summary>The week ending on or after the date picked; the tab shown moves to it, the others when shown.</summary>
+    Public Sub SetWeek(dt As Date)
+        WeekEnding = GetWeekEnding(dt)
+        RaiseEvent SetWeekEnd(WeekEnding)
+        RaiseEvent RefreshLists()
+    End Sub
+
+    ''' <summary>A manager's workspace shows another consultant's bookings and operatives.</summary>
+    Public Sub ChangeUser(user As String)
+        CurrentUser = user
+        RaiseEvent UserChanged(user)
+        RaiseEvent RefreshLists()
+    End Sub
+
+    ''' <summary>The plan, availability and placements show every user's operatives, or the current user's.</summary>
+    Public Sub ShowAllOperatives(all As Boolean)
+        ShowAllAvailableOperatives = all
+        Refresh()
+    End Sub
+
     Public Sub Refresh()
         RaiseEvent RefreshData()
         RaiseEvent RefreshLists()
@@ -88,6 +109,8 @@ Public Class Controller
     End Sub
 
     Public Sub TabShown()
+        ' The plan and the accounts move their weeks only while shown: they catch up with WeekEnding here.
+        RaiseEvent SetWeekEnd(WeekEnding)
         RaiseEvent ShowInForm()
     End Sub
 

@@ -10,6 +10,7 @@ Public Class OpSummaryControl
     Public Sub New()
         GetData()
         AddHandler controller.RefreshData, AddressOf GetData
+        AddHandler controller.UserChanged, AddressOf OnUserChanged
     End Sub
 
     Private Sub GetData()
@@ -23,7 +24,12 @@ Public Class OpSummaryControl
             If(controller.ShowAllAvailableOperatives, "%", controller.CurrentUser & "%")))
     End Sub
 
+    Private Sub OnUserChanged(user As String)
+        GetData()
+    End Sub
+
     Public Sub OnClose()
         RemoveHandler controller.RefreshData, AddressOf GetData
+        RemoveHandler controller.UserChanged, AddressOf OnUserChanged
     End Sub
 End Class

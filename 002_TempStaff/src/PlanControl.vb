@@ -237,6 +237,9 @@ Public Class PlanControl
             End If
 
             Cursor.Current = Cursors.WaitCursor
+            ' The hours recorded before, so that UpdatePrePaid deducts only the difference.
+            Dim before As DataTable = Application.DataService.DataServer.SQLQuery("SELECT UnitsWorked FROM TimeRegister WHERE OperativeId = @p0 AND StartTime = @p1 AND RateId = @p2 AND ContractId = @p3",
+                                                                               cr.Item("ContactId").ToString, date1, RateId, contractId)
             ' Deleting first makes this a replace: entering hours again for the same operative,
             ' day, rate and booking leaves one TimeRegister row, not two.
             Application.DataService.Datasave.SQLNonQuery(String.Format("Delete From TimeRegister Where OperativeId ='{0}' AND StartTime='{1}T00:00:00' AND RateId='{2}' AND ContractId='{3}'",
@@ -247,6 +250,7 @@ Public Class PlanControl
             Application.DataService.Datasave.SQLNonQuery(String.Format("Insert Into TimeRegister(RegisterId,OPerativeId,ContractId,StartTime,UnitsWorked, " +
             "PayRate, ChargeRate, AllocateTimeTo, RateId) Values('{0}','{1}','{2}','{3}',{4},{5},{6},0,'{7}')", Application.Factory.GetStringKey, Replace(cr.Item("ContactId").ToString, "'", "''"), Replace(contractId, "'", "''"), date1.ToString("yyyy-MM-dd"), CDec(value),
             CDec(rates(0)("PayRate")), CDec(rates(0)("ChargeRate")), Replace(RateId, "'", "''")))
+            UpdatePrePaid(contractId, If(before.Rows.Count > 0, CDec(before.Rows(0)(0)), 0D), CDec(value))
 
 
         Catch ex As Exception

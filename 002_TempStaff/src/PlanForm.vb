@@ -564,6 +564,9 @@ Public Class PlanForm
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         Finally
+            ' A message box shown above lets the grid repaint, and CellFormatting re-attaches the
+            ' handler: removed first, it is attached once.
+            RemoveHandler DataGridView1.CellValueChanged, AddressOf Me.DataGridView1_CellValueChanged
             AddHandler DataGridView1.CellValueChanged, AddressOf Me.DataGridView1_CellValueChanged
             DataGridView1.ClearSelection()
         End Try

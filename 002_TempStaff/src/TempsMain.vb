@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The Temp Staff workspace, the Inspector of the host's "Temp Staff" document: a toolbar for the
-''' week, saving, copying, bookings and the calendar, and one tab per view. On Load its Controller
-''' becomes the document's DataObject, before any view is built.
+''' week, saving, copying, bookings, the calendar, all users' operatives and (managers) the
+''' consultant, and one tab per view. On Load its Controller becomes the document's DataObject,
+''' before any view is built.
 ''' </summary>
 Public Class TempsMain
     Inherits Form
@@ -23,6 +24,12 @@ Public Class TempsMain
         AddButton("Copy", Sub() controller.CopyToClipBoard())
         AddButton("New Booking", Sub() controller.ShowBookingForm())
         AddButton("Close Tab", Sub() controller.CloseTab(Tabs.SelectedTab))
+        Dim allOperatives As ToolStripButton = Nothing
+        allOperatives = AddButton("All Operatives", Sub() controller.ShowAllOperatives(allOperatives.Checked))
+        allOperatives.CheckOnClick = True
+        Dim weekPicker As New DateTimePicker With {.Format = DateTimePickerFormat.Short, .Width = 100}
+        AddHandler weekPicker.ValueChanged, Sub() controller.SetWeek(weekPicker.Value)
+        Tools.Items.Add(New ToolStripControlHost(weekPicker) With {.Name = "WeekEnding", .ToolTipText = "Week ending"})
         calendarTools.Add(AddButton("Month Back", Sub() controller.MoveCalendar(-1)))
         calendarTools.Add(AddButton("Month Forward", Sub() controller.MoveCalendar(1)))
         calendarTools.Add(AddButton("Delete Booking", Sub() controller.DeleteCalendarBooking()))
@@ -62,6 +69,14 @@ Public Class TempsMain
         Status.SelectedIndex = 0
         AddHandler Status.SelectedIndexChanged, Sub() controller.SetClearanceStatus(Status.Text)
         AddHandler Tabs.SelectedIndexChanged, Sub() controller.TabShown()
+        If controller.HasFullView Then AddButton("Consultant", AddressOf PickConsultant)
+    End Sub
+
+    ''' <summary>A manager picks, with the host's user picker, the consultant whose workspace is shown.</summary>
+    Private Sub PickConsultant()
+        Dim users = RSObjectModel.Application.Factory.GetUsersExplorer()
+        If users.ShowDialog() = DialogResult.OK AndAlso users.SelectedUser <> "" Then controller.ChangeUser(users.SelectedUser)
+        users.Dispose()
     End Sub
 
     ''' <summary>Shows the compliance tab listing the clearance chosen.</summary>
