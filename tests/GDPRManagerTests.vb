@@ -70,6 +70,24 @@ Public Class GDPRManagerTests
     End Sub
 
     <Fact>
+    Public Sub Ribbon_ShowsEveryButtonWhereAMouseClickRunsIt()
+        Seed()
+        Dim f = Open()
+        Dim clicked As New List(Of String)
+        Run(Sub()
+                For i = 1 To 13
+                    Dim item = Field(f, "BarButtonItem" & i)
+                    AddHandler CType(item, DevExpress.XtraBars.BarItem).ItemClick, Sub(s, e) clicked.Add(e.Item.Caption)
+                    ClickOnScreen(CType(Field(item, "Views"), List(Of Control)).Single)
+                Next
+                CType(Field(f, "ContextMenuStrip1"), ContextMenuStrip).Close()
+            End Sub)
+        CloseTab()
+        Assert.Equal({"Consents Requested", "Manually Entered", "Accepted", "Declined", "No Reply", "Deleted", "New Candidates", "UnSubscribes",
+                      "Candidates No GDPR", "E-Mail Selected", "E-Mail SendGrid", "Delete Selected", "Change Status"}, clicked)
+    End Sub
+
+    <Fact>
     Public Sub ManuallyEntered_RightClickStatusFiltersTheList()
         Seed()
         Dim f = Open()

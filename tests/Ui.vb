@@ -128,6 +128,26 @@ Public Module Ui
         Return CType(parent.Controls.Find(name, True).First, T)
     End Function
 
+    ''' <summary>Clicks the mouse on the middle of a control as the screen shows it: finds the control seen at that
+    ''' point of the host window (parents clip their children) and sends it the button-down and button-up messages.</summary>
+    Public Sub ClickOnScreen(target As Control)
+        Dim point = target.PointToScreen(New Point(target.Width \ 2, target.Height \ 2))
+        Dim seenThere As Control = Window
+        Do
+            Dim local = seenThere.PointToClient(point)
+            If Not seenThere.ClientRectangle.Contains(local) Then Exit Do
+            Dim child = seenThere.Controls.Cast(Of Control).FirstOrDefault(Function(c) c.Visible AndAlso c.Bounds.Contains(local))
+            If child Is Nothing Then Exit Do
+            seenThere = child
+        Loop
+        Assert.Same(target, seenThere)
+        Dim at = target.PointToClient(point)
+        Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each msg In {&H201, &H202}
+            wndProc.Invoke(target, {Message.Create(target.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr(at.Y << 16 Or at.X))})
+        Next
+    End Sub
+
     ''' <summary>A form's private or designer member (controls, components, fields) by name.</summary>
     Public Function Field(owner As Object, name As String) As Object
         Dim flags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase

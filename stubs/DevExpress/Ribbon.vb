@@ -36,19 +36,31 @@ Namespace DevExpress.XtraBars.Ribbon
                 Dim groups As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False, .AutoScroll = True}
                 For Each group In page.Groups
                     Dim box As New GroupBox With {.Text = group.Text, .Name = group.Name}
-                    Dim links As New FlowLayoutPanel With {.Location = New Point(3, 16), .AutoSize = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = True, .MaximumSize = New Size(0, Math.Max(Height - 60, 30))}
+                    Dim links As New GroupLinks With {.Location = New Point(3, 16), .Height = Math.Max(Height - 60, 30), .FlowDirection = FlowDirection.TopDown, .WrapContents = True}
                     For Each item In group.ItemLinks
                         item.Ribbon = Me
                         links.Controls.Add(item.AddView(item.CreateView()))
                     Next
                     box.Controls.Add(links)
-                    box.Size = New Size(Math.Max(links.PreferredSize.Width, TextRenderer.MeasureText(group.Text, box.Font).Width) + 10, links.PreferredSize.Height + 22)
+                    links.PerformLayout()
                     groups.Controls.Add(box)
                 Next
                 tab.Controls.Add(groups)
                 tabs.TabPages.Add(tab)
             Next
             Controls.Add(tabs)
+        End Sub
+    End Class
+
+    ''' <summary>A group's items in columns of the ribbon's height; it and its group's box take the width the columns
+    ''' reach whenever the items are laid out (a flow panel's preferred size covers its first column only).</summary>
+    Friend Class GroupLinks
+        Inherits FlowLayoutPanel
+
+        Protected Overrides Sub OnLayout(levent As LayoutEventArgs)
+            MyBase.OnLayout(levent)
+            Width = Controls.Cast(Of Control).Select(Function(c) c.Right + c.Margin.Right).DefaultIfEmpty(0).Max
+            If Parent IsNot Nothing Then Parent.Size = New Size(Math.Max(Width, TextRenderer.MeasureText(Parent.Text, Parent.Font).Width) + 10, Height + 22)
         End Sub
     End Class
 

@@ -212,7 +212,7 @@ Namespace DevExpress.XtraBars
         End Sub
 
         Friend Overrides Function CreateView() As Control
-            Dim p As New FlowLayoutPanel With {.AutoSize = True, .WrapContents = False, .Margin = New Padding(0)}
+            Dim p As New FlowLayoutPanel With {.AutoSize = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .Margin = New Padding(0)}
             Dim l As New Label With {.Text = Caption, .AutoSize = True, .Anchor = AnchorStyles.Left}
             Dim repository = If(Edit, New XtraEditors.Repository.RepositoryItem)
             Dim editor = repository.CreateEditor(Me)
