@@ -8,7 +8,12 @@ bash stubs/db/start-db.sh
 dotnet build RS.slnx -nologo -v q
 export MONO_IOMAP=all
 log=$(mktemp)
-xvfb-run -a mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" "$out/bin/Tests.dll" -noshadow "$@" > "$log" 2>&1 &
+# The runner runs the parts as the host program does: under the host's config (Host.exe.config).
+tools=$out/obj/xunit-runner
+mkdir -p "$tools"
+cp "$HOME"/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.* "$tools"
+cp "$out/bin/Host.exe.config" "$tools/xunit.console.exe.config"
+xvfb-run -a mono "$tools/xunit.console.exe" "$out/bin/Tests.dll" -noshadow "$@" > "$log" 2>&1 &
 runner=$!
 # Mono's WinForms thread sometimes keeps the runner from exiting after the last test: once the
 # run has finished, give it a minute, then stop it and judge the run by its own report.

@@ -249,6 +249,28 @@ Public Class DeadMobilesTests
 End Class
 
 Public Class ImportUpdatesTests
+    ''' <summary>Browse's OLE DB connection fails half-built here; its finalizer throws later, which the host
+    ''' (Host.exe.config, which the test run uses too) reports and goes on.</summary>
+    <Fact>
+    Public Sub Browse_OnAnXlsShowsItsErrorsAndTheHostGoesOnThroughItsFinalizer()
+        Db.Reset()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N") & ".xls")
+        IO.File.WriteAllText(file, "")
+        OnDialog(Sub(f)
+                     Find(Of Button)(f, "Button1").PerformClick()
+                     f.Close()
+                 End Sub)
+        Pick(file)
+        OnDialog(Sub(box) box.AcceptButton.PerformClick())
+        ClickMenu("ImportUpdates")
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        OnDialog(Sub(f) f.Close())
+        ClickMenu("ImportUpdates")
+        Assert.Equal({"Error opening spreadsheet - Check the WorkSheet name", "Error reading spreadsheet"}, Messages)
+        Assert.True(Window.Visible)
+    End Sub
+
     ' Browse cannot read the sheet here: Mono's System.Data.OleDb throws NotImplementedException and the Jet
     ' provider is a Windows DLL. The table Browse would read is put in its place, with the columns Browse adds.
     <Fact>
