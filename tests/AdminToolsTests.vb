@@ -167,6 +167,8 @@ Public Class SqlRewriteTests
     <InlineData("Select Name From Teams Where Name = 'Topaz'", "Select Name From Teams Where Name = 'Topaz'")>
     <InlineData("SELECT Username, Type='Client', Name FROM A WHERE Type='x' Union SELECT Username, Type ='RS Log In' , '' FROM B",
                 "SELECT Username, 'Client' AS Type, Name FROM A WHERE Type='x' Union SELECT Username, 'RS Log In' AS Type , '' FROM B")>
+    <InlineData("Select Column_Name FROM information_schema.Columns Where Table_Name = 'Contracts2' AND Column_Name='WorkHours'",
+                "Select Column_Name FROM (SELECT * FROM information_schema.Columns WHERE TABLE_SCHEMA = DATABASE()) AS Columns Where Table_Name = 'Contracts2' AND Column_Name='WorkHours'")>
     Public Sub TSqlFormsAreRewrittenForMariaDb(tsql As String, expected As String)
         Assert.Equal(expected, RSObjectModel.SqlRewrite.ToMariaDb(tsql))
     End Sub

@@ -273,16 +273,20 @@ Public Class ImportUpdatesTests
 
     ' Browse cannot read the sheet here: Mono's System.Data.OleDb throws NotImplementedException and the Jet
     ' provider is a Windows DLL. The table Browse would read is put in its place, with the columns Browse adds.
+    ' Its Nickname column is a column of the Contacts table of another database only, which Update skips.
     <Fact>
     Public Sub FindAndUpdate_WriteTheSheetsColumnsIntoTheContactsFound()
         Db.Reset("Contacts")
         Db.Exec("INSERT INTO Contacts (ContactId, FirstName, LastName, JobTitle, Email) VALUES ('c1','Ann','Lee','Clerk','a@x.com'), ('c2','Bob','Hay','Cook','b@x.com')")
+        Dim other = Db.Query("SELECT DATABASE()").Rows(0)(0).ToString & "_other"
+        Db.Exec("CREATE DATABASE IF NOT EXISTS " & other)
+        Db.Exec("CREATE TABLE IF NOT EXISTS " & other & ".Contacts (ContactId VARCHAR(50), Nickname VARCHAR(50))")
         Dim sheet As New DataTable("Contacts")
-        For Each c In {"FirstName", "LastName", "JobTitle", "Email"}
+        For Each c In {"FirstName", "LastName", "JobTitle", "Email", "Nickname"}
             sheet.Columns.Add(c)
         Next
-        sheet.Rows.Add("Ann", "Lee", "Manager", "")
-        sheet.Rows.Add("Bob", "Smith", "Chef", "bob@new.com")
+        sheet.Rows.Add("Ann", "Lee", "Manager", "", "Annie")
+        sheet.Rows.Add("Bob", "Smith", "Chef", "bob@new.com", "Bobby")
         sheet.Columns.Add("Found", GetType(Boolean), "False")
         sheet.Columns.Add("ContactId", GetType(String), "")
         Dim found As New List(Of String)
@@ -298,7 +302,11 @@ Public Class ImportUpdatesTests
                      Find(Of Button)(f, "Button3").PerformClick()
                      f.Close()
                  End Sub)
-        ClickMenu("ImportUpdates")
+        Try
+            ClickMenu("ImportUpdates")
+        Finally
+            Db.Exec("DROP DATABASE " & other)
+        End Try
         Assert.Equal({"c1", ""}, found)
         Assert.Equal({"Manager", "a@x.com"}, Db.Query("SELECT JobTitle, Email FROM Contacts WHERE ContactId='c1'").Rows(0).ItemArray)
         Assert.Equal("Cook", Db.Query("SELECT JobTitle FROM Contacts WHERE ContactId='c2'").Rows(0)(0))

@@ -13,6 +13,7 @@ Namespace RSObjectModel
             sql = BooleanLiterals(sql)
             sql = DateLiterals(sql)
             sql = UpdateFromJoin(sql)
+            sql = InformationSchemaOfTheDatabase(sql)
             sql = Regex.Replace(sql, "\bcount\s+\(", "COUNT(", RegexOptions.IgnoreCase) ' Count (*): no space before a function's bracket
             Return sql
         End Function
@@ -55,6 +56,12 @@ Namespace RSObjectModel
             Dim target = m.Groups(1).Value
             Dim sets = Regex.Replace(m.Groups(2).Value, "(^|,)\s*(\w+)\s*=", "$1 " & target & ".$2 =")
             Return "UPDATE " & m.Groups(3).Value & " " & m.Groups(4).Value & " SET " & sets.Trim() & m.Groups(5).Value
+        End Function
+
+        ''' <summary>An INFORMATION_SCHEMA view covers the current database only, as SQL Server's does: FROM
+        ''' information_schema.X becomes FROM (its rows of the current database) AS X.</summary>
+        Private Function InformationSchemaOfTheDatabase(sql As String) As String
+            Return Regex.Replace(sql, "\bfrom\s+(information_schema\.(\w+))", "FROM (SELECT * FROM $1 WHERE TABLE_SCHEMA = DATABASE()) AS $2", RegexOptions.IgnoreCase)
         End Function
 
     End Module
