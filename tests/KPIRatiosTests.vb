@@ -58,22 +58,36 @@ Public Class KPIRatiosTests
         Assert.Equal("ann", shownName)
     End Sub
 
+    ''' <summary>What the ribbon shows: the two date boxes and which of Last Week / Last Month is pressed.</summary>
+    Private Shared Function Shows(f As Form) As String
+        Dim view = Function(item As String) CType(Field(Field(f, item), "Views"), List(Of Control)).Single
+        Dim pressed = Function(item As String) TypeOf view(item) Is CheckBox AndAlso CType(view(item), CheckBox).Checked
+        Return String.Join("|", view("BarEditItem1").Controls(1).Text.Trim, view("BarEditItem2").Controls(1).Text.Trim, pressed("BarButtonItem2"), pressed("BarButtonItem3"))
+    End Function
+
     <Fact>
     Public Sub LastWeekAndLastMonth_SetThePreviousSundayToSaturdayWeekAndCalendarMonth()
         Seed()
         Dim f = Open()
         Dim week, month As Object()
+        Dim shown As New List(Of String)
         Run(Sub()
-                Field(f, "BarButtonItem2").PerformClick()
+                shown.Add(Shows(f))
+                ClickOnScreen(CType(Field(Field(f, "BarButtonItem2"), "Views"), List(Of Control)).Single)
                 week = {Field(f, "BarEditItem1").EditValue, Field(f, "BarEditItem2").EditValue}
-                Field(f, "BarButtonItem3").PerformClick()
+                shown.Add(Shows(f))
+                ClickOnScreen(CType(Field(Field(f, "BarButtonItem3"), "Views"), List(Of Control)).Single)
                 month = {Field(f, "BarEditItem1").EditValue, Field(f, "BarEditItem2").EditValue}
+                shown.Add(Shows(f))
             End Sub)
         CloseTab()
         Dim sunday = Date.Today.AddDays(-CInt(Date.Today.DayOfWeek) - 7)
         Dim firstOfMonth = New Date(Date.Today.Year, Date.Today.Month, 1)
         Assert.Equal(New Object() {sunday, sunday.AddDays(6)}, week)
         Assert.Equal(New Object() {firstOfMonth.AddMonths(-1), firstOfMonth.AddDays(-1)}, month)
+        Dim shownDate = Function(d As Date) d.ToString("dd MMM yyyy")
+        Assert.Equal({"||False|False", shownDate(sunday) & "|" & shownDate(sunday.AddDays(6)) & "|True|False",
+                      shownDate(firstOfMonth.AddMonths(-1)) & "|" & shownDate(firstOfMonth.AddDays(-1)) & "|False|True"}, shown)
         Assert.Empty(Messages)
     End Sub
 

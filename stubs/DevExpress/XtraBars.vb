@@ -114,7 +114,37 @@ Namespace DevExpress.XtraBars
 
     Public Class BarButtonItem
         Inherits BarItem
+        Private down As Boolean
+
         Public Property ButtonStyle As BarButtonStyle
+
+        ''' <summary>A click presses a check-style button, or releases it where it may be up; pressing one releases
+        ''' the others of its GroupIndex group.</summary>
+        Public Overrides Sub PerformClick()
+            If ButtonStyle = BarButtonStyle.Check Then SetDown(Not down OrElse (GroupIndex <> 0 AndAlso Not AllowAllUp))
+            MyBase.PerformClick()
+        End Sub
+
+        Private Sub SetDown(value As Boolean)
+            down = value
+            For Each v In Views
+                CType(v, CheckBox).Checked = value
+            Next
+            If value AndAlso GroupIndex <> 0 AndAlso Ribbon IsNot Nothing Then
+                For Each other In Ribbon.Items.OfType(Of BarButtonItem)()
+                    If other IsNot Me AndAlso other.GroupIndex = GroupIndex AndAlso other.down Then other.SetDown(False)
+                Next
+            End If
+        End Sub
+
+        ''' <summary>A check-style button shows as a toggle button, pressed while it is down.</summary>
+        Friend Overrides Function CreateView() As Control
+            If ButtonStyle <> BarButtonStyle.Check Then Return MyBase.CreateView()
+            Dim c As New CheckBox With {.Appearance = Appearance.Button, .Text = Caption, .AutoSize = True, .AutoCheck = False, .Checked = down,
+                                        .Image = ImageOptions.Image, .TextImageRelation = TextImageRelation.ImageBeforeText}
+            AddHandler c.Click, Sub() PerformClick()
+            Return c
+        End Function
     End Class
 
     ''' <summary>A tick item; in a GroupIndex group ticking one unticks the others.</summary>

@@ -66,21 +66,33 @@ Namespace DevExpress.XtraEditors.Repository
         End Function
     End Class
 
-    ''' <summary>A date editor: a date picker whose date becomes the item's EditValue.</summary>
+    ''' <summary>A date editor: a date picker whose date becomes the item's EditValue; it shows no date while the value is empty.</summary>
     Public Class RepositoryItemDateEdit
         Inherits RepositoryItem
+        Private Const DateFormat = "dd MMM yyyy", NoDate = " "
 
         Public ReadOnly Property CalendarTimeProperties As New RepositoryItem
 
         Friend Overrides Function CreateEditor(item As XtraBars.BarEditItem) As Control
-            Dim d As New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd MMM yyyy"}
-            AddHandler d.ValueChanged, Sub() item.EditorChanged(d.Value.Date)
+            Dim d As New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = NoDate}
+            Dim picked = Sub()
+                             d.CustomFormat = DateFormat
+                             item.EditorChanged(d.Value.Date)
+                         End Sub
+            AddHandler d.ValueChanged, picked
+            AddHandler d.CloseUp, picked ' picking the date an empty editor holds changes no value
             Return d
         End Function
 
         Friend Overrides Sub Show(editor As Control, value As Object)
             Dim d As Date
-            If value IsNot Nothing AndAlso Date.TryParse(value.ToString, d) Then CType(editor, DateTimePicker).Value = d
+            Dim picker = CType(editor, DateTimePicker)
+            If value IsNot Nothing AndAlso Date.TryParse(value.ToString, d) Then
+                picker.Value = d
+                picker.CustomFormat = DateFormat
+            Else
+                picker.CustomFormat = NoDate
+            End If
         End Sub
     End Class
 
