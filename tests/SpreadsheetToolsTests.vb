@@ -155,7 +155,7 @@ Public Class DeadAddressesTests
     End Sub
 
     <Fact>
-    Public Sub Browse_AfterARun_KeepsThatRunsLogNotesForSaving()
+    Public Sub Browse_AfterARun_ClearsThatRunsUnsavedLogNotes()
         Contacts()
         OnDialog(Sub(f)
                      For Each b In {"Button3", "Button4", "Button3", "Button4", "Button1"}
@@ -165,7 +165,7 @@ Public Class DeadAddressesTests
         Pick(Xlsx({"Address"}, {"ann@example.com"}))
         Pick(Xlsx({"Address"}, {"bob@example.com"}))
         ClickMenu("DeadAddresses")
-        Assert.Equal({"c1", "c3"}, Db.Query("SELECT ItemId FROM LogItems ORDER BY ItemId").Rows.Cast(Of DataRow).Select(Function(r) r(0)))
+        Assert.Equal({"c3"}, Db.Query("SELECT ItemId FROM LogItems ORDER BY ItemId").Rows.Cast(Of DataRow).Select(Function(r) r(0)))
     End Sub
 
     <Fact>

@@ -56,6 +56,8 @@ Public Class AddressList
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
 
+        ' This throws away any log rows from an earlier run that were not yet saved.
+        dsData.Clear()   'Make sure the active list is cleared
         'Get the spreadsheet from the specified location
         OpenFileDialog1.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         OpenFileDialog1.Filter = "Excel Files|*.xls;*.xlsx;*.csv"
