@@ -155,7 +155,7 @@ Public Class DeadAddressesTests
     End Sub
 
     <Fact>
-    Public Sub Browse_AfterARun_KeepsThatRunsLogNotesForSaving()
+    Public Sub Browse_AfterARun_ClearsThatRunsUnsavedLogNotes()
         Contacts()
         OnDialog(Sub(f)
                      For Each b In {"Button3", "Button4", "Button3", "Button4", "Button1"}
@@ -165,7 +165,7 @@ Public Class DeadAddressesTests
         Pick(Xlsx({"Address"}, {"ann@example.com"}))
         Pick(Xlsx({"Address"}, {"bob@example.com"}))
         ClickMenu("DeadAddresses")
-        Assert.Equal({"c1", "c3"}, Db.Query("SELECT ItemId FROM LogItems ORDER BY ItemId").Rows.Cast(Of DataRow).Select(Function(r) r(0)))
+        Assert.Equal({"c3"}, Db.Query("SELECT ItemId FROM LogItems ORDER BY ItemId").Rows.Cast(Of DataRow).Select(Function(r) r(0)))
     End Sub
 
     <Fact>
@@ -249,18 +249,44 @@ Public Class DeadMobilesTests
 End Class
 
 Public Class ImportUpdatesTests
+    ''' <summary>Browse's OLE DB connection fails half-built here; its finalizer throws later, which the host
+    ''' (Host.exe.config, which the test run uses too) reports and goes on.</summary>
+    <Fact>
+    Public Sub Browse_OnAnXlsShowsItsErrorsAndTheHostGoesOnThroughItsFinalizer()
+        Db.Reset()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N") & ".xls")
+        IO.File.WriteAllText(file, "")
+        OnDialog(Sub(f)
+                     Find(Of Button)(f, "Button1").PerformClick()
+                     f.Close()
+                 End Sub)
+        Pick(file)
+        OnDialog(Sub(box) box.AcceptButton.PerformClick())
+        ClickMenu("ImportUpdates")
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        OnDialog(Sub(f) f.Close())
+        ClickMenu("ImportUpdates")
+        Assert.Equal({"Error opening spreadsheet - Check the WorkSheet name", "Error reading spreadsheet"}, Messages)
+        Assert.True(Window.Visible)
+    End Sub
+
     ' Browse cannot read the sheet here: Mono's System.Data.OleDb throws NotImplementedException and the Jet
     ' provider is a Windows DLL. The table Browse would read is put in its place, with the columns Browse adds.
+    ' Its Nickname column is a column of the Contacts table of another database only, which Update skips.
     <Fact>
     Public Sub FindAndUpdate_WriteTheSheetsColumnsIntoTheContactsFound()
         Db.Reset("Contacts")
         Db.Exec("INSERT INTO Contacts (ContactId, FirstName, LastName, JobTitle, Email) VALUES ('c1','Ann','Lee','Clerk','a@x.com'), ('c2','Bob','Hay','Cook','b@x.com')")
+        Dim other = Db.Query("SELECT DATABASE()").Rows(0)(0).ToString & "_other"
+        Db.Exec("CREATE DATABASE IF NOT EXISTS " & other)
+        Db.Exec("CREATE TABLE IF NOT EXISTS " & other & ".Contacts (ContactId VARCHAR(50), Nickname VARCHAR(50))")
         Dim sheet As New DataTable("Contacts")
-        For Each c In {"FirstName", "LastName", "JobTitle", "Email"}
+        For Each c In {"FirstName", "LastName", "JobTitle", "Email", "Nickname"}
             sheet.Columns.Add(c)
         Next
-        sheet.Rows.Add("Ann", "Lee", "Manager", "")
-        sheet.Rows.Add("Bob", "Smith", "Chef", "bob@new.com")
+        sheet.Rows.Add("Ann", "Lee", "Manager", "", "Annie")
+        sheet.Rows.Add("Bob", "Smith", "Chef", "bob@new.com", "Bobby")
         sheet.Columns.Add("Found", GetType(Boolean), "False")
         sheet.Columns.Add("ContactId", GetType(String), "")
         Dim found As New List(Of String)
@@ -276,7 +302,11 @@ Public Class ImportUpdatesTests
                      Find(Of Button)(f, "Button3").PerformClick()
                      f.Close()
                  End Sub)
-        ClickMenu("ImportUpdates")
+        Try
+            ClickMenu("ImportUpdates")
+        Finally
+            Db.Exec("DROP DATABASE " & other)
+        End Try
         Assert.Equal({"c1", ""}, found)
         Assert.Equal({"Manager", "a@x.com"}, Db.Query("SELECT JobTitle, Email FROM Contacts WHERE ContactId='c1'").Rows(0).ItemArray)
         Assert.Equal("Cook", Db.Query("SELECT JobTitle FROM Contacts WHERE ContactId='c2'").Rows(0)(0))
