@@ -13,6 +13,7 @@ Public Module Ui
     Private ReadOnly handlers As New Queue(Of Action(Of Form))
     Private ReadOnly seen As New HashSet(Of Form)
     Private handlerFailure As Exception
+    Private startFailure As Exception
     ''' <summary>Texts of the message boxes shown, oldest first.</summary>
     Public ReadOnly Messages As New List(Of String)
     ''' <summary>Answers for the next message boxes; OK (or Yes) when empty.</summary>
@@ -22,32 +23,41 @@ Public Module Ui
     Public ReadOnly Property Window As HostWindow
         Get
             SyncLock handlers
-                If host Is Nothing Then Start()
+                If host Is Nothing OrElse startFailure IsNot Nothing Then Start()
             End SyncLock
             Return host
         End Get
     End Property
 
     Private Sub Start()
+        If startFailure IsNot Nothing Then Throw New Exception("Starting the host: " & startFailure.Message, startFailure)
         Db.Create()
         Dim t As New Thread(
             Sub()
-                ' An exception a part lets escape fails the running test instead of ending the UI thread.
-                System.Windows.Forms.Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
-                AddHandler System.Windows.Forms.Application.ThreadException, Sub(s, e) If Not IsPlatformLimit(e.Exception) Then handlerFailure = e.Exception
-                host = New HostWindow
-                Dim failed = HostWindow.LoadParts(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "parts.txt"))
-                If failed.Count > 0 Then Console.Error.WriteLine(String.Join(vbLf, failed))
-                Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
-                AddHandler timer.Tick, AddressOf AnswerDialogs
-                timer.Start()
-                AddHandler host.Shown, Sub() started.Set()
-                System.Windows.Forms.Application.Run(host)
+                Try
+                    ' An exception a part lets escape fails the running test instead of ending the UI thread.
+                    System.Windows.Forms.Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+                    AddHandler System.Windows.Forms.Application.ThreadException, Sub(s, e) If Not IsPlatformLimit(e.Exception) Then handlerFailure = e.Exception
+                    host = New HostWindow
+                    Dim failed = HostWindow.LoadParts(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "parts.txt"))
+                    If failed.Count > 0 Then Console.Error.WriteLine(String.Join(vbLf, failed))
+                    Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+                    AddHandler timer.Tick, AddressOf AnswerDialogs
+                    timer.Start()
+                    AddHandler host.Shown, Sub() started.Set()
+                    System.Windows.Forms.Application.Run(host)
+                Catch ex As Exception
+                    ' Under the host's config a thread's unhandled exception no longer ends the run: report it.
+                    startFailure = ex
+                    Console.Error.WriteLine("The host window failed to start: " & ex.ToString)
+                    started.Set()
+                End Try
             End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.IsBackground = True
         t.Start()
-        started.Wait()
+        If Not started.Wait(TimeSpan.FromSeconds(120)) Then startFailure = New TimeoutException("The host window did not show")
+        If startFailure IsNot Nothing Then Throw New Exception("Starting the host: " & startFailure.Message, startFailure)
     End Sub
 
     ''' <summary>Runs an action on the UI thread and waits for it; a failure in a dialog handler fails it too.</summary>
