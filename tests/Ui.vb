@@ -46,10 +46,9 @@ Public Module Ui
                     timer.Start()
                     AddHandler host.Shown, Sub() started.Set()
                     System.Windows.Forms.Application.Run(host)
-                Catch ex As Exception
+                Catch ex As Exception When Not started.IsSet
                     ' Under the host's config a thread's unhandled exception no longer ends the run: report it.
                     startFailure = ex
-                    Console.Error.WriteLine("The host window failed to start: " & ex.ToString)
                     started.Set()
                 End Try
             End Sub)
