@@ -27,7 +27,7 @@ Public Class TempsMain
         Dim allOperatives As ToolStripButton = Nothing
         allOperatives = AddButton("All Operatives", Sub() controller.ShowAllOperatives(allOperatives.Checked))
         allOperatives.CheckOnClick = True
-        Dim weekPicker As New DateTimePicker With {.Format = DateTimePickerFormat.Short, .Width = 100}
+        Dim weekPicker As New DateTimePicker With {.Format = DateTimePickerFormat.Short, .Width = 120}
         AddHandler weekPicker.ValueChanged, Sub() controller.SetWeek(weekPicker.Value)
         Tools.Items.Add(New ToolStripControlHost(weekPicker) With {.Name = "WeekEnding", .ToolTipText = "Week ending"})
         calendarTools.Add(AddButton("Month Back", Sub() controller.MoveCalendar(-1)))
