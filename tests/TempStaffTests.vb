@@ -39,10 +39,6 @@ Public Class TempStaffTests
         Return f
     End Function
 
-    Private Shared Sub CloseWorkspace()
-        Run(Sub() Window.CloseDocument(Window.DocumentTabs.SelectedTab))
-    End Sub
-
     ''' <summary>The view of the workspace tab whose ItemId starts with the text.</summary>
     Private Shared Function View(main As Form, itemId As String) As Form
         Dim tabs = Find(Of TabControl)(main, "Tabs")
@@ -68,7 +64,7 @@ Public Class TempStaffTests
         Dim main = Open()
         Dim titles As New List(Of String)
         Run(Sub() titles.AddRange(Find(Of TabControl)(main, "Tabs").TabPages.Cast(Of TabPage).Select(Function(p) p.Text)))
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"Week View", "Availability"}, titles.Take(2))
         Assert.Empty(Messages)
     End Sub
@@ -99,7 +95,7 @@ Public Class TempStaffTests
                 Dim grid = Find(Of DataGridView)(View(main, "Week View"), "DataGridView1")
                 planRows.AddRange(grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("CompanyName").Value.ToString & "|" & r.Cells("DisplayName").Value.ToString))
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Dim c = Db.Query("SELECT * FROM Contracts2").Rows(0)
         Assert.Equal({"Acme Ltd", "co1", "cl1", "op1", "Night nurse", "admin", "P77"},
                      {c("CompanyName"), c("CompanyId"), c("ClientId"), c("OperativeId"), c("Description"), c("Username"), c("PayRollNo")})
@@ -140,7 +136,7 @@ Public Class TempStaffTests
                 Dim shown = grid.Rows(0).Cells("Mon").FormattedValue
                 colour = grid.Rows(0).Cells("Mon").Style.BackColor
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Dim t = Db.Query("SELECT OperativeId, ContractId, RateId, StartTime, UnitsWorked, PayRate, ChargeRate, AllocateTimeTo FROM TimeRegister")
         Assert.Equal(1, t.Rows.Count)
         Assert.Equal(New Object() {"op1", "c1", "r1", Monday.AddDays(1), 1D, 10D, 15D, 0}, t.Rows(0).ItemArray)
@@ -160,7 +156,7 @@ Public Class TempStaffTests
         Db.Exec("INSERT INTO Availability (AvailabilityId, DateAvailable, Designator, ContactId, OperativeId, StartDate, EndDate, AllocatedTo, ContractId) VALUES ('a3',@p0,'Booked','op1','op1',@p0,@p0,2,'c2')", WeekEnd.AddDays(3))
         Dim main = Open()
         Run(Sub() Plan(main).Rows(0).Cells("Extend").Value = True)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal(WeekEnd.AddDays(7), Db.Query("SELECT EndDate FROM Contracts2 WHERE ContractId = 'c1'").Rows(0)(0))
         Assert.Equal(WeekEnd.AddDays(7), Db.Query("SELECT EndDate FROM Availability WHERE AvailabilityId = 'a1'").Rows(0)(0))
         Assert.Equal({"a1", "a3"}, Db.Query("SELECT AvailabilityId FROM Availability ORDER BY 1").Rows.Cast(Of DataRow).Select(Function(r) r(0)))
@@ -181,7 +177,7 @@ Public Class TempStaffTests
                 grid.CurrentCell = grid.Rows(0).Cells("Mon")
                 Field(plan, "ClearEntryToolStripMenuItem").PerformClick()
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Dim rows = Db.Query("SELECT Designator, StartDate, AllocatedTo FROM Availability ORDER BY StartDate").Rows
         Assert.Equal({"Booked", "Sick"}, rows.Cast(Of DataRow).Select(Function(r) r(0)))
         Assert.Equal(New Object() {Monday.AddDays(1), 0}, {rows(1)(1), rows(1)(2)})
@@ -208,7 +204,7 @@ Public Class TempStaffTests
                 PressDay(calendar, Monday)
                 Field(cal, "DeleteBookingToolStripMenuItem").PerformClick()
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Contains("Mon Booked 182", shown)
         Assert.Contains("Tue Available-PM 251", shown)
         Assert.Equal({"Available-PM"}, Db.Query("SELECT Designator FROM Availability").Rows.Cast(Of DataRow).Select(Function(r) r(0)))
@@ -235,7 +231,7 @@ Public Class TempStaffTests
                 Click(main, "CloseTab")
                 Click(main, "Refresh")
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Empty(Messages)
         Assert.Equal(drop, Db.Query("SELECT EndDate FROM Contracts2").Rows(0)(0))
         Assert.Equal(New Object() {drop, drop}, Db.Query("SELECT StartDate, EndDate FROM Availability WHERE AvailabilityId <> 'a1'").Rows(0).ItemArray)
@@ -260,7 +256,7 @@ Public Class TempStaffTests
                     booked = bmp.GetPixel(mon.Right - 2, mon.Y + mon.Height \ 2)
                 End Using
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"Acme Ltd", "Acme Ltd", "Sick"}, days)
         Assert.Equal(Color.LightBlue.ToArgb, sick.ToArgb)
         Assert.Equal(Color.Lavender.ToArgb, booked.ToArgb)
@@ -283,7 +279,7 @@ Public Class TempStaffTests
                 Find(Of ComboBox)(form, "Candidate").SelectedValue = "op1"
                 Find(Of Button)(form, "Save").PerformClick()
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal("To be assigned", temp)
         Assert.Equal(New Object() {"op1", "P77", "Porter"}, Db.Query("SELECT OperativeId, PayRollNo, Description FROM Contracts2").Rows(0).ItemArray)
         Assert.Equal(New Object() {"Booked", "op1", Monday}, Db.Query("SELECT Designator, OperativeId, StartDate FROM Availability WHERE ContractId = 'c3'").Rows(0).ItemArray)
@@ -308,7 +304,7 @@ Public Class TempStaffTests
         Finally
             RSObjectModel.Application.Settings.IsManager = True
         End Try
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"You do not have permission to delete a booking", "Are you sure you want to delete the booking with Acme Ltd"}, Messages)
         For Each table In {"Contracts2", "Availability", "RateInstances"}
             Assert.Empty(Db.Query("SELECT * FROM " & table).Rows)
@@ -330,7 +326,7 @@ Public Class TempStaffTests
                 Find(Of TabControl)(main, "Tabs").SelectedIndex = 1
                 shown.Add(Find(Of DataGridView)(View(main, "Availability"), "DataGridView1").Columns("Mon").HeaderText)
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Dim nextMonday = Monday.AddDays(7)
         Assert.Equal({nextMonday.ToString("dd MMM yyyy") & " to " & WeekEnd.AddDays(7).ToString("dd MMM yyyy"), "1", "Mon/" & nextMonday.ToString("dd")}, shown)
     End Sub
@@ -367,7 +363,7 @@ Public Class TempStaffTests
                 shown.Add(Names(Find(Of DataGridView)(View(main, "Availability"), "DataGridView1")))
                 shown.Add(Names(Find(Of DataGridView)(View(main, "Placements"), "DataGridView1")))
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"Ben Temp,To be assigned", "Ben Temp", "Ben Temp"}, shown)
     End Sub
 
@@ -383,7 +379,7 @@ Public Class TempStaffTests
                 shown.Add(Names(Plan(main)))
                 shown.Add(Names(Find(Of DataGridView)(View(main, "Availability"), "DataGridView1")))
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"Ann Temp,Ben Temp,To be assigned", "Ann Temp,Ben Temp"}, shown)
     End Sub
 
@@ -398,7 +394,7 @@ Public Class TempStaffTests
                 Find(Of TabControl)(main, "Tabs").SelectedIndex = 4
                 shown.Add(Field(View(main, "Accounts"), "ToolStripTextBox1").Text)
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Dim week = Monday.AddDays(14).ToString("dd MMM yyyy") & " to " & WeekEnd.AddDays(14).ToString("dd MMM yyyy")
         Assert.Equal({week, week}, shown)
     End Sub
@@ -414,7 +410,7 @@ Public Class TempStaffTests
                 Find(Of TabControl)(main, "Tabs").SelectedIndex = 0
                 shown = Field(View(main, "Week View"), "ToolStripTextBox1").Text
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal(Monday.AddDays(7).ToString("dd MMM yyyy") & " to " & WeekEnd.AddDays(7).ToString("dd MMM yyyy"), shown)
     End Sub
 
@@ -428,7 +424,7 @@ Public Class TempStaffTests
                 Plan(main).Rows(0).Cells("Tue").Value = 1.5D
                 Plan(main).Rows(0).Cells("Tue").Value = 2D
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal(4D, CDec(Db.Query("SELECT PrePaidDays FROM Companies").Rows(0)(0)))
         Assert.Equal({"This company has " & 4.5D.ToString("F2") & " pre-Paid left", "This company has " & 4D.ToString("F2") & " pre-Paid left"}, Messages)
     End Sub
@@ -449,7 +445,7 @@ Public Class TempStaffTests
                     rows.Add(String.Join("|", {"CompanyName", "DisplayName", "ratename", "payrate", "enddate"}.Select(Function(c) r.Cells(c).FormattedValue.ToString)))
                 Next
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"Acme Ltd|Ann Temp|Standard|" & 10D.ToString("c") & "|Open Ended"}, rows)
     End Sub
 
@@ -483,7 +479,7 @@ Public Class TempStaffTests
                 booking.AddRange({Find(Of ComboBox)(form, "Client").Text, Find(Of ComboBox)(form, "Candidate").Text, Find(Of TextBox)(form, "Job").Text,
                                   Find(Of TextBox)(form, "Hours").Text, Find(Of DateTimePicker)(form, "EndDate").Value.ToString("d")})
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Dim job = Db.Query("SELECT CompanyId, ContactId, Position, StartDate, EndDate, PositionsCount, CompanyName, Shift FROM PendingContracts").Rows(0)
         Assert.Equal(New Object() {"co1", "cl1", "Porter", Monday, WeekEnd, 1, "Acme Ltd", "Days"}, job.ItemArray)
         Assert.Equal({"Carl Client", "Ann Temp", "Porter", "Days", WeekEnd.ToString("d")}, booking)
@@ -509,7 +505,7 @@ Public Class TempStaffTests
                 DropContact(grid, "op1")
                 Field(View(main, "Pending"), "ToolStripButton1").PerformClick()
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"This Candidate does not have the required Status", "This candidate is blacklisted at this company - Continue anyway ?",
                       "Are you sure you want to delete this Pending booking ?"}, Messages)
         Assert.Empty(Db.Query("SELECT * FROM PendingContracts").Rows)
@@ -545,7 +541,7 @@ Public Class TempStaffTests
                 Field(accounts, "ToolStripButton1").PerformClick()
                 Field(accounts, "ToolStripButton2").PerformClick()
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"Acme Ltd", "Ann Temp", "ACME01", "ISS9", "Leeds", "1.50", "15.00", "22.50", "1"}, row)
         Assert.Equal({"ACME01,1," & Date.Today.ToString("dd/MM/yyyy") & ",IS,w/c " & Monday.ToString("dd-MM-yyyy") & " - Ann Temp,15.00,1.50,RS Approved,,,4000,,,,Theatres0002"},
                      IO.File.ReadAllLines(sage).Skip(1))
@@ -578,7 +574,7 @@ Public Class TempStaffTests
                 menu.DropDownItems("DBS1").PerformClick()
                 lists.Add(names(grid))
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"Ann Temp,Bob Temp", "Ann Temp", "Ann Temp", "Bob Temp"}, lists)
     End Sub
 
@@ -612,7 +608,7 @@ Public Class TempStaffTests
                 shown.Add(Bars(Field(charts, "ChartPanel1")))
                 shown.Add(Bars(Field(charts, "ChartPanel2")))
             End Sub)
-        CloseWorkspace()
+        CloseTab()
         Assert.Equal({"Forecast:" & If(booked = 0, "", "ADM=" & booked * 5), "Forecast:" & If(booked = 0, "", "ADM=" & booked), ":ADM=7.5", ":ADM=1.5"}, shown)
         Assert.Empty(Messages)
     End Sub

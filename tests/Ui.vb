@@ -23,14 +23,14 @@ Public Module Ui
     Public ReadOnly Property Window As HostWindow
         Get
             SyncLock handlers
-                If host Is Nothing OrElse startFailure IsNot Nothing Then Start()
+                If host Is Nothing AndAlso startFailure Is Nothing Then Start()
             End SyncLock
+            If startFailure IsNot Nothing Then Throw New Exception("Starting the host: " & startFailure.Message, startFailure)
             Return host
         End Get
     End Property
 
     Private Sub Start()
-        If startFailure IsNot Nothing Then Throw New Exception("Starting the host: " & startFailure.Message, startFailure)
         Db.Create()
         Dim t As New Thread(
             Sub()
@@ -56,7 +56,6 @@ Public Module Ui
         t.IsBackground = True
         t.Start()
         If Not started.Wait(TimeSpan.FromSeconds(120)) Then startFailure = New TimeoutException("The host window did not show")
-        If startFailure IsNot Nothing Then Throw New Exception("Starting the host: " & startFailure.Message, startFailure)
     End Sub
 
     ''' <summary>Runs an action on the UI thread and waits for it; a failure in a dialog handler fails it too.</summary>
