@@ -38,6 +38,18 @@ Public Class VacancyWorkFlowTests
     End Sub
 
     <Fact>
+    Public Sub Rows_ShowInWhiteOnTheDarkBlue()
+        Dim f = Open()
+        Dim style As DataGridViewCellStyle = Nothing
+        Run(Sub()
+                Press(f, "ToolStripButton3", "JobTitle")
+                style = Find(Of DataGridView)(f, "DataGridView1").Rows(0).Cells(0).InheritedStyle
+            End Sub)
+        Assert.Equal(Color.White.ToArgb, style.ForeColor.ToArgb)
+        Assert.Equal(Color.FromArgb(51, 67, 90).ToArgb, style.BackColor.ToArgb)
+    End Sub
+
+    <Fact>
     Public Sub Consultant_AllUsersOrTheActiveUserPicked()
         Dim f = Open()
         Dim all, picked As List(Of String)

@@ -8,4 +8,9 @@ Partial Class Form1
         DataGridView1.DataSource = Nothing
         DataGridView1.DataSource = BindingSource1
     End Sub
+
+    ''' <summary>.NET's grid draws its cells in its ForeColor; Mono's keeps WindowText in its DefaultCellStyle.</summary>
+    Private Sub DataGridView1_ForeColorChanged(sender As Object, e As EventArgs) Handles DataGridView1.ForeColorChanged
+        DataGridView1.DefaultCellStyle.ForeColor = DataGridView1.ForeColor
+    End Sub
 End Class
