@@ -6,7 +6,7 @@ cd "$(dirname "$0")"
 out=${RS_OUT:-$PWD}
 bash stubs/db/start-db.sh
 dotnet build RS.slnx -nologo -v q
-export MONO_IOMAP=all
+export MONO_IOMAP=all FONTCONFIG_FILE=$PWD/stubs/fonts/fonts.conf
 log=$(mktemp)
 # The runner runs the parts as the host program does: under the host's config (Host.exe.config).
 tools=$out/obj/xunit-runner

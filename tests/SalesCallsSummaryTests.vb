@@ -82,6 +82,29 @@ Public Class SalesCallsSummaryTests
     End Sub
 
     <Fact>
+    Public Sub DateSelector_DrawsTheDaysOfItsCalendar()
+        Dim dark = 0
+        Run(Sub()
+                Dim f = OpenTab("SalesCallsSummary")
+                OnDialog(Sub(d)
+                             Dim cal = Find(Of MonthCalendar)(d, "MonthCalendar1")
+                             Using bmp As New Bitmap(cal.Width, cal.Height)
+                                 cal.DrawToBitmap(bmp, New Rectangle(Point.Empty, cal.Size))
+                                 ' The rows of day numbers, between the day names and the Today line.
+                                 For y = cal.Height \ 3 To cal.Height * 3 \ 4
+                                     For x = 0 To cal.Width - 1
+                                         If bmp.GetPixel(x, y).GetBrightness < 0.4 Then dark += 1
+                                     Next
+                                 Next
+                             End Using
+                             d.Close()
+                         End Sub)
+                Press(f, "Button1")
+            End Sub)
+        Assert.True(dark > 200, dark & " dark pixels where the day numbers go")
+    End Sub
+
+    <Fact>
     Public Sub DoubleClick_OpensTheContactCalled()
         Calls()
         Run(Sub()
