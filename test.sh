@@ -5,6 +5,7 @@ set -eu
 cd "$(dirname "$0")"
 out=${RS_OUT:-$PWD}
 bash stubs/db/start-db.sh
+bash stubs/printer/start-printer.sh
 dotnet build RS.slnx -nologo -v q
 export MONO_IOMAP=all FONTCONFIG_FILE=$PWD/stubs/fonts/fonts.conf
 log=$(mktemp)

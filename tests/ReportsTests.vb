@@ -169,25 +169,28 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
-    Public Sub Print_ShowsTheChartInAPrintPreview()
+    Public Sub Print_ShowsTheChartPageInAPrintPreviewWhosePrintButtonPrintsIt()
         Seed()
         Logs("AN", 2, 2)
         Dim f = Open()
-        Dim printed As Object = Nothing
+        ' The printer stand-in (cups-pdf) writes each printed job to ~/PDF.
+        Dim pdfs = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim printed = Function() If(IO.Directory.Exists(pdfs), IO.Directory.GetFiles(pdfs).Length, 0)
+        Dim before = printed()
+        Dim pages = 0
         Run(Sub()
                 ShowChart(f)
-                ' Without an installed printer Mono's preview shows "No printers are installed" over it: that box is
-                ' answered first, then the preview is closed.
+                ' The preview is drawn once more with a page counter beside the chart's own PrintPage
+                ' handler, its Print button is pressed, then it is closed.
                 Dim watch As New Timer With {.Interval = 100}
                 AddHandler watch.Tick, Sub()
-                                           Dim open = System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList
-                                           Dim box = open.FirstOrDefault(Function(d) d.Modal AndAlso d.GetType.FullName.Contains("MessageBox"))
-                                           If box IsNot Nothing Then
-                                               box.DialogResult = DialogResult.OK
-                                               Return
-                                           End If
-                                           For Each d In open.OfType(Of PrintPreviewDialog)()
-                                               printed = d.Document
+                                           For Each d In System.Windows.Forms.Application.OpenForms.OfType(Of PrintPreviewDialog)().ToList
+                                               watch.Stop()
+                                               AddHandler d.Document.PrintPage, Sub() pages += 1
+                                               d.PrintPreviewControl.InvalidatePreview()
+                                               d.PrintPreviewControl.Refresh()
+                                               Dim bar = d.Controls.OfType(Of ToolBar)().First
+                                               Click(bar, "OnButtonClick", New ToolBarButtonClickEventArgs(bar.Buttons(0)))
                                                d.Close()
                                            Next
                                        End Sub
@@ -195,6 +198,12 @@ Public Class ReportsTests
                 Field(f, "Button2").PerformActivate()
                 watch.Dispose()
             End Sub)
-        Assert.IsAssignableFrom(Of Printing.PrintDocument)(printed)
+        For i = 1 To 60
+            If printed() > before Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Equal(2, pages)
+        Assert.Empty(Messages)
+        Assert.Equal(before + 1, printed())
     End Sub
 End Class

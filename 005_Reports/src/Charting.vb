@@ -204,13 +204,30 @@ Public Class Charting
             AddHandler doc.PrintPage, AddressOf PrintPage
             Using preview As New PrintPreviewDialog
                 preview.Document = doc
+                PrintButton(preview, doc)
                 preview.ShowDialog()
             End Using
         End Using
     End Sub
 
+    ''' <summary>Mono's preview answers its Print button with "do print here" alone (README): the button prints the document on the printer.</summary>
+    Private Sub PrintButton(preview As PrintPreviewDialog, doc As PrintDocument)
+        For Each bar In preview.Controls.OfType(Of ToolBar)()
+            AddHandler bar.ButtonClick, Sub(s, e)
+                                            If e.Button.ToolTipText <> "Print" Then Return
+                                            Dim previewing = doc.PrintController
+                                            doc.PrintController = New StandardPrintController
+                                            doc.Print()
+                                            doc.PrintController = previewing
+                                        End Sub
+        Next
+    End Sub
+
     Private Sub PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         Dim area = e.MarginBounds
+        ' Mono's preview draws the landscape page on a portrait sheet (README): the chart keeps within that sheet.
+        Dim sheet = e.Graphics.VisibleClipBounds
+        If sheet.Width > 0 AndAlso sheet.Width < area.Right Then area.Width = CInt(sheet.Width) - 2 * area.Left
         Dim height As Integer = area.Width * image.Height / image.Width
         e.Graphics.DrawImage(image, area.Left, area.Top, area.Width, height)
         Dim y As Single = area.Top + height + 10
