@@ -384,6 +384,31 @@ Public Class TempStaffTests
     End Sub
 
     <Fact>
+    Public Sub ToolbarBoxes_ShowTheWholeWeekAndTheLastNameFindTakesAClickAndFiltersThePlan()
+        Seed()
+        Booking()
+        BobsBookings()
+        Dim main = Open()
+        Dim shortOfText As New List(Of Integer)
+        Dim found = ""
+        Run(Sub()
+                For Each name In {"Week View", "Placements", "Accounts"}
+                    Dim week = CType(Field(View(main, name), "ToolStripTextBox1"), ToolStripTextBox)
+                    shortOfText.Add(Math.Max(0, TextRenderer.MeasureText(week.Text, week.Font).Width - week.TextBox.Width))
+                Next
+                Click(main, "AllOperatives")
+                Dim lastName = CType(Field(View(main, "Week View"), "ToolStripTextBox2"), ToolStripTextBox)
+                ClickOnScreen(lastName.TextBox)
+                lastName.Text = "Tem"
+                Raise(lastName.TextBox, "OnKeyUp", New KeyEventArgs(Keys.M))
+                found = Names(Plan(main))
+            End Sub)
+        CloseTab()
+        Assert.Equal({0, 0, 0}, shortOfText)
+        Assert.Equal("Ann Temp,Ben Temp", found)
+    End Sub
+
+    <Fact>
     Public Sub WeekEnding_APickedDateMovesThePlanAndTheAccountsToItsWeek()
         Seed()
         Dim main = Open()
