@@ -168,24 +168,21 @@ Public Class ReportsTests
         Assert.Equal("Log item Acme", shown)
     End Sub
 
-    <Fact>
-    Public Sub Print_ShowsTheChartPageInAPrintPreviewWhosePrintButtonPrintsIt()
-        Seed()
-        Logs("AN", 2, 2)
-        Dim f = Open()
-        ' The printer stand-in (cups-pdf) writes each printed job to ~/PDF.
+    ''' <summary>Clicks Print: the preview that opens is drawn once more with a page counter beside
+    ''' its document's own PrintPage handler, its Print button is pressed, then it is closed. Waits
+    ''' for the printer stand-in (cups-pdf) to write the job to ~/PDF.</summary>
+    Private Shared Function Print(f As Form, ByRef document As Printing.PrintDocument) As Integer
         Dim pdfs = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim printed = Function() If(IO.Directory.Exists(pdfs), IO.Directory.GetFiles(pdfs).Length, 0)
         Dim before = printed()
         Dim pages = 0
+        Dim shown As Printing.PrintDocument = Nothing
         Run(Sub()
-                ShowChart(f)
-                ' The preview is drawn once more with a page counter beside the chart's own PrintPage
-                ' handler, its Print button is pressed, then it is closed.
                 Dim watch As New Timer With {.Interval = 100}
                 AddHandler watch.Tick, Sub()
                                            For Each d In System.Windows.Forms.Application.OpenForms.OfType(Of PrintPreviewDialog)().ToList
                                                watch.Stop()
+                                               shown = d.Document
                                                AddHandler d.Document.PrintPage, Sub() pages += 1
                                                d.PrintPreviewControl.InvalidatePreview()
                                                d.PrintPreviewControl.Refresh()
@@ -202,8 +199,38 @@ Public Class ReportsTests
             If printed() > before Then Exit For
             Threading.Thread.Sleep(500)
         Next
-        Assert.Equal(2, pages)
-        Assert.Empty(Messages)
         Assert.Equal(before + 1, printed())
+        document = shown
+        Return pages
+    End Function
+
+    <Fact>
+    Public Sub Print_ShowsTheChartPageInAPrintPreviewWhosePrintButtonPrintsIt()
+        Seed()
+        Logs("AN", 2, 2)
+        Dim f = Open()
+        Run(Sub() ShowChart(f))
+        Assert.Equal(2, Print(f, Nothing))
+        Assert.Empty(Messages)
+    End Sub
+
+    <Fact>
+    Public Sub Print_OfOneConsultantsSalesCallsShowsAndPrintsTheCompaniesCalled()
+        Seed()
+        Db.Exec("INSERT INTO Companies (CompanyId, CompanyName) VALUES ('co1','Acme'), ('co2','Bolt')")
+        Db.Exec("INSERT INTO LogItems (LogItemId, ItemId, Type, Icon, ShortUser, LogDate, Subject) VALUES ('l1','co1',7,14,'AN',@p0,'Renewal'), ('l2','co2',7,2,'AN',@p0,'Chat'), ('l3','co2',7,14,'BO',@p0,'Intro')", Day.AddHours(9))
+        Dim f = Open()
+        Dim companies As String = Nothing
+        Run(Sub()
+                Pick(f, "ComboBox1", "ann")
+                Pick(f, "ComboBox2", "Sales Calls")
+                ShowChart(f)
+                companies = String.Join(",", CType(Field(f, "DataGridView1"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("CompanyName").Value))
+            End Sub)
+        Dim report As Object = Nothing
+        Assert.Equal(2, Print(f, report))
+        Assert.Equal("Acme", companies)
+        Assert.Equal("Sales Calls by ann", report.Title)
+        Assert.Empty(Messages)
     End Sub
 End Class

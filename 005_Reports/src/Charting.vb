@@ -211,7 +211,7 @@ Public Class Charting
     End Sub
 
     ''' <summary>Mono's preview answers its Print button with "do print here" alone (README): the button prints the document on the printer.</summary>
-    Private Sub PrintButton(preview As PrintPreviewDialog, doc As PrintDocument)
+    Friend Shared Sub PrintButton(preview As PrintPreviewDialog, doc As PrintDocument)
         For Each bar In preview.Controls.OfType(Of ToolBar)()
             AddHandler bar.ButtonClick, Sub(s, e)
                                             If e.Button.ToolTipText <> "Print" Then Return

@@ -357,6 +357,12 @@ Public Class ReportForm
                 .Columns("CompanyId").Visible = False
                 .ClearSelection()
             End With
+            ' One consultant's Sales Calls list the companies called, the report that Print prints.
+            If chartIndex = 1 AndAlso logEntries(ComboBox2.Value.ToString) = 14 Then
+                salesCallsUser = ComboBox1.Value.ToString
+                dvSalesCalls = New DataView(RSObjectModel.Application.DataService.DataServer.SQLQuery(String.Format(companySalesCalls, users(salesCallsUser).Replace("'", "''"), startDate.ToString("yyyy-MM-dd"), endDate.ToString("yyyy-MM-dd"))))
+                DataGridView1.DataSource = dvSalesCalls
+            End If
             DataGridView1.Refresh()
             If dtGraph.Rows.Count > 0 Then
                 ' pageCount stays at 100 until the chart raises LastPage with the real last page.

@@ -61,6 +61,9 @@ Namespace vbReport
             MyBase.OnPrintPage(e)
             Dim g = e.Graphics
             Dim area = e.MarginBounds
+            ' Mono's preview draws a landscape page on a portrait sheet (README): the report keeps within that sheet.
+            Dim sheet = g.VisibleClipBounds
+            If sheet.Width > 0 AndAlso sheet.Width < area.Right Then area.Width = CInt(sheet.Width) - 2 * area.Left
             Dim y As Single = area.Top
             Using bold As New Font(Font.FontFamily, Font.Size + 4, FontStyle.Bold)
                 g.DrawString(Title, bold, Brushes.Black, area.Left, y)
