@@ -204,23 +204,9 @@ Public Class Charting
             AddHandler doc.PrintPage, AddressOf PrintPage
             Using preview As New PrintPreviewDialog
                 preview.Document = doc
-                PrintButton(preview, doc)
                 preview.ShowDialog()
             End Using
         End Using
-    End Sub
-
-    ''' <summary>Mono's preview answers its Print button with "do print here" alone (README): the button prints the document on the printer.</summary>
-    Friend Shared Sub PrintButton(preview As PrintPreviewDialog, doc As PrintDocument)
-        For Each bar In preview.Controls.OfType(Of ToolBar)()
-            AddHandler bar.ButtonClick, Sub(s, e)
-                                            If e.Button.ToolTipText <> "Print" Then Return
-                                            Dim previewing = doc.PrintController
-                                            doc.PrintController = New StandardPrintController
-                                            doc.Print()
-                                            doc.PrintController = previewing
-                                        End Sub
-        Next
     End Sub
 
     Private Sub PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)

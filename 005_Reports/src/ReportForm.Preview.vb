@@ -1,7 +1,8 @@
-Imports vbReport
+Imports System.Drawing.Printing
 
-' Mono's preview answers its Print button with "do print here" alone (README): the Sales Calls
-' report's preview gets the Print button of the chart's.
+' Mono's preview answers its Print button with "do print here" alone (README): while the form is open,
+' the Print button of each preview that opens (the chart's and the Sales Calls report's) prints its
+' document on the printer.
 Partial Class ReportForm
 
     Private Sub ReportForm_HookPreviews(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
@@ -14,10 +15,18 @@ Partial Class ReportForm
 
     Private Sub HookPreview(ByVal sender As Object, ByVal e As EventArgs)
         For Each preview In System.Windows.Forms.Application.OpenForms.OfType(Of PrintPreviewDialog)()
-            If TypeOf preview.Document Is ReportDocument AndAlso preview.Tag Is Nothing Then
-                preview.Tag = "Print"
-                Charting.PrintButton(preview, preview.Document)
-            End If
+            If preview.Tag IsNot Nothing Then Continue For
+            preview.Tag = "Print"
+            Dim doc = preview.Document
+            For Each bar In preview.Controls.OfType(Of ToolBar)()
+                AddHandler bar.ButtonClick, Sub(s, args)
+                                                If args.Button.ToolTipText <> "Print" Then Return
+                                                Dim previewing = doc.PrintController
+                                                doc.PrintController = New StandardPrintController
+                                                doc.Print()
+                                                doc.PrintController = previewing
+                                            End Sub
+            Next
         Next
     End Sub
 End Class
