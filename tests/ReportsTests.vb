@@ -170,8 +170,9 @@ Public Class ReportsTests
 
     ''' <summary>Clicks Print: the preview that opens is drawn once more with a page counter beside
     ''' its document's own PrintPage handler, its Print button is pressed, then it is closed. Waits
-    ''' for the printer stand-in (cups-pdf) to write the job to ~/PDF.</summary>
-    Private Shared Function Print(f As Form, ByRef document As Printing.PrintDocument) As Integer
+    ''' for the printer stand-in (cups-pdf) to write the job to ~/PDF and reads the text on its sheet
+    ''' (pdftotext), each line's spaces run together.</summary>
+    Private Shared Function Print(f As Form, ByRef document As Printing.PrintDocument, ByRef printedText As String) As Integer
         Dim pdfs = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim printed = Function() If(IO.Directory.Exists(pdfs), IO.Directory.GetFiles(pdfs).Length, 0)
         Dim before = printed()
@@ -196,7 +197,13 @@ Public Class ReportsTests
                 watch.Dispose()
             End Sub)
         For i = 1 To 60
-            If printed() > before Then Exit For
+            Dim pdf = If(printed() > before, IO.Directory.GetFiles(pdfs).OrderBy(Function(p) IO.File.GetLastWriteTime(p)).Last, Nothing)
+            If pdf IsNot Nothing AndAlso IO.File.ReadAllText(pdf).TrimEnd.EndsWith("%%EOF") Then ' written to its end
+                Dim pdfToText = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pdftotext", "-layout """ & pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                printedText = Text.RegularExpressions.Regex.Replace(pdfToText.StandardOutput.ReadToEnd, "[ \t]+", " ")
+                pdfToText.WaitForExit()
+                Exit For
+            End If
             Threading.Thread.Sleep(500)
         Next
         Assert.Equal(before + 1, printed())
@@ -207,10 +214,22 @@ Public Class ReportsTests
     <Fact>
     Public Sub Print_ShowsTheChartPageInAPrintPreviewWhosePrintButtonPrintsIt()
         Seed()
-        Logs("AN", 2, 2)
+        Db.Exec("INSERT INTO Users (UserId, Username, ShortUser) VALUES ('u4','dan','DA'), ('u5','eve','EV'), ('u6','fay','FA'), ('u7','gus','GU')")
+        For Each consultant In {"AN", "BO", "CA", "DA", "EV", "FA", "GU"}
+            Logs(consultant, 2, 2)
+        Next
         Dim f = Open()
-        Run(Sub() ShowChart(f))
-        Assert.Equal(2, Print(f, Nothing))
+        Dim legend As List(Of String) = Nothing
+        Run(Sub()
+                ShowChart(f)
+                legend = CType(Field(f, "dtGraph"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) Text.RegularExpressions.Regex.Replace(r("PrintCol1").ToString & "  " & r("Description").ToString & "  " & r("Value").ToString, " +", " ")).ToList
+            End Sub)
+        Dim printed As String = Nothing
+        Assert.Equal(2, Print(f, Nothing, printed))
+        Assert.Equal(7, legend.Count)
+        For Each line In legend
+            Assert.Contains(line, printed)
+        Next
         Assert.Empty(Messages)
     End Sub
 
@@ -228,9 +247,13 @@ Public Class ReportsTests
                 companies = String.Join(",", CType(Field(f, "DataGridView1"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("CompanyName").Value))
             End Sub)
         Dim report As Object = Nothing
-        Assert.Equal(2, Print(f, report))
+        Dim printed As String = Nothing
+        Assert.Equal(2, Print(f, report, printed))
         Assert.Equal("Acme", companies)
         Assert.Equal("Sales Calls by ann", report.Title)
+        For Each line In {"Sales Calls by ann", Today.ToShortDateString, "Date Company Subject", Day.AddHours(9).ToString & " Acme Renewal", Text.RegularExpressions.Regex.Replace(report.FooterLeft, " +", " ")}
+            Assert.Contains(line, printed)
+        Next
         Assert.Empty(Messages)
     End Sub
 End Class
