@@ -171,7 +171,7 @@ Public Class ReportsTests
     ''' <summary>Clicks Print: the preview that opens is drawn once more with a page counter beside
     ''' its document's own PrintPage handler, its Print button is pressed, then it is closed. Waits
     ''' for the printer stand-in (cups-pdf) to write the job to ~/PDF and reads the text on its sheet
-    ''' (pdftotext), each line's spaces run together.</summary>
+    ''' (pdftotext), each line's spaces run together (OneSpace).</summary>
     Private Shared Function Print(f As Form, ByRef document As Printing.PrintDocument, ByRef printedText As String) As Integer
         Dim pdfs = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim printed = Function() If(IO.Directory.Exists(pdfs), IO.Directory.GetFiles(pdfs).Length, 0)
@@ -200,7 +200,7 @@ Public Class ReportsTests
             Dim pdf = If(printed() > before, IO.Directory.GetFiles(pdfs).OrderBy(Function(p) IO.File.GetLastWriteTime(p)).Last, Nothing)
             If pdf IsNot Nothing AndAlso IO.File.ReadAllText(pdf).TrimEnd.EndsWith("%%EOF") Then ' written to its end
                 Dim pdfToText = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pdftotext", "-layout """ & pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                printedText = Text.RegularExpressions.Regex.Replace(pdfToText.StandardOutput.ReadToEnd, "[ \t]+", " ")
+                printedText = OneSpace(pdfToText.StandardOutput.ReadToEnd)
                 pdfToText.WaitForExit()
                 Exit For
             End If
@@ -209,6 +209,11 @@ Public Class ReportsTests
         Assert.Equal(before + 1, printed())
         document = shown
         Return pages
+    End Function
+
+    ''' <summary>The text with each run of spaces as one, as the printed text is read.</summary>
+    Private Shared Function OneSpace(line As String) As String
+        Return Text.RegularExpressions.Regex.Replace(line, "[ \t]+", " ")
     End Function
 
     <Fact>
@@ -222,7 +227,7 @@ Public Class ReportsTests
         Dim legend As List(Of String) = Nothing
         Run(Sub()
                 ShowChart(f)
-                legend = CType(Field(f, "dtGraph"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) Text.RegularExpressions.Regex.Replace(r("PrintCol1").ToString & "  " & r("Description").ToString & "  " & r("Value").ToString, " +", " ")).ToList
+                legend = CType(Field(f, "dtGraph"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) OneSpace(r("PrintCol1").ToString & "  " & r("Description").ToString & "  " & r("Value").ToString)).ToList
             End Sub)
         Dim printed As String = Nothing
         Assert.Equal(2, Print(f, Nothing, printed))
@@ -251,7 +256,7 @@ Public Class ReportsTests
         Assert.Equal(2, Print(f, report, printed))
         Assert.Equal("Acme", companies)
         Assert.Equal("Sales Calls by ann", report.Title)
-        For Each line In {"Sales Calls by ann", Today.ToShortDateString, "Date Company Subject", Day.AddHours(9).ToString & " Acme Renewal", Text.RegularExpressions.Regex.Replace(report.FooterLeft, " +", " ")}
+        For Each line In {"Sales Calls by ann", Today.ToShortDateString, "Date Company Subject", Day.AddHours(9).ToString & " Acme Renewal", OneSpace(report.FooterLeft)}
             Assert.Contains(line, printed)
         Next
         Assert.Empty(Messages)
