@@ -20,12 +20,13 @@ Public Class Form1
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         SkillsList.Clear()
+        ListBox1.Items.Clear()
 
         With ProgressBar1
             .Visible = True
             .Minimum = 0
             .Maximum = RSObjectModel.Application.CustomTables.Tables("Skills").Rows.Count
-            .Value = 1
+            .Value = Math.Min(1, .Maximum)
             .Step = 1
         End With
 
