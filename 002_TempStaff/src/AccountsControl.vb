@@ -360,8 +360,8 @@ Public Class AccountsControl
                 ' Fields follow the 15-column header in order. SERVICE_AMOUNT is the charge rate
                 ' and QTY_ORDER the hours, so each line's value is rate × hours, which equals
                 ' TotalCharge (18.00 × 12 = 216).
-                sw.WriteLine(row.Item("ClientAccount").ToString & "," & i.ToString & "," & Date.Today.ToString("dd/MM/yyyy") &
-                             ",IS,w/c " & Me.weekEnding.AddDays(-6).ToString("dd-MM-yyyy") & " - " & row.Item("Operative").ToString &
+                sw.WriteLine(CsvField(row.Item("ClientAccount").ToString) & "," & i.ToString & "," & Date.Today.ToString("dd/MM/yyyy") &
+                             ",IS," & CsvField("w/c " & Me.weekEnding.AddDays(-6).ToString("dd-MM-yyyy") & " - " & row.Item("Operative").ToString) &
                              "," & row.Item("ChargeRate").ToString & "," & row.Item("Worked").ToString & ",RS Approved,,,4000,,,,Theatres0002")
             End If
 
@@ -374,6 +374,11 @@ Public Class AccountsControl
         MessageBox.Show("Sage file is in Documents: " & System.IO.Path.GetFileName(sSageFile))
 
     End Sub
+
+    Private Function CsvField(ByVal value As String) As String
+        If value.Contains(",") Then Return """" & value.Replace("""", """""") & """"
+        Return value
+    End Function
 
     ''' <summary>
     ''' Removes the handlers added in the constructor. Until this runs the controller keeps this
