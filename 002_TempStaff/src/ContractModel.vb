@@ -130,20 +130,24 @@ Public Class ContractModel
     Public Function SaveData() As Boolean
         If booking1.IsNew Then
             SaveNewBooking()
+            If Not newBookingSaved Then Return False
             ' Only new bookings are texted, and only after the insert code has run. Updates never
             ' send a text.
             If booking1.TextOperative Then ConfirmationTexts()
         Else
             UpdateBooking()
         End If
-        ' Errors are reported by message boxes inside the save routines, so the result is always
-        ' True.
+        ' Errors are reported by message boxes inside the save routines. The result is False only
+        ' when a new booking's insert failed.
         Return True
 
     End Function
 
+    Private newBookingSaved As Boolean
+
     Private Sub SaveNewBooking()
 
+        newBookingSaved = False
         Dim sql As New StringBuilder
         sql.Append("Insert Into Contracts2 (ContractId, CompanyName, CompanyId, ClientId, DisplayName,")
         sql.Append("StartDate, EndDate, PurchaseRef, Location, Username, PayPlan, ")
@@ -209,6 +213,7 @@ Public Class ContractModel
             ' availability change and the saved message.
             UpdateAvailability()
 
+            newBookingSaved = True
             MessageBox.Show("Booking saved")
         Catch ex As Exception
             MessageBox.Show("SaveNewBooking " & ex.ToString)
@@ -236,7 +241,8 @@ Public Class ContractModel
                 ' that already have a row are left as they are.
                 If String.IsNullOrEmpty(ri.RateInstanceId.ToString) Then
                     ' Need to create one
-                    RSObjectModel.Application.DataService.Datasave.SQLNonQuery(String.Format(sqlRateInstance, RSObjectModel.Application.Factory.GetStringKey,
+                    ri.RateInstanceId = RSObjectModel.Application.Factory.GetStringKey
+                    RSObjectModel.Application.DataService.Datasave.SQLNonQuery(String.Format(sqlRateInstance, ri.RateInstanceId,
                                         SqlText(booking1.ContractId), SqlText(ri.RateId), SqlText(booking1.OperativeId), expiry.ToString("yyyy-MM-dd"), startDate.ToString("yyyy-MM-dd")))
 
                 End If

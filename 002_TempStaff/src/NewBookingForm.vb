@@ -148,7 +148,7 @@ Public Class NewBookingForm
             Return
         End If
         Dim isNew = booking.IsNew
-        Control1.Model.SaveData()
+        If Not Control1.Model.SaveData() Then Return
         If Not isNew AndAlso booking.OperativeId <> loadedOperative Then Control1.Model.UpdateAvailability()
         controller.BookingSaved(booking.ContractId, isNew)
         BeginInvoke(New Action(Sub() controller.CloseTab(CType(Parent, TabPage))))
