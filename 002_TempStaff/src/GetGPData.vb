@@ -40,7 +40,7 @@ Public Class GetGPData
     ''' {0} is the period end. Bookings that began before the period are kept on purpose, because
     ''' ongoing bookings are expanded day by day from the period start.
     ''' </summary>
-    Dim sql9 As String = "Where Availability.StartDate <= '{0}T00:00:00' AND Availability.AllocatedTo is not null "  'get all availabilities for forward period that are booked
+    Dim sql9 As String = "Where Availability.StartDate <= '{0}T23:59:59' AND Availability.AllocatedTo is not null "  'get all availabilities for forward period that are booked
 
     Dim nonBookedSQL As String = "Select OperativeId, StartDate From Availability Where (AllocatedTo=0 AND StartDate >= '{0}T00:00:00' AND StartDate <= '{1}T23:59:59')"
 
