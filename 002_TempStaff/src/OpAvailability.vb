@@ -159,6 +159,9 @@ Public Class OpAvailability
             If e.Value IsNot Nothing Then
                 e.Graphics.DrawString(e.Value, e.CellStyle.Font, myFontBrush, e.CellBounds.X + 2, e.CellBounds.Y + 2, StringFormat.GenericDefault)
             End If
+            myBackColorBrush.Dispose()
+            myGridLineColor.Dispose()
+            myGridLineBrush.Dispose()
             ' Without this the default painting would draw over the custom fill and text.
             e.Handled = True
 
