@@ -20,9 +20,9 @@ Public Class OpSummary
 
         BindingSource1.DataSource = SummaryControl.DataTable
         BindingSource1.Sort = "startdate ASC"
-        ' Keeps rows with the marker end date, or ending after midnight on the week start. A
+        ' Keeps rows with no end date or the marker end date, or ending after midnight on the week start. A
         ' placement ending on the week start day at midnight is excluded.
-        BindingSource1.Filter = String.Format("enddate = '2000-01-01T00:00:00' OR enddate > '{0}T00:00:00'", Controller.WeekEnding.AddDays(-6).Date.ToString("yyyy-MM-dd"))
+        BindingSource1.Filter = String.Format("enddate IS NULL OR enddate = '2000-01-01T00:00:00' OR enddate > '{0}T00:00:00'", Controller.WeekEnding.AddDays(-6).Date.ToString("yyyy-MM-dd"))
         With DataGridView1
             .DataSource = BindingSource1
             .BackgroundColor = Color.FromArgb(237, 237, 237)
@@ -79,7 +79,7 @@ Public Class OpSummary
     ''' the week text.
     ''' </summary>
     Private Sub OnRefresh()
-        Me.BindingSource1.Filter = String.Format("enddate = '2000-01-01T00:00:00' OR enddate > '{0}T00:00:00'", Controller.WeekEnding.AddDays(-6).Date.ToString("yyyy-MM-dd"))
+        Me.BindingSource1.Filter = String.Format("enddate IS NULL OR enddate = '2000-01-01T00:00:00' OR enddate > '{0}T00:00:00'", Controller.WeekEnding.AddDays(-6).Date.ToString("yyyy-MM-dd"))
     End Sub
 
     Private Sub BindingSource1_ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
@@ -89,6 +89,7 @@ Public Class OpSummary
     Private Sub DataGridView1_DoubleClick(sender As Object, e As EventArgs) Handles DataGridView1.DoubleClick
         ' Uses the row of the first selected cell. Grid row indexes match BindingSource1 because
         ' the grid is bound to it in sort and filter order.
+        If DataGridView1.SelectedCells.Count = 0 Then Return
         Dim dr As DataRowView = CType(BindingSource1(DataGridView1.SelectedCells(0).RowIndex), DataRowView)
         Me.Controller.OperativeDblClick(dr("OperativeId").ToString, dr("DisplayName").ToString)
     End Sub
