@@ -180,8 +180,10 @@ Public Class PendingControl
             c.Operative = DisplayName
             c.Description = row("Position").ToString
             c.CompanyId = row("CompanyId").ToString
-            c.WorkHours = row("Shift").ToString
-            c.SiteReference = row("RequestedBy").ToString
+            If row.Table.Columns.Contains("Shift") Then
+                c.WorkHours = row("Shift").ToString
+                c.SiteReference = row("RequestedBy").ToString
+            End If
             Controller.OpenContractForm(c)
 
             ' The count drops only after the contract form has been opened. Any earlier return or
