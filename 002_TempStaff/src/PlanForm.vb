@@ -429,6 +429,7 @@ Public Class PlanForm
             Else
                 Try
 
+                    Dim chargeVisible As Boolean = Me.DataGridView1.Columns.Item("ChargeRate").Visible
                     Me.DataGridView1.Columns.Item("ChargeRate").Visible = True
 
                     ' The single-cell selection set up in Load is swapped out for the copy and
@@ -439,10 +440,10 @@ Public Class PlanForm
                     Me.DataGridView1.SelectAll()
 
                     ' GetClipboardContent copies only visible columns, with header text as set in
-                    ' Load, so ChargeRate is shown for the copy. Afterwards ChargeRate is hidden,
-                    ' whatever its state was before.
+                    ' Load, so ChargeRate is shown for the copy. Afterwards ChargeRate is set back
+                    ' to the state it had before.
                     Clipboard.SetDataObject(DataGridView1.GetClipboardContent())
-                    Me.DataGridView1.Columns.Item("ChargeRate").Visible = False
+                    Me.DataGridView1.Columns.Item("ChargeRate").Visible = chargeVisible
 
                     Me.DataGridView1.ClearSelection()
                     Me.DataGridView1.SelectionMode = DataGridViewSelectionMode.CellSelect
