@@ -28,7 +28,7 @@ Public Class RateSelection
         ' The second SELECT adds rates without a matching shift, with blank shift text. The column
         ' still comes out as "Text" because UNION takes its column names from the first SELECT.
         dtRates = _
-            RSObjectModel.Application.DataService.DataServer.SQLQuery(String.Format("SELECT Rates.*, Shifts.Text FROM Rates INNER JOIN Shifts ON Rates.ShiftId = Shifts.ShiftId Where PublicRate = 'True' OR (Username = '{0}' AND PublicRate = 'False') Union Select Rates.*,'' as Expr1 From Rates where PublicRate = 'True' OR (Username = '{0}' AND PublicRate = 'False')", Replace(Controller.CurrentUser, "'", "''")))
+            RSObjectModel.Application.DataService.DataServer.SQLQuery(String.Format("SELECT Rates.*, Shifts.Text FROM Rates INNER JOIN Shifts ON Rates.ShiftId = Shifts.ShiftId Where PublicRate = 'True' OR (Username = '{0}' AND PublicRate = 'False') Union Select Rates.*,'' as Expr1 From Rates where (PublicRate = 'True' OR (Username = '{0}' AND PublicRate = 'False')) AND NOT EXISTS (SELECT 1 FROM Shifts WHERE Shifts.ShiftId = Rates.ShiftId)", Replace(Controller.CurrentUser, "'", "''")))
         BindingSource1.DataSource = dtRates
         clientCompany = Booking.CompanyName
         ' Quotes are doubled for the DataView filter expression, so a company name containing an
@@ -236,6 +236,7 @@ Public Class RateSelection
             End If
 
             e.Graphics.FillEllipse(brush, e.RowBounds.Location.X + 5, e.RowBounds.Y + 4, 10, 10)
+            brush.Dispose()
         End If
     End Sub
 
