@@ -116,7 +116,7 @@ Public Class TSGPForm
         End If
     End Sub
     Public Sub CloseForm()
-
+        RemoveHandler RSObjectModel.Application.OnSetStyle, AddressOf OnUIStyleSelected
     End Sub
 #End Region
 End Class
