@@ -181,12 +181,12 @@ Public Class Details
     Private Sub Meetings(user As Object)
 
 
-      ' A meeting qualifies if ItemDate or RegDate reaches the start and ItemDate or RegDate
-      ' reaches the end, tested separately. No Order By is given, so row order is not fixed.
+      ' A meeting qualifies if its ItemDate or its RegDate lies within the range. No Order By is
+      ' given, so row order is not fixed.
       Dim sql As String = "SELECT DiaryTable.Username as Consultant, DiaryTable.ItemDate as MeetingDate, Contacts.DisplayName as Contact " &
         "FROM  DiaryTable INNER JOIN " &
         "Contacts ON DiaryTable.ContactId = Contacts.ContactId " &
-        "Where Icon=2 AND (ItemDate>='{0}T00:00:00' OR DiaryTable.RegDate>='{0}T00:00:00') AND (ItemDate<= '{1}T23:59:59' OR DiaryTable.RegDate <= '{1}T23:59:59') AND DiaryTable.Username='{2}' "
+        "Where Icon=2 AND ((ItemDate>='{0}T00:00:00' AND ItemDate<= '{1}T23:59:59') OR (DiaryTable.RegDate>='{0}T00:00:00' AND DiaryTable.RegDate <= '{1}T23:59:59')) AND DiaryTable.Username='{2}' "
 
       Try
 
