@@ -26,7 +26,6 @@ Public Class Form1
         Else
             If IsConsultant() Then
                 BarEditItem3.Enabled = False
-                Return
             Else
                 BarEditItem3.EditValue = "All Consultants"
                 Dim dv As DataView
@@ -204,7 +203,7 @@ Public Class Form1
 
     Private Sub BarButtonItem2_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem2.ItemClick
         'collect selected info
-        If DataGridView1.Rows.Count = 0 Then Return
+        If DataGridView1.Rows.Count = 0 OrElse DataGridView1.SelectedCells.Count = 0 Then Return
         Dim indexCurrentColumn As Integer = DataGridView1.SelectedCells(0).ColumnIndex
         Dim val As String = BindingSource1(DataGridView1.SelectedCells(0).RowIndex)(0)
         Dim lab As String = DataGridView1.Columns(indexCurrentColumn).HeaderText
@@ -255,7 +254,7 @@ Public Class Form1
     End Sub
 
     Private Function IsLeadSelected() As Boolean
-        If DataGridView1.Rows.Count = 0 Then
+        If DataGridView1.Rows.Count = 0 OrElse DataGridView1.SelectedCells.Count = 0 Then
             Return False
         Else
             Dim indexCurrentColumn As Integer = DataGridView1.SelectedCells(0).ColumnIndex
@@ -272,7 +271,8 @@ Public Class Form1
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect
             .MultiSelect = True
             .SelectAll()
-            Clipboard.SetDataObject(DataGridView1.GetClipboardContent())
+            Dim content As DataObject = DataGridView1.GetClipboardContent()
+            If content IsNot Nothing Then Clipboard.SetDataObject(content)
             .ClearSelection()
             .SelectionMode = DataGridViewSelectionMode.CellSelect
             .MultiSelect = False
