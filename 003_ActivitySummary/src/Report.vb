@@ -172,7 +172,7 @@ Public Class Report
     Private Function GetTeamId(ByVal team As String) As String
         If String.IsNullOrEmpty(team) Then Return String.Empty
         ' The first row whose TeamName equals the given name supplies the id.
-        Dim currentTeam As DataRow = CType(Application.CustomTables, DataSet).Tables.Item("Teams").Select.First(Function(dr) dr("TeamName") = team)
+        Dim currentTeam As DataRow = CType(Application.CustomTables, DataSet).Tables.Item("Teams").Select.FirstOrDefault(Function(dr) dr("TeamName") = team)
         If currentTeam Is Nothing Then Return String.Empty
         Return currentTeam("TeamId").ToString
     End Function
@@ -182,7 +182,11 @@ Public Class Report
         endDate = en
         ' Only rows are cleared. The columns built in the constructor stay.
         dtResults.Clear()
-        GetRawData()
+        Try
+            GetRawData()
+        Catch
+            Return
+        End Try
         Try
             ' GetRawData resets the cursor in its Finally, so the wait cursor is set again for
             ' the counting loop.
@@ -340,6 +344,7 @@ Public Class Report
 
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            Throw
         Finally
             Cursor.Current = Cursors.Default
         End Try
@@ -374,22 +379,22 @@ Public Class Report
     End Function
 
     Private Function GetLeads(ByVal user As String) As Integer
-        dvLeads.RowFilter = String.Format("Username1='{0}'", user)
+        dvLeads.RowFilter = String.Format("Username1='{0}'", user.Replace("'", "''"))
         Return dvLeads.Count
     End Function
 
     Private Function GetCVsReceived(user As String, shortUser As String) As Integer
-        dvJournal.RowFilter = String.Format("Username='{0}' AND Event=3", user)
+        dvJournal.RowFilter = String.Format("Username='{0}' AND Event=3", user.Replace("'", "''"))
         Return dvJournal.Count
     End Function
 
     Private Function GetSpecs(user As String, shortUser As String) As Integer
-        dvJournal.RowFilter = String.Format("Username='{0}' AND Event=52", user)
+        dvJournal.RowFilter = String.Format("Username='{0}' AND Event=52", user.Replace("'", "''"))
         Return dvJournal.Count
     End Function
 
     Private Function GetCVSpecs(user As String, shortUser As String) As Integer
-        dvJournal.RowFilter = String.Format("Username='{0}' AND Event=9", user)
+        dvJournal.RowFilter = String.Format("Username='{0}' AND Event=9", user.Replace("'", "''"))
         Return dvJournal.Count
     End Function
 
@@ -398,19 +403,19 @@ Public Class Report
     ''' registered in range but dated outside it is not counted.
     ''' </summary>
     Private Function GetMeetingsCount(col As String, user As String) As Integer
-        dvDiary.RowFilter = String.Format("Username='{0}' AND {1} >='{2}T00:00:00' AND {1} <= '{3}T23:59:59'", user, col, startDate.ToString("yyyy-MM-dd"), endDate.ToString("yyyy-MM-dd"))
+        dvDiary.RowFilter = String.Format("Username='{0}' AND {1} >='{2}T00:00:00' AND {1} <= '{3}T23:59:59'", user.Replace("'", "''"), col, startDate.ToString("yyyy-MM-dd"), endDate.ToString("yyyy-MM-dd"))
         Return dvDiary.Count
     End Function
     Private Function GetInterviewsCount(col As String, user As String) As Integer
-        dvInterviews.RowFilter = String.Format("Username ='{0}' AND {1} >='{2}T00:00:00' AND {1} <= '{3}T23:59:59'", user, col, startDate.ToString("yyyy-MM-dd"), endDate.ToString("yyyy-MM-dd"))
+        dvInterviews.RowFilter = String.Format("Username ='{0}' AND {1} >='{2}T00:00:00' AND {1} <= '{3}T23:59:59'", user.Replace("'", "''"), col, startDate.ToString("yyyy-MM-dd"), endDate.ToString("yyyy-MM-dd"))
         Return dvInterviews.Count
     End Function
     Private Function GetPlacementsCount(user As String) As Integer
-        dvPlacements.RowFilter = String.Format("Username='{0}'", user)
+        dvPlacements.RowFilter = String.Format("Username='{0}'", user.Replace("'", "''"))
         Return dvPlacements.Count
     End Function
     Private Function GetVacancies(user As String) As Integer
-        dvVacancies.RowFilter = String.Format("Username ='{0}'", user)
+        dvVacancies.RowFilter = String.Format("Username ='{0}'", user.Replace("'", "''"))
         Return dvVacancies.Count
     End Function
 
@@ -420,12 +425,12 @@ Public Class Report
     End Function
 
     Private Function GetEmailsCount(user As String) As Integer
-        dvJournal.RowFilter = String.Format("(Event=4 or Event=33) AND Username ='{0}'", user)
+        dvJournal.RowFilter = String.Format("(Event=4 or Event=33) AND Username ='{0}'", user.Replace("'", "''"))
         Return dvJournal.Count
     End Function
 
     Private Function GetShortListed(user As String) As Integer
-        dvShortListed.RowFilter = String.Format("Username='{0}'", user)
+        dvShortListed.RowFilter = String.Format("Username='{0}'", user.Replace("'", "''"))
         Return dvShortListed.Count
     End Function
 End Class
