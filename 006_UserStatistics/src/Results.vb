@@ -118,7 +118,7 @@ Public Class Results
         Try
             team = ""
             If TeamName <> "" Then
-                Dim rows = RSObjectModel.Application.CustomTables.Tables("Teams").Select($"TeamName = '{TeamName}'")
+                Dim rows = RSObjectModel.Application.CustomTables.Tables("Teams").Select($"TeamName = '{TeamName.Replace("'", "''")}'")
                 If rows.Length = 0 Then
                     ' An unknown team exits before dtResults.Clear, so the grid keeps the previous
                     ' results. The Finally block still restores the cursor.
@@ -145,7 +145,7 @@ Public Class Results
             ' filtered from them in memory.
             GetRawData()
             For Each drv As DataRowView In users
-                uName = drv("Username").ToString
+                uName = drv("Username").ToString.Replace("'", "''")
                 Dim userRow As DataRow = dtResults.NewRow
                 ProgressBar.PerformStep()
                 ' The table column is named "UserName". DataTable falls back to a case-insensitive
@@ -588,10 +588,9 @@ Public Class Results
                     ' starts with "T", and any other value hides it. A line without exactly one
                     ' comma is skipped.
                     If cols(1).ToString.StartsWith("T") Then showCol = True
-                    ' Every name in the file becomes a dictionary key, and every key is applied to
-                    ' DataGridView1.Columns below. The names must therefore match grid column
-                    ' names.
-                    columnsSelected(cols(0)) = showCol
+                    ' Every name in the file that matches a grid column becomes a dictionary key,
+                    ' and every key is applied to DataGridView1.Columns below.
+                    If DataGridView1.Columns.Contains(cols(0)) Then columnsSelected(cols(0)) = showCol
                 End If
                 line = sr.ReadLine
             End While
