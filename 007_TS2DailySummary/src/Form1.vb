@@ -111,7 +111,7 @@ Public Class Form1
 
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
-            Return Nothing
+            Return New List(Of String)
         Finally
             Windows.Forms.Cursor.Current = Cursors.Default
         End Try
@@ -180,7 +180,9 @@ Public Class Form1
     End Sub
 
     Private Sub Button8_Activate(sender As Object, e As EventArgs) Handles Button8.Activate
-        Clipboard.SetDataObject(DataGridView1.GetClipboardContent)
+        Dim content As DataObject = DataGridView1.GetClipboardContent
+        If content Is Nothing Then Return
+        Clipboard.SetDataObject(content)
         DataGridView1.ClearSelection()
         MessageBox.Show("Selected data copied to Clipboard - paste into Excel")
     End Sub
