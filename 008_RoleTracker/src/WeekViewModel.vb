@@ -47,18 +47,14 @@ Public Class WeekViewModel
         Try
             Cursor.Current = Cursors.WaitCursor
 
-            ' The base record is re-read only when the Id changes. Calling again with the same Id
-            ' but new dates refreshes only the figures below.
-            If Not String.Equals(Id, vacancyId) Then
-                GetBasicVacancy(Id)
+            ' The base record is re-read only when the Id changes or none is loaded. Calling again
+            ' with the same Id but new dates refreshes only the figures below.
+            If Not String.Equals(Id, vacancyId) OrElse vacancyObj Is Nothing Then
+                If GetBasicVacancy(Id) Is Nothing Then Return Nothing
             End If
             ' These calls must follow GetBasicVacancy, since they write into vacancyObj and filter
             ' on vacancyId.
-            GetCandidateStatusMetrics()
-            GetListCounts()
-            PotentialCandidates()
-            GetInterviews()
-            GetLeadsCount()
+            If GetCandidateStatusMetrics() Is Nothing OrElse GetListCounts() Is Nothing OrElse PotentialCandidates() Is Nothing OrElse GetInterviews() Is Nothing OrElse GetLeadsCount() Is Nothing Then Return Nothing
 
             Return vacancyObj
 
@@ -77,10 +73,10 @@ Public Class WeekViewModel
         Try
             Cursor.Current = Cursors.WaitCursor
             vacancyId = Id
+            vacancyObj = Nothing
 
             Dim ds As DataTable = RSObjectModel.Application.DataService.DataServer.SQLQuery(sQuery)
-            ' When no vacancy row matches, Nothing is returned and the previously loaded
-            ' vacancyObj is left as it was.
+            ' When no vacancy row matches, Nothing is returned and no vacancyObj is held.
             If ds.Rows.Count = 0 Then Return Nothing
 
             Dim row = ds.Rows(0)
@@ -154,15 +150,18 @@ Public Class WeekViewModel
             ' TOP 1 with EventDate DESC takes the latest recorded list size inside the range. The
             ' Event filter is appended before ORDER BY so the SQL stays valid.
             Dim ds As DataTable = RSObjectModel.Application.DataService.DataServer.SQLQuery(sQuery & " AND Event=56 Order By EventDate DESC")   'Shortlist
-            ' The count is assigned only when a journal row exists in the range. Otherwise the
-            ' earlier value stays.
+            ' The count is taken from a journal row in the range. Otherwise it is zero.
             If ds.Rows.Count > 0 Then
                 vacancyObj.ShortlistCount = CInt(ds.Rows(0)(0))
+            Else
+                vacancyObj.ShortlistCount = 0
             End If
 
             ds = RSObjectModel.Application.DataService.DataServer.SQLQuery(sQuery & " AND Event=57 Order By EventDate DESC")   'Long List
             If ds.Rows.Count > 0 Then
                 vacancyObj.LonglistCount = CInt(ds.Rows(0)(0))
+            Else
+                vacancyObj.LonglistCount = 0
             End If
             ds.Dispose()
 
