@@ -129,9 +129,9 @@ Public Class Form1
 
     Private Sub ShowResults()
 
-        ' A range whose start equals its end also exits without querying, so a single-day range
-        ' never shows results.
-        If startDate >= endDate Then
+        ' A range whose start is after its end exits without querying. A single-day range still
+        ' runs, because the query covers whole days.
+        If startDate > endDate Then
             Exit Sub
         End If
 
