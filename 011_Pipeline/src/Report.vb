@@ -75,6 +75,8 @@ Public Class Report
             If HasSignedOffCol Then
                 If HasDateClosed Then
                     dt = DataService.DataServer.SQLQuery(String.Format(noTeamsQuerySignedOff, FromPropertyDate, startDateString, endDateString))
+                Else
+                    dt = DataService.DataServer.SQLQuery(String.Format(noTeamsQuerySignedOff.Replace(",DateClosed", ""), FromPropertyDate, startDateString, endDateString))
                 End If
             Else
                 If HasDateClosed Then
@@ -105,6 +107,7 @@ Public Class Report
             GetInterviewTotals()
             GetCVTotals()
             GetOffersTotal()
+            GetPlacements()
             SetHighlightColour()
 
         Catch ex As Exception
@@ -190,7 +193,7 @@ Public Class Report
             dtOffers.Clear()
             dtOffers.Dispose()
         Catch ex As Exception
-
+            MessageBox.Show("Cannot read Offer data")
         End Try
     End Sub
     Private Sub GetCVTotals()
