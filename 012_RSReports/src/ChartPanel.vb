@@ -335,8 +335,9 @@ Public Class ChartPanel
 
     Public Sub Chart()
 
-        ' Tests the view under whatever RowFilter it last had. Graphics must already exist, from
+        ' Tests the view with its RowFilter cleared. Graphics must already exist, from
         ' ShowChart or OnShowChart.
+        dvGraph.RowFilter = ""
         If dvGraph.Count = 0 Then Exit Sub
         Graphics.Clear(Color.DimGray)
         Dim drow As DataRowView
@@ -346,7 +347,9 @@ Public Class ChartPanel
             If pageNumber = highestPageNo Then
                 RaiseEvent LastPage(pageNumber)
             End If
-            Graphics.DrawRectangle(New System.Drawing.Pen(Color.White), 70, 30, iWidth - 100, iHeight - 60)
+            Using framePen As New System.Drawing.Pen(Color.White)
+                Graphics.DrawRectangle(framePen, 70, 30, iWidth - 100, iHeight - 60)
+            End Using
             iChartWidth = iWidth - 330
 
             Try
@@ -381,17 +384,21 @@ Public Class ChartPanel
                         ' for drawn bars, so zero values leave no gap.
                         Dim x1 As Single = 70 + iBarWidth + ((iBarWidth + iBarGap) * count)
                         ' Bars stand on the frame's bottom edge, at y = iHeight - 30.
-                        Graphics.DrawRectangle(New System.Drawing.Pen(Color.DimGray), x1, 30 + (iHeight - 60) - drow("ScaledValue"), iBarWidth, drow("ScaledValue") - 1)
+                        Using barPen As New System.Drawing.Pen(Color.DimGray), barBrush As New System.Drawing.SolidBrush(BarColours(drow("BarColourIndex")))
+                            Graphics.DrawRectangle(barPen, x1, 30 + (iHeight - 60) - drow("ScaledValue"), iBarWidth, drow("ScaledValue") - 1)
 
-                        Graphics.FillRectangle(New System.Drawing.SolidBrush(BarColours(drow("BarColourIndex"))), x1, 30 + (iHeight - 60) - drow("ScaledValue"), iBarWidth, drow("ScaledValue") - 1)
+                            Graphics.FillRectangle(barBrush, x1, 30 + (iHeight - 60) - drow("ScaledValue"), iBarWidth, drow("ScaledValue") - 1)
+                        End Using
                         ' X1 and X2 are stored for the MouseDown hit test.
                         drow("X1") = x1
                         drow("X2") = x1 + iBarWidth
                         drow.EndEdit()
                         'dont want to show duplicate entries. use arraylist to keep track
                         If drow("AddToIndex") And Not listBarColours.Contains(drow("BarColourIndex")) Then
-                            Graphics.DrawRectangle(New System.Drawing.Pen(Color.DimGray), iWidth - 210, 40 + (nextFreeInList * 20), 12, 12)
-                            Graphics.FillRectangle(New System.Drawing.SolidBrush(BarColours(drow("BarColourIndex"))), iWidth - 210, 40 + (nextFreeInList * 20), 12, 12)
+                            Using legendPen As New System.Drawing.Pen(Color.DimGray), legendBrush As New System.Drawing.SolidBrush(BarColours(drow("BarColourIndex")))
+                                Graphics.DrawRectangle(legendPen, iWidth - 210, 40 + (nextFreeInList * 20), 12, 12)
+                                Graphics.FillRectangle(legendBrush, iWidth - 210, 40 + (nextFreeInList * 20), 12, 12)
+                            End Using
                             Graphics.DrawString(drow("Text").ToString, grFont8, grBrush, iWidth - 195, 40 + (nextFreeInList * 20))
                             nextFreeInList += 1
                             listBarColours.Add(drow("BarColourIndex"))
@@ -498,7 +505,7 @@ Public Class ChartPanel
             Dim row As DataRow
 
             For Each row In dtGraph.Rows
-                If row("Value") > 0 Then
+                If row("Value") > 0 AndAlso row("PageNo").Equals(pageNumber) Then
                     If row("X1") Is Nothing Then Exit Sub
                     ' Only the horizontal position is tested, against bars from the last draw.
                     If e.X >= row("X1") And e.X <= row("X2") Then
