@@ -16,8 +16,8 @@ Public Class GetData
     Public Function GetUserData(st As Date, en As Date) As DataTable
         ' SQL Server reads this year-month-day layout with literal T the same whatever its
         ' date-format setting.
-        Dim start As String = st.ToString("yyyy-MM-ddT00:00:00")
-        Dim nd As String = en.ToString("yyyy-MM-ddT23:59:59")
+        Dim start As String = st.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture)
+        Dim nd As String = en.ToString("yyyy-MM-ddT23:59:59", System.Globalization.CultureInfo.InvariantCulture)
         Try
             Cursor.Current = Cursors.WaitCursor
             ' Each union branch takes its own start/end pair, so placeholders run {0} to {17}; a
