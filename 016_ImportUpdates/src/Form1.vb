@@ -62,7 +62,7 @@ Public Class Form1
             strsheetname = InputBox("Enter Sheet Name. It will be Sheet1 unless you have changed it", "", "Sheet1")
             If String.IsNullOrEmpty(strsheetname) Then Return False
 
-            cnExcel = New OleDbConnection(String.Format("provider=Microsoft.Jet.OLEDB.4.0; data source={0}; Extended Properties=""Excel 8.0;IMEX+1;""", filename))
+            cnExcel = New OleDbConnection(String.Format("provider=Microsoft.Jet.OLEDB.4.0; data source={0}; Extended Properties=""Excel 8.0;IMEX=1;""", filename))
 
             Dim selectcmd As String = String.Format("select * from [{0}$]", strsheetname)
             daExcel = New OleDbDataAdapter(selectcmd, cnExcel)
@@ -74,6 +74,7 @@ Public Class Form1
         End Try
 
         Try
+            DataGridView1.DataSource = Nothing
             If dsInput IsNot Nothing Then dsInput.Dispose()
             dsInput = New DataSet
             Cursor.Current = Cursors.WaitCursor
@@ -165,22 +166,23 @@ Public Class Form1
                 MessageBox.Show("FirstName is not in the input data")
                 Return Nothing
             End If
-            If CheckBox2.Checked = True Then
-                If Not dsInput.Tables(0).Columns.Contains("LastName") Then
-                    MessageBox.Show("LastName is not in the input data")
-                    Return Nothing
-                End If
-            ElseIf CheckBox3.Checked = True Then
-                If Not dsInput.Tables(0).Columns.Contains("Company") Then
-                    MessageBox.Show("Company is not in the input data")
-                    Return Nothing
-                End If
-                If CheckBox4.Checked = True Then
-                    If Not dsInput.Tables(0).Columns.Contains("Email") Then
-                        MessageBox.Show("Email is not in the input data")
-                        Return Nothing
-                    End If
-                End If
+        End If
+        If CheckBox2.Checked = True Then
+            If Not dsInput.Tables(0).Columns.Contains("LastName") Then
+                MessageBox.Show("LastName is not in the input data")
+                Return Nothing
+            End If
+        End If
+        If CheckBox3.Checked = True Then
+            If Not dsInput.Tables(0).Columns.Contains("Company") Then
+                MessageBox.Show("Company is not in the input data")
+                Return Nothing
+            End If
+        End If
+        If CheckBox4.Checked = True Then
+            If Not dsInput.Tables(0).Columns.Contains("Email") Then
+                MessageBox.Show("Email is not in the input data")
+                Return Nothing
             End If
         End If
         lookupItems = New List(Of String)
@@ -216,7 +218,8 @@ Public Class Form1
                 Next
                 'remove last comma
                 Dim i As Integer = sb.ToString.LastIndexOf(",")
-                If i >= 0 Then sb.Remove(i, 1)
+                If i < 0 Then Continue For
+                sb.Remove(i, 1)
                 sb.Append(" Where ContactId = '" & dr("ContactId").ToString & "'")
                 RSObjectModel.Application.DataService.Datasave.SQLNonQuery(sb.ToString)
             Next
@@ -234,9 +237,11 @@ Public Class Form1
     End Sub
 
     Private Sub DataGridView1_RowPostPaint(sender As Object, e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles DataGridView1.RowPostPaint
-        If Not String.IsNullOrEmpty(dsInput.Tables(0).Rows(e.RowIndex).Item("ContactId").ToString) Then
-            Dim indicatorBrush As New SolidBrush(Color.LawnGreen)
-            e.Graphics.FillEllipse(indicatorBrush, e.RowBounds.Location.X + 20, e.RowBounds.Y + 4, 10, 10)
+        Dim drv As DataRowView = TryCast(DataGridView1.Rows(e.RowIndex).DataBoundItem, DataRowView)
+        If drv IsNot Nothing AndAlso Not String.IsNullOrEmpty(drv.Item("ContactId").ToString) Then
+            Using indicatorBrush As New SolidBrush(Color.LawnGreen)
+                e.Graphics.FillEllipse(indicatorBrush, e.RowBounds.Location.X + 20, e.RowBounds.Y + 4, 10, 10)
+            End Using
         End If
     End Sub
 End Class
