@@ -154,8 +154,8 @@ Public Class Form1
         Dim totalMultiples As Integer = 0
 
         Dim multiples as Integer
-        ' The grid is not refreshed for each added row. ResumeBinding runs only if no exception
-        ' occurs before it.
+        ' The grid is not refreshed for each added row. If an exception occurs before
+        ' ResumeBinding, Finally resumes binding.
         BindingSource1.SuspendBinding
         Cursor.Current = Cursors.WaitCursor
         Try
@@ -197,7 +197,7 @@ Public Class Form1
                 ' zero, so those totals don't change.
                 If Not ( CInt(row("Status"))=1 AndAlso (CInt(dr("CVs Sent"))=0 And CInt(dr("1stInterviews"))=0 and CInt(dr("Offers"))=0 and CInt(dr("Placements"))=0 )) Then
                     totalMultiples += multiples
-                    If CInt(dr("CVs Sent"))=0 Then
+                    If CInt(dr("CVs Sent"))=0 Or multiples=0 Then
                         ' Ratio columns are String, so a ratio is stored as "F1" text, such as 7
                         ' CVs over 2 multiples giving "3.5". A zero numerator or divisor stores
                         ' 0.0 instead of dividing. In a String column that value becomes "0".
@@ -298,6 +298,9 @@ Public Class Form1
         Catch ex as Exception
             MessageBox.Show(ex.ToString)
         Finally
+            If BindingSource1.IsBindingSuspended Then
+                BindingSource1.ResumeBinding
+            End If
             Cursor.Current = Cursors.Default
         End Try
 
