@@ -146,8 +146,7 @@ Public Class KPIReport
 
     ''' <summary>
     ''' Loads each source once for the date range. Every per-user count afterwards is a RowFilter on
-    ''' these views, not another query. A failure is shown in a message box and not rethrown, so
-    ''' RunKPIReport carries on with whatever the views then hold.
+    ''' these views, not another query. A failure is rethrown, so RunKPIReport stops and shows it.
     ''' </summary>
     Private Sub GetRawData()
         Try
@@ -206,7 +205,7 @@ Public Class KPIReport
             dvDiary = New DataView(dtDiary)
 
         Catch ex As Exception
-            MessageBox.Show(ex.ToString())
+            Throw
         Finally
             Cursor.Current = Cursors.Default
         End Try
@@ -480,7 +479,7 @@ Public Class KPIReport
                             ' The filter must be set before GetCallsCount and GetCallsDuration.
                             ' They ignore their user argument and sum whatever rows BindingSource3
                             ' currently exposes.
-                            Me.BindingSource3.Filter = String.Format("Username = '{0}'", username)
+                            Me.BindingSource3.Filter = String.Format("Username = '{0}'", Replace(username, "'", "''"))
                             row.Item("CallsCount") = GetCallsCount(username)
                             totRow.Item("CallsCount") += CType(row.Item("CallsCount"), Integer)
                             row.Item("CallsDuration") = GetCallsDuration(username)
@@ -656,24 +655,24 @@ Public Class KPIReport
     End Function
 
     Private Function GetDALDARACount(ByVal user As String) As Integer
-        dvVacancies.RowFilter = String.Format("Username ='{0}' AND PermanentJob='DALDARA Contingent'", user)
+        dvVacancies.RowFilter = String.Format("Username ='{0}' AND PermanentJob='DALDARA Contingent'", Replace(user, "'", "''"))
         Return dvVacancies.Count
     End Function
 
     Private Function GetCJRCount(ByVal user As String) As Integer
         ' This is a prefix match, so any PermanentJob starting with CJR counts. The other three
         ' designator counts need an exact value.
-        dvVacancies.RowFilter = String.Format("Username ='{0}' AND PermanentJob like'CJR%'", user)
+        dvVacancies.RowFilter = String.Format("Username ='{0}' AND PermanentJob like'CJR%'", Replace(user, "'", "''"))
         Return dvVacancies.Count
     End Function
 
     Private Function GetQualifiedCount(ByVal user As String) As Integer
-        dvVacancies.RowFilter = String.Format("Username ='{0}' AND PermanentJob='Qualified Contingent'", user)
+        dvVacancies.RowFilter = String.Format("Username ='{0}' AND PermanentJob='Qualified Contingent'", Replace(user, "'", "''"))
         Return dvVacancies.Count
     End Function
 
     Private Function GetRetainedCount(ByVal user As String) As Integer
-        dvVacancies.RowFilter = String.Format("Username ='{0}' AND PermanentJob='Retained Assignment'", user)
+        dvVacancies.RowFilter = String.Format("Username ='{0}' AND PermanentJob='Retained Assignment'", Replace(user, "'", "''"))
         Return dvVacancies.Count
     End Function
 
@@ -682,72 +681,72 @@ Public Class KPIReport
     ''' count must be read before the next call on the same view.
     ''' </summary>
     Private Function GetEmailsCount(ByVal user As String) As Integer
-        dvJournal.RowFilter = String.Format("Event=4 AND Username ='{0}'", user)
+        dvJournal.RowFilter = String.Format("Event=4 AND Username ='{0}'", Replace(user, "'", "''"))
         Return dvJournal.Count
     End Function
 
     Private Function GetMeetingsCount(ByVal col As String, ByVal user As String) As Integer
-        dvDiary.RowFilter = String.Format("Username='{0}' AND {1} >='{2}T00:00:00' AND {1} <= '{3}T23:59:59'", user, col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
+        dvDiary.RowFilter = String.Format("Username='{0}' AND {1} >='{2}T00:00:00' AND {1} <= '{3}T23:59:59'", Replace(user, "'", "''"), col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
         Return dvDiary.Count
     End Function
 
     Private Function GetCVsToDatabase(ByVal user As String) As Integer
-        dvJournal.RowFilter = String.Format("Event=2 AND Username ='{0}'", user)
+        dvJournal.RowFilter = String.Format("Event=2 AND Username ='{0}'", Replace(user, "'", "''"))
         Return dvJournal.Count
     End Function
 
     Private Function GetCVsAssigned(ByVal user As String) As Integer
-        dvJournal.RowFilter = String.Format("Event=3 AND Username ='{0}'", user)
+        dvJournal.RowFilter = String.Format("Event=3 AND Username ='{0}'", Replace(user, "'", "''"))
         Return dvJournal.Count
     End Function
 
     Private Function GetClientCount(ByVal user As String) As Integer
-        dvContacts.RowFilter = String.Format("Descriptor=1 AND Username ='{0}'", user)
+        dvContacts.RowFilter = String.Format("Descriptor=1 AND Username ='{0}'", Replace(user, "'", "''"))
         Return dvContacts.Count
     End Function
 
     Private Function GetCandidateCount(ByVal user As String) As Integer
-        dvContacts.RowFilter = String.Format("Descriptor=2 AND Username ='{0}'", user)
+        dvContacts.RowFilter = String.Format("Descriptor=2 AND Username ='{0}'", Replace(user, "'", "''"))
         Return dvContacts.Count
     End Function
 
     Private Function GetCompanyCount(ByVal user As String) As Integer
-        dvCompanies.RowFilter = String.Format("Owner ='{0}'", user)
+        dvCompanies.RowFilter = String.Format("Owner ='{0}'", Replace(user, "'", "''"))
         Return dvCompanies.Count
     End Function
 
     Private Function GetVacancyCount(ByVal user As String) As Integer
-        dvVacancies.RowFilter = String.Format("Username ='{0}'", user)
+        dvVacancies.RowFilter = String.Format("Username ='{0}'", Replace(user, "'", "''"))
         Return dvVacancies.Count
     End Function
 
     Private Function GetInterviewsCount(ByVal col As String, ByVal user As String) As Integer
-        dvInterviews.RowFilter = String.Format("Username ='{0}' AND {1} >='{2}T00:00:00' AND {1} <= '{3}T23:59:59'", user, col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
+        dvInterviews.RowFilter = String.Format("Username ='{0}' AND {1} >='{2}T00:00:00' AND {1} <= '{3}T23:59:59'", Replace(user, "'", "''"), col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
         Return dvInterviews.Count
     End Function
 
     Private Function GetFirstInterviews(ByVal user As String) As Integer
-        dvInterviews.RowFilter = String.Format("InterviewNo=1 AND Username ='{0}' AND InterviewDate >='{1}T00:00:00' AND InterviewDate<= '{2}T23:59:59'", user, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
+        dvInterviews.RowFilter = String.Format("InterviewNo=1 AND Username ='{0}' AND InterviewDate >='{1}T00:00:00' AND InterviewDate<= '{2}T23:59:59'", Replace(user, "'", "''"), Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
         Return dvInterviews.Count
     End Function
 
     Private Function GetFirstInterviewsReg(ByVal user As String) As Integer
-        dvInterviews.RowFilter = String.Format("InterviewNo=1 AND Username ='{0}' AND RegDate >='{1}T00:00:00' AND RegDate<= '{2}T23:59:59'", user, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
+        dvInterviews.RowFilter = String.Format("InterviewNo=1 AND Username ='{0}' AND RegDate >='{1}T00:00:00' AND RegDate<= '{2}T23:59:59'", Replace(user, "'", "''"), Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
         Return dvInterviews.Count
     End Function
 
     Private Function GetFinalInterviewsCount(ByVal user As String) As Integer
-        dvInterviews.RowFilter = String.Format("IsFinalInterview='True' AND Username ='{0}' AND InterviewDate >='{1}T00:00:00' AND InterviewDate<= '{2}T23:59:59'", user, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
+        dvInterviews.RowFilter = String.Format("IsFinalInterview='True' AND Username ='{0}' AND InterviewDate >='{1}T00:00:00' AND InterviewDate<= '{2}T23:59:59'", Replace(user, "'", "''"), Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
         Return dvInterviews.Count
     End Function
 
     Private Function GetCVSentCount(ByVal user As String, ByVal journalEvent As Integer) As Integer
-        dvJournal.RowFilter = String.Format("Event={1} AND Username ='{0}'", user, journalEvent)
+        dvJournal.RowFilter = String.Format("Event={1} AND Username ='{0}'", Replace(user, "'", "''"), journalEvent)
         Return dvJournal.Count
     End Function
 
     Private Function GetPlacementsCount(ByVal user As String) As Integer
-        dvPlacements.RowFilter = String.Format("Username='{0}'", user)
+        dvPlacements.RowFilter = String.Format("Username='{0}'", Replace(user, "'", "''"))
         Return dvPlacements.Count
     End Function
 
@@ -771,14 +770,14 @@ Public Class KPIReport
     End Function
 
     Private Function GetManagedVacanciesCount(ByVal user As String) As Integer
-        dvJournal.RowFilter = String.Format("Event=32 AND Username ='{0}'", user)
+        dvJournal.RowFilter = String.Format("Event=32 AND Username ='{0}'", Replace(user, "'", "''"))
         Return dvJournal.Count
     End Function
 
     Private Function GetUnManagedVacanciesCount(ByVal user As String) As Integer
         ' A vacancy counts as a lead when SignedOff is False or null, so rows never flagged are
         ' included.
-        dvVacancies.RowFilter = String.Format("Username='{0}' AND (SignedOff = 'False' OR SignedOff Is null)", user)
+        dvVacancies.RowFilter = String.Format("Username='{0}' AND (SignedOff = 'False' OR SignedOff Is null)", Replace(user, "'", "''"))
         Return dvVacancies.Count
     End Function
 
@@ -786,7 +785,7 @@ Public Class KPIReport
         ' LogItems are keyed by short user name, so the Username is mapped through shortUsers. A
         ' Username missing from the Users table throws here, and the catch in RunKPIReport reports
         ' it. Tag is compared as a quoted literal.
-        dvLogs.RowFilter = String.Format("Shortuser='{0}' AND Icon=14 AND Tag='{1}'", shortUsers(user), tag.ToString())
+        dvLogs.RowFilter = String.Format("Shortuser='{0}' AND Icon=14 AND Tag='{1}'", Replace(shortUsers(user), "'", "''"), tag.ToString())
         Return dvLogs.Count
     End Function
 
@@ -1088,7 +1087,7 @@ Public Class KPIReport
 
             If dtResults.Columns(colIndex).ColumnName = "Username" Then
                 Exit Sub
-            ElseIf colIndex = 0 Then
+            ElseIf colIndex = 0 OrElse rowIndex < 0 Then
                 Exit Sub
             ElseIf DataGridView1.Rows(rowIndex).Cells(colIndex).Value = 0 Then
                 Exit Sub
