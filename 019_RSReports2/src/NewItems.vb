@@ -144,7 +144,7 @@ Public Class NewItems
             dvDiary = New DataView(dtDiary)
 
         Catch ex As Exception
-            MessageBox.Show(ex.ToString)
+            Throw
         Finally
             Cursor.Current = Cursors.Default
         End Try
@@ -317,22 +317,22 @@ Public Class NewItems
         Dim col As String = "Descriptor"
         ' The shared views keep the last RowFilter set. Each count function sets its own filter
         ' before reading Count, so call order does not matter.
-        dvContacts.RowFilter = String.Format("{0}=1 AND Username ='{1}'", col, user)
+        dvContacts.RowFilter = String.Format("{0}=1 AND Username ='{1}'", col, EscapeSql(user))
         Return dvContacts.Count
     End Function
     Private Function GetCandidateCount(ByVal user As String) As Integer
         Dim col As String = "Descriptor"
-        dvContacts.RowFilter = String.Format("{0}=2 AND Username ='{1}'", col, user)
+        dvContacts.RowFilter = String.Format("{0}=2 AND Username ='{1}'", col, EscapeSql(user))
         Return dvContacts.Count
     End Function
     Private Function GetCompanyCount(ByVal user As String) As Integer
         Dim col As String = "Owner"
-        dvCompanies.RowFilter = String.Format("{0} ='{1}'", col, user)
+        dvCompanies.RowFilter = String.Format("{0} ='{1}'", col, EscapeSql(user))
         Return dvCompanies.Count
     End Function
     Private Function GetVacancyCount(ByVal user As String) As Integer
         Dim col As String = "Username"
-        dvVacancies.RowFilter = String.Format("{0} ='{1}'", col, user)
+        dvVacancies.RowFilter = String.Format("{0} ='{1}'", col, EscapeSql(user))
         Return dvVacancies.Count
     End Function
     Private Function GetInterviewsCount(ByVal user As String) As Integer
@@ -340,36 +340,36 @@ Public Class NewItems
         ' The raw interview rows match either InterviewDate or RegDate in the range. Only those
         ' registered in the range are counted. For example, an interview registered before
         ' StartDate but held inside the range is fetched but not counted.
-        dvInterviews.RowFilter = String.Format("{0} ='{1}' AND {2} >='{3}T00:00:00' AND {2} <= '{4}T23:59:59'", "Username", user, col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
+        dvInterviews.RowFilter = String.Format("{0} ='{1}' AND {2} >='{3}T00:00:00' AND {2} <= '{4}T23:59:59'", "Username", EscapeSql(user), col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
         Return dvInterviews.Count
     End Function
     Private Function GetCVSentCountUnMan(ByVal user As String) As Integer
         Dim evno As Integer = 9
-        dvJournal.RowFilter = String.Format("{0}={1} AND {2} ='{3}'", "Event", evno, "Username", user)
+        dvJournal.RowFilter = String.Format("{0}={1} AND {2} ='{3}'", "Event", evno, "Username", EscapeSql(user))
         Return dvJournal.Count
     End Function
     Private Function GetCVSentCountMan(ByVal user As String) As Integer
         Dim evno As Integer = 27
-        dvJournal.RowFilter = String.Format("{0}={1} AND {2} ='{3}'", "Event", evno, "Username", user)
+        dvJournal.RowFilter = String.Format("{0}={1} AND {2} ='{3}'", "Event", evno, "Username", EscapeSql(user))
         Return dvJournal.Count
     End Function
 
     Private Function GetPlacementsCount(ByVal user As String) As Integer
-        dvPlacements.RowFilter = String.Format("{0}='{1}'", "Username", user)
+        dvPlacements.RowFilter = String.Format("{0}='{1}'", "Username", EscapeSql(user))
         Return dvPlacements.Count
     End Function
     Private Function GetMeetingsCount(ByVal user As String) As Integer
         Dim col As String = "RegDate"
         ' This narrows the wider raw diary rows in the same way: only entries with RegDate in the
         ' range count, and Descriptor=1 keeps only client contacts.
-        dvDiary.RowFilter = String.Format("{0}=1 AND {1}='{2}' AND {3} >='{4}T00:00:00' AND {3} <= '{5}T23:59:59'", "Descriptor", "Username", user, col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
+        dvDiary.RowFilter = String.Format("{0}=1 AND {1}='{2}' AND {3} >='{4}T00:00:00' AND {3} <= '{5}T23:59:59'", "Descriptor", "Username", EscapeSql(user), col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
         Return dvDiary.Count
     End Function
     Private Function GetSalesCallsOutcomes(ByVal user As String, ByVal tag As Integer) As Integer
 
         ' LogItems are keyed by ShortUser, so the username is mapped through shortUsers. Icon=14
         ' matches sqlSalesCallsLogs, so this count agrees with the detail list.
-        dvLogs.RowFilter = String.Format("{0}='{1}' AND {2}=14 AND {3}={4}", "Shortuser", shortUsers(user), "Icon", "Tag", tag.ToString)
+        dvLogs.RowFilter = String.Format("{0}='{1}' AND {2}=14 AND {3}={4}", "Shortuser", EscapeSql(shortUsers(user)), "Icon", "Tag", tag.ToString)
         Return dvLogs.Count
     End Function
     Private Sub CreateDataTable()
@@ -504,7 +504,7 @@ Public Class NewItems
 
 
         ' Column 0 is the consultant name, which has no detail list.
-        If e.ColumnIndex = 0 Then
+        If e.ColumnIndex = 0 OrElse e.RowIndex < 0 Then
             Exit Sub
         Else
             ShowDetails(e.ColumnIndex, e.RowIndex)
