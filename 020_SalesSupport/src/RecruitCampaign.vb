@@ -160,7 +160,7 @@ Public Class RecruitCampaign
                 campaignObj.PromCV = PromCV(dr)
                 campaignObj.LiveCVs = LiveCVs(dr)
                 campaignObj.Interviews = Interviews(dr)
-                campaignObj.SalaryMax = CInt(dr("Salary1"))
+                campaignObj.SalaryMax = If(dr.IsNull("Salary1"), "", CInt(dr("Salary1")).ToString)
                 campaignObj.SubSector = ""
                 campaignObj.LastUpdate = LastUpdate(dr)
                 campaignObj.JobStatus = dr("JobStatus").ToString
@@ -220,7 +220,7 @@ Public Class RecruitCampaign
         Dim jobNumber As String = dr("JobNumber").ToString
         '
         dvShortlist.RowFilter = String.Format("JobNumber='{0}'", jobNumber)
-        Dim latestUpdate As Date = dr("LastUpdate")
+        Dim latestUpdate As Date = If(dr.IsNull("LastUpdate"), Date.MinValue, CDate(dr("LastUpdate")))
         '
         If dvShortlist.Count = 0 Then
             LastUpdate = latestUpdate
@@ -228,7 +228,7 @@ Public Class RecruitCampaign
         End If
         '
         For Each rowView As DataRowView In dvShortlist
-            If CDate(rowView("LastUpdate")) > latestUpdate Then
+            If Not rowView.Row.IsNull("LastUpdate") AndAlso CDate(rowView("LastUpdate")) > latestUpdate Then
                 latestUpdate = CDate(rowView("LastUpdate"))
             End If
 
@@ -318,7 +318,7 @@ Public Class RecruitCampaign
             dt = Nothing
             '
         Catch ex As Exception
-            MessageBox.Show(ex.ToString)
+            Throw
         Finally
             ' The cursor is reset here so that it returns to normal on both success and failure.
             Windows.Forms.Cursor.Current = Cursors.Default
@@ -335,7 +335,8 @@ Public Class RecruitCampaign
     ''' GetClipboardContent returns Nothing.
     ''' </summary>
     Public Sub ToClipboard()
-        Clipboard.SetDataObject(DataGridView1.GetClipboardContent())
+        Dim content As DataObject = DataGridView1.GetClipboardContent()
+        If content IsNot Nothing Then Clipboard.SetDataObject(content)
         DataGridView1.ClearSelection()
     End Sub
 
