@@ -334,6 +334,7 @@ Public Class KPIReport
         ' No user in the join means no one has a team, so every active user goes into "All
         ' Consultants".
         If TeamUserList.Count() = 0 Then 'All Users Unassigned to a team
+            If Not TeamsList.Contains("All Consultants") Then TeamsList.Add("All Consultants")
             For Each dr1 In dtUsers.Rows
                 'Skip any suspended users: The suspend table may not be there and so the suspended column will not be there.
                 If (Not dtUsers.Columns.Contains("Suspended")) OrElse (dr1.IsNull("Suspended")) OrElse (Not CBool(dr1("Suspended"))) Then
