@@ -50,7 +50,12 @@ Public Class Form1
         ' The name in the combo must match a Users row. Select returns an array, and (0) needs at
         ' least one match. SqlEscape is needed here because the filter uses the same
         ' quoted-literal syntax as the SQL strings.
-        Dim UserRow As DataRow = RSObjectModel.Application.CustomTables.Tables("Users").Select(String.Format("Username = '{0}'", SqlEscape(userName)))(0)
+        Dim userRows() As DataRow = RSObjectModel.Application.CustomTables.Tables("Users").Select(String.Format("Username = '{0}'", SqlEscape(userName)))
+        If userRows.Length = 0 Then
+            MessageBox.Show("Please select a Consultant")
+            Exit Sub
+        End If
+        Dim UserRow As DataRow = userRows(0)
         ' shortUser is needed only by the LogItems-based sections further down.
         shortUser = UserRow("ShortUser").ToString
 
@@ -64,6 +69,7 @@ Public Class Form1
 
         ' ExcelOutput writes userName and both dates into row 1, so it must run after they are set
         ' and checked. Invalid input exits before any Excel instance is started.
+        Dim originalCulture As System.Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Dim osheet As Excel.Worksheet = ExcelOutput()
 
         Try
@@ -106,6 +112,7 @@ Public Class Form1
             MessageBox.Show(ex.ToString)
         Finally
             Cursor.Current = Cursors.Default
+            Threading.Thread.CurrentThread.CurrentCulture = originalCulture
         End Try
 
     End Sub
@@ -458,7 +465,7 @@ Public Class Form1
         Dim sql As String = "SELECT Contacts.DisplayName, Contacts.Company, Contacts.ContactStatus, " & _
                             "Contacts.ContactSource, (Select Count(*) From SkillInstances Where SkillInstances.ObjectId=Contacts.ContactId) as SkillsCount, " & _
                              "Contacts.LastName FROM Attachments INNER JOIN Contacts ON Attachments.Id = Contacts.ContactId " & _
-                             " Where Username= '{0}' AND AttachmentType=4 AND DateAttached>'{1}' AND DateAttached<='{2}T23:59:59' " & _
+                             " Where Username= '{0}' AND AttachmentType=4 AND DateAttached>='{1}' AND DateAttached<='{2}T23:59:59' " & _
                              "Order By Contacts.LastName"
 
         row = row + 2
@@ -549,7 +556,7 @@ Public Class Form1
                             "Contacts.CurrentSalary as Salary, (Select Count(*) From SkillInstances Where SkillInstances.ObjectId=Contacts.ContactId) as SkillsCount, " & _
                             "Contacts.LastName " & _
                             " FROM DiaryTable INNER JOIN Contacts ON DiaryTable.ContactId = Contacts.ContactId " & _
-                            "WHERE Contacts.Descriptor=2 AND (DiaryTable.Icon = 2) AND (DiaryTable.Type = 10) AND (DiaryTable.Username = '{0}') AND (DiaryTable.ItemDate > '{1}') " & _
+                            "WHERE Contacts.Descriptor=2 AND (DiaryTable.Icon = 2) AND (DiaryTable.Type = 10) AND (DiaryTable.Username = '{0}') AND (DiaryTable.ItemDate >= '{1}') " & _
                             "AND (DiaryTable.ItemDate <= '{2}T23:59:59') Order By Contacts.LastName"
 
         row = row + 2
