@@ -109,11 +109,10 @@ Public Class Form1
             Cursor.Current = Cursors.WaitCursor
             Dim dt As DataTable = RSObjectModel.Application.DataService.DataServer.SQLQuery(
                             String.Format(sql, startDate.ToString("yyyy-MM-dd"), endDate.ToString("yyyy-MM-dd")))
-            ' With no interviews in the period the run stops here, so the query for candidates
-            ' without interviews is not run either.
+            ' With no interviews in the period a message is shown, and the run goes on to the query
+            ' for candidates without interviews.
             If dt.Rows.Count = 0 Then
                 MessageBox.Show("There are no interviews in this period")
-                Exit Sub
             End If
 
             Dim si As SummaryItem = Nothing
@@ -226,7 +225,7 @@ Public Class Form1
         Try
             Dim si As New SummaryItem With {.ContactId = dr("ContactId").ToString, .Username = dr("Username").ToString,
                                             .Candidate = dr("CandidateName").ToString,
-                                            .FirstInterviews = 1, .Team = String.Empty}
+                                            .FirstInterviews = If(dr.IsNull("InterviewNo") OrElse CInt(dr("InterviewNo")) = 1, 1, 0), .Team = String.Empty}
             If dr.IsNull("DateCVSent") = True Then
                 si.DateCVSent = DateTime.MinValue
             Else
