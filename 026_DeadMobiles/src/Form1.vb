@@ -156,11 +156,11 @@ Public Class Form1
             Cursor.Current = Cursors.WaitCursor
             Application.DataService.Datasave.SQLNonQuery(sql)
             CreateLog(item.ContactId, item.Status)
+            count += 1
 
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         Finally
-            count += 1
             Cursor.Current = Cursors.Default
         End Try
     End Sub
