@@ -137,9 +137,8 @@ Public Class Form1
 
             If d IsNot Nothing Then
                 Clipboard.SetDataObject(d)
+                MessageBox.Show("Copied to Clipboard - please paste into Excel")
             End If
-
-            MessageBox.Show("Copied to Clipboard - please paste into Excel")
         End If
     End Sub
 
@@ -177,7 +176,7 @@ Public Class Form1
 
     Private Sub BarEditItem1_EditValueChanged(sender As Object, e As EventArgs) Handles BarEditItem1.EditValueChanged
         ' Picking a consultant unticks All Consultants so the two controls do not disagree.
-        BarCheckItem1.Checked = False
+        If Not String.IsNullOrEmpty(CStr(BarEditItem1.EditValue)) Then BarCheckItem1.Checked = False
         consultant = CStr(BarEditItem1.EditValue)
         BindingSource1.Filter = SetFilter()
     End Sub
