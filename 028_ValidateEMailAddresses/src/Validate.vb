@@ -108,7 +108,7 @@ Public Class Validate
                 .Visible = True
                 .Minimum = 0
                 .Maximum = dtContacts.Rows.Count
-                .Value = 1
+                .Value = 0
                 .Step = 1
             End With
             DataGridView2.Rows(2).SetValues(New Object() {"Total Contacts Scanned", dtContacts.Rows.Count.ToString})
