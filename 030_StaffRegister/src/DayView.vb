@@ -223,21 +223,26 @@ Public Class DayView
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
 
         BindingSource1.EndEdit()
+        Dim startDay As Date = currentDay
         currentDay = currentDay.AddDays(1)
 
         While (currentDay.Date.DayOfWeek = DayOfWeek.Saturday Or currentDay.Date.DayOfWeek = DayOfWeek.Sunday) And show7Days = False
             currentDay = currentDay.AddDays(1)
-            ' Skipping a weekend would land after today. Stepping back two days undoes the skip
-            ' and the shown day stays the same. For example, if today is Saturday, going forward
-            ' from Friday reaches Sunday, and Sunday minus 2 days is Friday again.
+            ' Skipping a weekend would land after today. Returning to the starting day undoes the
+            ' skip and the shown day stays the same. For example, if today is Saturday, going
+            ' forward from Friday reaches Sunday, and the view returns to Friday again.
             If currentDay.Date > Date.Today.Date Then
-                currentDay = currentDay.Date.AddDays(-2)
+                currentDay = startDay
                 Button2.Enabled = False
                 Exit Sub
             End If
         End While
 
         BindingSource1.Filter = String.Format("ItemDate >= '{0}T00:00:00' AND ItemDate <= '{0}T23:59:59'", currentDay.ToString("yyyy-MM-dd"))
+
+        If BindingSource1.Count = 0 Then
+            CreateRecords()
+        End If
 
         TextBox1.Text = currentDay.ToString("dddd dd MMM yyyy")
 
@@ -386,10 +391,12 @@ Public Class DayView
         ws.ShowDialog()
 
         If ws.DialogResult = Windows.Forms.DialogResult.Cancel Then
+            ws.Dispose()
             Exit Sub
         End If
 
         currentDay = ws.dateSelected
+        ws.Dispose()
 
         BindingSource1.Filter = String.Format("ItemDate >= '{0}T00:00:00' AND ItemDate <= '{0}T23:59:59'", currentDay.ToString("yyyy-MM-dd"))
 
