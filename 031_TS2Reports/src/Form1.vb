@@ -13,7 +13,7 @@ Public Class Form1
     Dim user As String = "%"
     ''' <summary>
     ''' Report codes used by Select All and To Clipboard: -1 none shown, 0 PerfSummary, 1 Bookings,
-    ''' 2 Trials, 3 Placements, 4 NewBookings.
+    ''' 2 Trials, 3 Placements, 4 NewBookings, 5 ResourcersPerf.
     ''' </summary>
     Dim currentForm As Integer = -1
     ''' <summary>
@@ -117,7 +117,7 @@ Public Class Form1
 
         Resourcers.Show()
         Resourcers.BringToFront()
-        currentForm = 0
+        currentForm = 5
         Resourcers.Run(startDate, endDate, selectedTeam, DataModel1)
     End Sub
 
@@ -171,6 +171,8 @@ Public Class Form1
                 Placements1.SelectAll()
             Case 4
                 NewBookings1.SelectAll()
+            Case 5
+                Resourcers.SelectAll()
             Case Else
 
         End Select
@@ -188,6 +190,8 @@ Public Class Form1
                 Placements1.CopyToClipboard()
             Case 4
                 NewBookings1.CopyToClipboard()
+            Case 5
+                Resourcers.CopyToClipboard()
             Case Else
 
         End Select
