@@ -296,7 +296,9 @@ Public Class PerfSummary
     Public Sub CopyToClipboard()
         ' Copies only the cells currently selected. SelectAll can be called first to take the
         ' whole grid.
-        Clipboard.SetDataObject(DataGridView1.GetClipboardContent())
+        Dim content As DataObject = DataGridView1.GetClipboardContent()
+        If content Is Nothing Then Return
+        Clipboard.SetDataObject(content)
         DataGridView1.ClearSelection()
         MessageBox.Show("Selected data copied to Clipboard - paste into Excel")
     End Sub
