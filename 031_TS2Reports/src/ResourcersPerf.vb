@@ -261,21 +261,6 @@ Public Class ResourcersPerf
                     marginAdjustedAverage += row.MADays
                 End If
             Next
-            performanceList(0).Days = performanceList(0).Days / 2
-            performanceList(0).Primary = performanceList(0).Primary / 2
-            performanceList(0).Secondary = performanceList(0).Secondary / 2
-            performanceList(0).SEN = performanceList(0).SEN / 2
-            performanceList(0).Other = performanceList(0).Other / 2
-
-            performanceList(0).Daily = performanceList(0).Daily / 2
-            performanceList(0).Cover = performanceList(0).Cover / 2
-            performanceList(0).AMPM = performanceList(0).AMPM / 2
-            performanceList(0).Paid = performanceList(0).Paid / 2
-            performanceList(0).Free = performanceList(0).Free / 2
-            performanceList(0).PermEquiv = performanceList(0).PermEquiv / 2
-
-
-            performanceList(0).MADays = performanceList(0).MADays / 2
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         End Try
@@ -360,7 +345,9 @@ Public Class ResourcersPerf
     End Sub
 
     Public Sub CopyToClipboard()
-        Clipboard.SetDataObject(DataGridView1.GetClipboardContent)
+        Dim content = DataGridView1.GetClipboardContent
+        If content Is Nothing Then Return
+        Clipboard.SetDataObject(content)
         DataGridView1.ClearSelection()
         MessageBox.Show("Selected data copied to Clipboard - paste into Excel")
     End Sub
