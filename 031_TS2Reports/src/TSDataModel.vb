@@ -181,7 +181,7 @@ Public Class TSDataModel
                                     If dr.IsNull("CurrentWeekend") Then
                                         b.Extended = DateTime.MinValue
                                     Else
-                                        b.Extended = dr("endDate")
+                                        b.Extended = dr("CurrentWeekend")
                                     End If
                                     b.RegDate = dr("RegDate")
                                     bookingsList1.Add(b)
@@ -401,7 +401,7 @@ Public Class TSDataModel
                             Case 1 'in contract
                                 b.TotalDays = b.TotalDays + daysAllocated
                                 'for dates only
-                                If CType(av("StartDate"), Date) >= StartDate And CType(av("EndDate"), Date) <= EndDate Then
+                                If av.IsNull("EndDate") = False AndAlso CType(av("StartDate"), Date) >= StartDate AndAlso CType(av("EndDate"), Date) <= EndDate Then
                                     b.Days = b.Days + daysAllocated
                                 End If
                             ' Weekend records are walked one calendar day at a time, end date
