@@ -157,6 +157,8 @@ Public Class Form1
     Private Sub BarButtonItem2_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem2.ItemClick
         buttonTag = BarButtonItem2.Tag
 
+        cannotDelete = False
+
         declinedOrDeleted = False
 
         BindingSource1.RemoveFilter()
@@ -226,6 +228,8 @@ Public Class Form1
 
     Private Sub BarButtonItem3_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem3.ItemClick
         buttonTag = 3
+
+        cannotDelete = False
 
         declinedOrDeleted = False
 
@@ -733,19 +737,21 @@ Public Class Form1
             Exit Sub
         End If
 
-        Dim rowIndex As Integer = DataGridView1.SelectedRows(0).Index
+        For Each gridRow As DataGridViewRow In Me.DataGridView1.SelectedRows
+            Dim rowIndex As Integer = gridRow.Index
 
-        If Not Application.DataService.Datasave.SQLNonQuery(String.Format("Update Contacts Set GDPRStatus='{0}' Where ContactId='{1}'", sender.text.ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("ContactId").ToString.Replace("'", "''"))) Then
-            MessageBox.Show("There was an error updating the status")
-            Exit Sub
-        End If
+            If Not Application.DataService.Datasave.SQLNonQuery(String.Format("Update Contacts Set GDPRStatus='{0}' Where ContactId='{1}'", sender.text.ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("ContactId").ToString.Replace("'", "''"))) Then
+                MessageBox.Show("There was an error updating the status")
+                Exit Sub
+            End If
 
-        Dim Key As String = Application.Factory.GetStringKey
+            Dim Key As String = Application.Factory.GetStringKey
 
-        If Not Application.DataService.Datasave.SQLNonQuery(String.Format(journalCmd, Key, Date.Now.ToString("yyyy-MM-ddTHH:mm:00"), Application.LoginName.Replace("'", "''"), sender.text.ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("ContactId").ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("Name").ToString.Replace("'", "''"))) Then
-            MessageBox.Show("There was an error updating the status")
-            Exit Sub
-        End If
+            If Not Application.DataService.Datasave.SQLNonQuery(String.Format(journalCmd, Key, Date.Now.ToString("yyyy-MM-ddTHH:mm:00"), Application.LoginName.Replace("'", "''"), sender.text.ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("ContactId").ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("Name").ToString.Replace("'", "''"))) Then
+                MessageBox.Show("There was an error updating the status")
+                Exit Sub
+            End If
+        Next
 
         If buttonTag = 3 Then
             BarButtonItem3.PerformClick()
