@@ -4,6 +4,7 @@ Public Class Form1
     Dim sqlMMCheck As String = "select TABLE_NAME from INFORMATION_SCHEMA.TABLES where TABLE_NAME='MarketMap'"
     Dim filterSettings As New Dictionary(Of String, String)
     Dim sortedColIndex As Integer = -1
+    Dim marketMapMissing As Boolean = False
 
     Public Sub New()
         InitializeComponent()
@@ -11,13 +12,17 @@ Public Class Form1
         Dim dt As DataTable = RSObjectModel.Application.DataService.DataServer.SQLQuery(sqlMMCheck)
         If dt.Rows.Count = 0 Then
             MessageBox.Show("Your database does not have the MarketMap table present")
-            Me.Close()
+            marketMapMissing = True
             Exit Sub
         End If
         dt.Dispose()
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
+        If marketMapMissing Then
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
+            Exit Sub
+        End If
         ' Attached in code rather than with Handles so that RemoveHandler and AddHandler can
         ' suspend it.
         AddHandler TreeView1.AfterCheck, AddressOf TreeView1_AfterCheck
@@ -37,7 +42,9 @@ Public Class Form1
     End Sub
 
     Private Sub RefreshList()
-        BindingSource1.DataSource = GetData()
+        Dim data As DataTable = GetData()
+        If data Is Nothing Then Exit Sub
+        BindingSource1.DataSource = data
 
         DataGridView1.DataSource = BindingSource1
         With DataGridView1
@@ -254,7 +261,10 @@ Public Class Form1
                     Case Else
 
 
-                        filterSettings.Remove(name)
+                        Dim key As String = name
+                        If String.Equals("Coverage (Core)", name) Then key = "Coverage"
+                        If String.Equals("Coverage (Other)", name) Then key = "Coverage2"
+                        filterSettings.Remove(key)
                         e.Node.Nodes.Clear()
                 End Select
 
@@ -269,7 +279,7 @@ Public Class Form1
                         SetList(e.Node.Parent.Tag.ToString, name)
                     ' A group header checked on its own records nothing; only a checked child adds
                     ' a filter.
-                    Case "Assessed", "Hire Authority", "Contract"
+                    Case "Assessed", "Hire Authority", "Contract", "FitForAPM", "BuyingTemp", "Hot Prospect Period"
 
                     Case "Clients"
                         ' Clients maps to Descriptor 1 and Candidates to 2, the values the filter
@@ -434,7 +444,7 @@ Public Class Form1
         ' ".
         Dim index As Integer = sb.ToString.LastIndexOf("AND")
         BindingSource1.RemoveFilter()
-        BindingSource1.Filter = sb.ToString.Substring(0, index)
+        BindingSource1.Filter = sb.ToString.Substring(0, Math.Max(index, 0))
         RSObjectModel.Application.ShowStatus(Me, BindingSource1.Filter)
         HideFilter()
 
