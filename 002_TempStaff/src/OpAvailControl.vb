@@ -19,7 +19,7 @@ Public Class OpAvailControl
     ''' {0} is the week ending and {1} the week start. A row is kept if it started by the end of the
     ''' week and has not ended before the week starts; a null or 2000-01-01 end counts as open.
     ''' </summary>
-    Private getAvailability As String = "Select Distinct* From Availability Where (StartDate <= '{0}')" & _
+    Private getAvailability As String = "Select Distinct* From Availability Where (StartDate <= '{0}T23:59:59')" & _
                                     " AND (EndDate = '2000-01-01' OR EndDate is Null OR EndDate >= '{1}')"
 
     ''' <summary>
