@@ -271,7 +271,7 @@ Public Class Availability2
             ' {1} fills DateAvailable, StartDate and EndDate, so the new booking row covers
             ' exactly one day.
             Dim ins As String = "Insert Into Availability (AvailabilityId, DateAvailable, Designator, ContactId, OperativeId, StartDate,EndDate,AllocatedTo, ContractId, CompanyId) Values('{0}', '{1}','Booked','{2}','{2}','{1}','{1}',2,'{3}','{4}')"
-            Application.DataService.Datasave.SQLNonQuery(String.Format(ins, SqlEscape(id), endDate.ToString("yyyy-MM-ddT00:00:00"), SqlEscape(contactId), SqlEscape(contractId), SqlEscape(companyId)))
+            Application.DataService.Datasave.SQLNonQuery(String.Format(ins, SqlEscape(id), endDate.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture), SqlEscape(contactId), SqlEscape(contractId), SqlEscape(companyId)))
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         Finally
@@ -554,7 +554,7 @@ Public Class Availability2
         Dim ins As String = "Insert Into Availability (AvailabilityId, DateAvailable, Designator, ContactId, OperativeId, StartDate,EndDate,AllocatedTo) Values('{0}', '{1}','{2}','{3}','{3}','{1}','{1}',0)"
         ' The insert runs even when a delete above failed, because DeleteAvailabilityRecord shows
         ' its error and returns.
-        Application.DataService.Datasave.SQLNonQuery(String.Format(ins, SqlEscape(id), dt.ToString("yyyy-MM-ddT00:00:00"), SqlEscape(text), SqlEscape(contactId)))
+        Application.DataService.Datasave.SQLNonQuery(String.Format(ins, SqlEscape(id), dt.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture), SqlEscape(text), SqlEscape(contactId)))
         Dim newAssignment As New Assignment
         newAssignment.Assignation = text
         newAssignment.AvailabilityId = id
@@ -695,7 +695,7 @@ Public Class Availability2
         ' both DateAvailable and EndDate.
         Dim insSql As String = "Insert Into Availability (AvailabilityId, DateAvailable, Designator, ContactId, OperativeId, StartDate,EndDate,AllocatedTo, ContractId, CompanyId) Values('{0}', '{1}','Booked','{2}','{2}','{5}','{1}',2,'{3}','{4}')"
         Application.DataService.Datasave.SQLNonQuery(String.Format(insSql,
-                                                    SqlEscape(id), endDate.ToString("yyyy-MM-ddT00:00:00"),
+                                                    SqlEscape(id), endDate.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture),
                                                     SqlEscape(contactId),
                                                     SqlEscape(assigned.ContractId),
                                                     SqlEscape(assigned.CompanyId),

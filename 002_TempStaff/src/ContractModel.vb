@@ -303,8 +303,8 @@ Public Class ContractModel
 
 
             RSObjectModel.Application.DataService.Datasave.SQLNonQuery(
-                 String.Format(sql2, id, booking1.StartDate.ToString("yyyy-MM-ddT00:00:00"),
-                booking1.EndDate.ToString("yyyy-MM-ddT00:00:00"), SqlText(booking1.OperativeId), SqlText(booking1.ContractId), SqlText(booking1.CompanyId)))
+                 String.Format(sql2, id, booking1.StartDate.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture),
+                booking1.EndDate.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture), SqlText(booking1.OperativeId), SqlText(booking1.ContractId), SqlText(booking1.CompanyId)))
 
 
         Catch ex As Exception
@@ -510,7 +510,7 @@ Public Class ContractModel
             ' One log entry takes three rows: the LogItem, its LogData text, and a LogDataIndex
             ' row joining the two. HasLogData is formatted as the text True.
             RSObjectModel.Application.DataService.Datasave.SQLNonQuery(String.Format("Insert Into LogItems (LogItemId, ItemId, LogDate, Subject, Type, ShortUser, Icon, HasLogData) Values('{0}', '{1}', '{2}', N'{3}', 5, '{4}', 4, '{5}')",
-                                                                                        code, SqlText(operativeId), Date.Now.ToString("yyyy-MM-ddTHH:mm:00"), SqlText("Booking confirmation with " & company & " sent by SMS"),
+                                                                                        code, SqlText(operativeId), Date.Now.ToString("yyyy-MM-ddTHH:mm:00", System.Globalization.CultureInfo.InvariantCulture), SqlText("Booking confirmation with " & company & " sent by SMS"),
                                                                                         RSObjectModel.Application.ShortUser, True))
 
             Dim id As String = RSObjectModel.Application.Factory.GetStringKey
@@ -531,7 +531,7 @@ Public Class ContractModel
         ' This entry has no LogData rows, so HasLogData is False. The dates are written in the
         ' current culture's default format.
         RSObjectModel.Application.DataService.Datasave.SQLNonQuery(String.Format("Insert Into LogItems (LogItemId, ItemId, LogDate, Subject, Type, ShortUser, Icon, HasLogData) Values('{0}', '{1}', '{2}', N'{3}', 5, '{4}', 4, '{5}')",
-                                                                                        code, SqlText(booking.OperativeId), Date.Now.ToString("yyyy-MM-ddTHH:mm:00"), SqlText("Contracted to " & booking.CompanyName &
+                                                                                        code, SqlText(booking.OperativeId), Date.Now.ToString("yyyy-MM-ddTHH:mm:00", System.Globalization.CultureInfo.InvariantCulture), SqlText("Contracted to " & booking.CompanyName &
                                                                                         " as " & booking.Description & ". Starting " & booking.StartDate & " ending " & booking.EndDate _
                                                                                         & ". Site " & booking.SiteName),
                                                                                         RSObjectModel.Application.ShortUser, False))
@@ -541,7 +541,7 @@ Public Class ContractModel
 
         Dim code As String = RSObjectModel.Application.Factory.GetStringKey
         RSObjectModel.Application.DataService.Datasave.SQLNonQuery(String.Format("Insert Into LogItems (LogItemId, ItemId, LogDate, Subject, Type, ShortUser, Icon, HasLogData) Values('{0}', '{1}', '{2}', N'{3}', 5, '{4}', 4, '{5}')",
-                                                                                        code, SqlText(booking.OperativeId), Date.Now.ToString("yyyy-MM-ddTHH:mm:00"), SqlText("Contract End date changed at " & booking.CompanyName &
+                                                                                        code, SqlText(booking.OperativeId), Date.Now.ToString("yyyy-MM-ddTHH:mm:00", System.Globalization.CultureInfo.InvariantCulture), SqlText("Contract End date changed at " & booking.CompanyName &
                                                                                         " as " & booking.Description & ". Now ending " & booking.EndDate _
                                                                                         & ". Site " & booking.SiteName),
                                                                                         RSObjectModel.Application.ShortUser, False))

@@ -344,8 +344,8 @@ Public Class Details
 
       ' Here the times are part of the format strings instead of the SQL text, giving the same
       ' whole-day range.
-      Dim stdate As String = startDate.ToString("yyyy-MM-ddT00:00:00")
-      Dim endate As String = endDate.ToString("yyyy-MM-ddT23:59:59")
+      Dim stdate As String = startDate.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture)
+      Dim endate As String = endDate.ToString("yyyy-MM-ddT23:59:59", System.Globalization.CultureInfo.InvariantCulture)
 
       Try
 

@@ -36,8 +36,8 @@ Public Class Form1
     Private Sub Button5_Activate(sender As Object, e As EventArgs) Handles Button5.Activate
 
         ' The whole first day and the whole last day are covered, up to 23:59:59.
-        Dim fDate As String = startDate.ToString("yyyy-MM-ddT00:00:00")
-        Dim tDate As String = endDate.ToString("yyyy-MM-ddT23:59:59")
+        Dim fDate As String = startDate.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture)
+        Dim tDate As String = endDate.ToString("yyyy-MM-ddT23:59:59", System.Globalization.CultureInfo.InvariantCulture)
         ' selectedCompany is a LIKE pattern. Its single quotes are doubled so names with
         ' apostrophes still fit inside the literal.
         Dim sqlStr As String = String.Format("SELECT Contracts2.CompanyName as Company, Contracts2.Description, Contacts.DisplayName as Operative,TimeRegister.StartTime as Date,

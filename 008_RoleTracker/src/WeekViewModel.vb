@@ -16,7 +16,7 @@ Public Class WeekViewModel
         Set(ByVal value As Date)
             startDate1 = value
             ' Start of range is midnight of StartDate, so the whole first day is included.
-            startDateString = startDate1.ToString("yyyy-MM-ddT00:00:00")
+            startDateString = startDate1.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture)
         End Set
         Get
             Return startDate1
@@ -29,7 +29,7 @@ Public Class WeekViewModel
             endDate1 = value
             ' End of range is 23:59:59 of EndDate, so with the inclusive <= the last day counts in
             ' full.
-            endDateString = endDate1.ToString("yyyy-MM-ddT23:59:59")
+            endDateString = endDate1.ToString("yyyy-MM-ddT23:59:59", System.Globalization.CultureInfo.InvariantCulture)
         End Set
         Get
             Return endDate1

@@ -21,8 +21,8 @@ Public Class GetSummary
     Public Function GetUserData(st As Date, en As Date) As DataTable
         Try
             Cursor.Current = Cursors.WaitCursor
-            Dim start As String = st.ToString("yyyy-MM-ddT00:00:00")
-            Dim nd As String = en.ToString("yyyy-MM-ddT23:59:59")
+            Dim start As String = st.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture)
+            Dim nd As String = en.ToString("yyyy-MM-ddT23:59:59", System.Globalization.CultureInfo.InvariantCulture)
             Dim dt As DataTable = Application.DataService.DataServer.SQLQuery(String.Format("Select * from UserActivities where EventDate>='{0}' AND EventDate <= '{1}'", start, nd))
             Return ProcessData(dt)
         Catch ex As Exception

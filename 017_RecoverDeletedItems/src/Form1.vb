@@ -219,7 +219,7 @@ Public Class Form1
             logId = RSObjectModel.Application.Factory.GetStringKey
             ' Seconds are fixed at 00. For example, 14:37:52 is stored as 14:37:00. The T is not a
             ' format specifier, so it appears as a literal.
-            logDate = Date.Now.ToString("yyyy-MM-ddTHH:mm:00")
+            logDate = Date.Now.ToString("yyyy-MM-ddTHH:mm:00", System.Globalization.CultureInfo.InvariantCulture)
             Cursor.Current = Cursors.WaitCursor
 
             strSQL = String.Format("Insert Into LogItems (LogItemId, ItemId, LogDate, Subject, Type, ShortUser, Icon, HasLogData) 

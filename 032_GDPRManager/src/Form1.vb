@@ -747,7 +747,7 @@ Public Class Form1
 
             Dim Key As String = Application.Factory.GetStringKey
 
-            If Not Application.DataService.Datasave.SQLNonQuery(String.Format(journalCmd, Key, Date.Now.ToString("yyyy-MM-ddTHH:mm:00"), Application.LoginName.Replace("'", "''"), sender.text.ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("ContactId").ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("Name").ToString.Replace("'", "''"))) Then
+            If Not Application.DataService.Datasave.SQLNonQuery(String.Format(journalCmd, Key, Date.Now.ToString("yyyy-MM-ddTHH:mm:00", System.Globalization.CultureInfo.InvariantCulture), Application.LoginName.Replace("'", "''"), sender.text.ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("ContactId").ToString.Replace("'", "''"), BindingSource1(rowIndex).Item("Name").ToString.Replace("'", "''"))) Then
                 MessageBox.Show("There was an error updating the status")
                 Exit Sub
             End If
