@@ -253,7 +253,7 @@ Public Class NewItems
         'if not manager then must just be user
         If Not RSObjectModel.Application.Settings.IsManager Then
             If thisteam Is Nothing Then
-                dv.RowFilter = String.Format("Username = '{0}'", RSObjectModel.Application.LoginName)
+                dv.RowFilter = String.Format("Username = '{0}'", EscapeSql(RSObjectModel.Application.LoginName))
             Else
                 dv.RowFilter = String.Format("TeamId = '{0}'", thisteam)
             End If

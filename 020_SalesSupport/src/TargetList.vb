@@ -112,7 +112,7 @@ Public Class TargetList
         If Me.DataGridView1.SelectedRows.Count <> 0 Then
             Dim rowIndex As Integer = Me.DataGridView1.SelectedRows.Item(0).Index
             Dim usr As String = CStr(Me.DataGridView1.Rows(rowIndex).Cells(0).Value)
-            Me.BindingSource2.Filter = String.Format("Username='{0}'", usr)
+            Me.BindingSource2.Filter = String.Format("Username='{0}'", Replace(usr, "'", "''"))
         End If
     End Sub
     Public Sub SelectAll()
