@@ -162,7 +162,8 @@ Public Class DALDARAComms
   End Sub
 
   Public Sub ToClipboard()
-    Clipboard.SetDataObject(DataGridView1.GetClipboardContent())
+    Dim content As DataObject = DataGridView1.GetClipboardContent()
+    If content IsNot Nothing Then Clipboard.SetDataObject(content)
     DataGridView1.ClearSelection()
   End Sub
 

@@ -120,7 +120,8 @@ Public Class TargetList
     End Sub
 
     Public Sub ToClipboard()
-        Clipboard.SetDataObject(DataGridView2.GetClipboardContent())
+        Dim content As DataObject = DataGridView2.GetClipboardContent()
+        If content IsNot Nothing Then Clipboard.SetDataObject(content)
         DataGridView2.ClearSelection()
     End Sub
     ''' <summary>

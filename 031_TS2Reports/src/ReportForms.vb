@@ -38,7 +38,9 @@ Public Class ReportGrid
     End Sub
 
     Public Sub CopyToClipboard()
-        Clipboard.SetDataObject(DataGridView1.GetClipboardContent())
+        Dim content As DataObject = DataGridView1.GetClipboardContent()
+        If content Is Nothing Then Return
+        Clipboard.SetDataObject(content)
         DataGridView1.ClearSelection()
         MessageBox.Show("Selected data copied to Clipboard - paste into Excel")
     End Sub

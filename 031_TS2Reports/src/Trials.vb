@@ -163,7 +163,9 @@ Public Class Trials
 
     Public Sub CopyToClipboard()
         ' Copies only the selected cells, so SelectAll must run first to copy the whole table.
-        Clipboard.SetDataObject(DataGridView1.GetClipboardContent)
+        Dim content = DataGridView1.GetClipboardContent
+        If content Is Nothing Then Return
+        Clipboard.SetDataObject(content)
         DataGridView1.ClearSelection()
         MessageBox.Show("Selected data copied to Clipboard - paste into Excel")
 
