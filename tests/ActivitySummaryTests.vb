@@ -138,15 +138,31 @@ Public Class ActivitySummaryTests
         Dim f = Open()
         Dim copied As String = Nothing
         Run(Sub()
+                Field(f, "BarButtonItem3").PerformClick()
                 Field(f, "BarButtonItem1").PerformClick()
                 Field(f, "BarButtonItem3").PerformClick()
                 copied = Clipboard.GetText()
+                Field(f, "BarButtonItem2").PerformClick()
             End Sub)
         ' Mono's grid puts an empty row-header cell first on each line.
         Dim lines = copied.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.TrimStart(ControlChars.Tab)).ToList
         Assert.StartsWith("Consultant" & vbTab & "Lead" & vbTab & "DTP" & vbTab & "CVsReceived", lines(0))
         Assert.StartsWith("jo" & vbTab & "1" & vbTab, lines(3))
         Assert.Equal("Listing copied to Clipboard - paste into Excel", Messages.Last)
+    End Sub
+
+    <Fact>
+    Public Sub Run_CountsAConsultantWhoseNameHasAnApostrophe()
+        Seed()
+        Db.Exec("UPDATE Users SET Username='jo''e' WHERE Username='jo'")
+        Db.Exec("UPDATE Journal SET Username='jo''e' WHERE Username='jo'")
+        Dim f = Open()
+        Dim shown As List(Of String) = Nothing
+        Run(Sub()
+                Field(f, "BarButtonItem1").PerformClick()
+                shown = Summary(f)
+            End Sub)
+        Assert.Equal({"admin 0 0 0 0 0 0", "bo 0 1 0 0 0 0", "jo'e 0 1 1 0 0 0", "Totals 0 2 1 0 0 0"}, shown)
     End Sub
 
     <Fact>
