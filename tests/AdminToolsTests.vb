@@ -11,6 +11,7 @@ Public Class SkillsConsolidatorTests
         Dim listed As New List(Of String)
         OnDialog(Sub(f)
                      Find(Of Button)(f, "Button2").PerformClick()
+                     Find(Of Button)(f, "Button2").PerformClick()
                      listed.AddRange(Find(Of ListBox)(f, "ListBox1").Items.Cast(Of Object).Select(Function(o) o.ToString))
                      f.Close()
                  End Sub)
@@ -32,6 +33,17 @@ Public Class SkillsConsolidatorTests
         ClickMenu("SkillsConsolidator")
         Assert.Equal("There were no skills requiring consolidation", Messages.Last)
         Assert.Equal(2, Db.Query("SELECT * FROM Skills").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Start_SaysSoWhenTheSkillsTableIsEmpty()
+        Db.Reset("Skills", "SkillInstances")
+        OnDialog(Sub(f)
+                     Find(Of Button)(f, "Button2").PerformClick()
+                     f.Close()
+                 End Sub)
+        ClickMenu("SkillsConsolidator")
+        Assert.Equal("There were no skills requiring consolidation", Messages.Last)
     End Sub
 
     <Fact>
@@ -156,6 +168,19 @@ Public Class ValidateEMailAddressesTests
         Assert.Equal("5", stats("Total Contacts Scanned"))
         Assert.Equal("1", stats("Corrected Email Addresses"))
         Assert.Equal(2, Db.Query("SELECT * FROM LogItems WHERE Subject LIKE 'The E-Mail address % may not be valid.%'").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub Validate_WithNoContactsFinishesTheScan()
+        Db.Reset("Contacts", "LogItems")
+        Dim corrected As Object = Nothing
+        OnDialog(Sub(f)
+                     Find(Of Button)(f, "Button1").PerformClick()
+                     corrected = Find(Of DataGridView)(f, "DataGridView2").Rows(11).Cells(1).Value
+                     Find(Of Button)(f, "Button2").PerformClick()
+                 End Sub)
+        ClickMenu("ValidateEMailAddresses")
+        Assert.Equal("0", corrected)
     End Sub
 End Class
 
