@@ -38,23 +38,32 @@ Public Class CandidateCoverageTests
         Candidates()
         Dim names As List(Of String) = Nothing
         Dim cara As Object() = Nothing
+        Dim later As List(Of String) = Nothing
         Run(Sub()
                 Dim f = Shown()
                 names = Listed(f)
                 Dim r = Find(Of DataGridView)(f, "DataGridView1").Rows(0)
                 cara = {r.Cells("Username").Value, r.Cells("Team").Value, r.Cells("JobTitle").Value, r.Cells("FirstInterviews").Value, r.Cells("SpecCVs").Value,
                         r.Cells("TargetedCVs").Value, r.Cells("DateLastInterview").Value, r.Cells("Placed").Value}
+                ' From 6 March Cara's only interview is her second: Dan 1 first interview, Cara 0.
+                PickDate(#3/6/2024#)
+                Press(f, "Button1")
+                Press(f, "Button3")
+                later = Cells(Find(Of DataGridView)(f, "DataGridView1"), "FirstInterviews")
             End Sub)
         Assert.Equal({"Cara", "Dan", "Eve"}, names)
         Assert.Equal({"ann", "North", "Welder", 1, 2, 1, #3/7/2024 10:00:00 AM#, True}, cara)
+        Assert.Equal({"1", "0"}, later)
     End Sub
 
     <Fact>
     Public Sub ShowReport_SaysSoWhenThePeriodHasNoInterviews()
         Candidates()
         Db.Exec("DELETE FROM Interviews")
-        Run(Sub() Shown())
+        Dim names As List(Of String) = Nothing
+        Run(Sub() names = Listed(Shown()))
         Assert.Equal("There are no interviews in this period", Messages.Last)
+        Assert.Equal({"Eve"}, names)
     End Sub
 
     <Fact>
