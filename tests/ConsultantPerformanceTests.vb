@@ -108,5 +108,19 @@ Public Class ConsultantPerformanceTests
         Assert.Equal({"admin", "bo", "jo"}, names)
         Assert.Equal("End date is before Start date !", Messages.Last)
         Assert.False(IO.File.Exists(SheetFile))
+        Create("nobody", New Date(2024, 3, 1), New Date(2024, 3, 31))
+        Assert.Equal("Please select a Consultant", Messages.Last)
+        Assert.False(IO.File.Exists(SheetFile))
+    End Sub
+
+    <Fact>
+    Public Sub CreateExcelReport_ListsCVsAndCandidateMeetingsAtMidnightOfTheStartDay()
+        Seed()
+        Db.Exec("UPDATE Attachments SET DateAttached='2024-03-04' WHERE AttachmentId='a1'")
+        Db.Exec("UPDATE DiaryTable SET ItemDate='2024-03-04' WHERE DiaryId='d2'")
+        Create("jo", New Date(2024, 3, 4), New Date(2024, 3, 31))
+        Dim rows = Sheet()
+        Assert.Equal("|Cara Cand|Old Co|Web|2|Active", rows(rows.IndexOf("|NEW CVs THIS PERIOD") + 2))
+        Assert.Equal("|Cara Cand|Old Co|Welder|Eng|2|Active|30000.00", rows(rows.IndexOf("|CANDIDATE MEETINGS THIS PERIOD") + 2))
     End Sub
 End Class
