@@ -108,6 +108,20 @@ Public Class KPIRatiosTests
     End Sub
 
     <Fact>
+    Public Sub ShowData_GivesCVsToJobsOfZeroForAVacancyStoredWithNoPositions()
+        Dim f = Shown()
+        Db.Exec("UPDATE Vacancies SET VacanciesCount = 0 WHERE JobNumber = 'v3'")
+        Dim rows As List(Of String) = Nothing
+        Run(Sub()
+                Field(f, "BarButtonItem4").PerformClick()
+                rows = Find(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Vacancy").Value & "|" & r.Cells("CVs:Jobs").Value)).ToList
+            End Sub)
+        CloseTab()
+        Assert.Equal({"Welder|1.0", "Driver|0", "Totals|1.5"}, rows)
+        Assert.Empty(Messages)
+    End Sub
+
+    <Fact>
     Public Sub ShowData_AsksForAConsultantAndPeriodAndSaysSoWhenTheConsultantHasNoVacancies()
         Seed()
         Dim f = Open()
