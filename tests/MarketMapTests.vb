@@ -50,6 +50,18 @@ Public Class MarketMapTests
     End Sub
 
     <Fact>
+    Public Sub Opening_WithoutTheMarketMapTableSaysSo()
+        Db.Exec("RENAME TABLE MarketMap TO MarketMapOff")
+        Try
+            ClickMenu("MarketMap")
+            CloseTab()
+        Finally
+            Db.Exec("RENAME TABLE MarketMapOff TO MarketMap")
+        End Try
+        Assert.Equal("Your database does not have the MarketMap table present", Messages.Last)
+    End Sub
+
+    <Fact>
     Public Sub DoubleClickAndDrop_OpenTheHostMarketMapDialogForThatContact()
         Dim f = Open()
         Run(Sub()
