@@ -36,7 +36,7 @@ Public Class SalesCallsSummaryTests
     <Fact>
     Public Sub SalesCalls_OfTheConsultantChosenOrOfAllInThePeriod()
         Calls()
-        Dim ann, all As List(Of String)
+        Dim ann, all, oneDay As List(Of String)
         Dim label As String = Nothing
         Run(Sub()
                 Dim f = Opened()
@@ -45,10 +45,16 @@ Public Class SalesCallsSummaryTests
                 label = Field(f, "Label1").Text
                 Field(f, "CheckBox1").Checked = True
                 all = Listed(f)
+                PickDate(#3/6/2024#)
+                Press(f, "Button1")
+                PickDate(#3/6/2024#)
+                Press(f, "Button2")
+                oneDay = Listed(f)
             End Sub)
         Assert.Equal({"Cold call", "Hot lead"}, ann)
         Assert.Equal("2 Items.  Double Click to show a Contact's form.", label)
         Assert.Equal({"Own call", "Cold call", "Hot lead", "Hot too"}, all)
+        Assert.Equal({"Cold call", "Hot too"}, oneDay)
     End Sub
 
     <Fact>
