@@ -94,7 +94,8 @@ Public Class SalesSupportTests
         Db.Exec("INSERT INTO Vacancies (JobNumber, Status, JobStatus, Username, Username2, Company, JobTitle, DisplayName, Location, Salary1, RegDate, LastUpdate) VALUES " &
                 "('v1',0,'Open','ann','ann','Acme','Welder','Carl Client','Leeds',30000,'2024-01-01','2024-03-03'), " &
                 "('v2',0,'Active','bob','bob','Bolt','Fitter','Dee Client','York',25000,'2024-01-02','2024-03-03'), " &
-                "('v3',0,'Closed','ann','ann','Acme','Gone','Carl Client','Leeds',1,'2024-01-03','2024-03-03')")
+                "('v3',0,'Closed','ann','ann','Acme','Gone','Carl Client','Leeds',1,'2024-01-03','2024-03-03'), " &
+                "('v4',0,'Open','bob','bob','Cog','Driver','Ed Client','Hull',NULL,'2024-01-04',NULL)")
         Db.Exec("INSERT INTO CandidatesList2 (ShortListId, JobNumber, RegDate, LastUpdate, CVSent, Rejected) VALUES " &
                 "('a1','v1','2024-02-01','2024-03-01',0,NULL), ('a2','v1','2024-02-01','2024-03-09',1,NULL), ('a3','v1','2024-02-01','2024-03-01',1,1)")
         Db.Exec("INSERT INTO Interviews (InterviewId, VacancyId, RegDate) VALUES ('i1','v1','2024-02-05')")
@@ -104,6 +105,7 @@ Public Class SalesSupportTests
         Run(Sub()
                 Dim f = Open()
                 Press(f, "Button1")
+                Press(f, "Button3")
                 Dim r = Report(f, "Campaign")
                 owners = Cells(Find(Of DataGridView)(r, "DataGridView2"), "Owner")
                 Dim grid = Find(Of DataGridView)(r, "DataGridView1")
@@ -215,6 +217,7 @@ Public Class SalesSupportTests
                 Press(f, "Button2")
                 Press(f, "Button3")
                 copied = Clipboard.GetText()
+                Press(f, "Button3")
             End Sub)
         Assert.Contains("Candidate", copied)
         Assert.Contains("Pat Prospect", copied)
