@@ -277,7 +277,7 @@ Public Class ImportUpdatesTests
     <Fact>
     Public Sub FindAndUpdate_WriteTheSheetsColumnsIntoTheContactsFound()
         Db.Reset("Contacts")
-        Db.Exec("INSERT INTO Contacts (ContactId, FirstName, LastName, JobTitle, Email) VALUES ('c1','Ann','Lee','Clerk','a@x.com'), ('c2','Bob','Hay','Cook','b@x.com')")
+        Db.Exec("INSERT INTO Contacts (ContactId, FirstName, LastName, JobTitle, Email) VALUES ('c1','Ann','Lee','Clerk','a@x.com'), ('c2','Bob','Hay','Cook','b@x.com'), ('c3','Cat','Day','Vet','c@x.com')")
         Dim other = Db.Query("SELECT DATABASE()").Rows(0)(0).ToString & "_other"
         Db.Exec("CREATE DATABASE IF NOT EXISTS " & other)
         Db.Exec("CREATE TABLE IF NOT EXISTS " & other & ".Contacts (ContactId VARCHAR(50), Nickname VARCHAR(50))")
@@ -285,6 +285,7 @@ Public Class ImportUpdatesTests
         For Each c In {"FirstName", "LastName", "JobTitle", "Email", "Nickname"}
             sheet.Columns.Add(c)
         Next
+        sheet.Rows.Add("Cat", "Day", "", "", "")
         sheet.Rows.Add("Ann", "Lee", "Manager", "", "Annie")
         sheet.Rows.Add("Bob", "Smith", "Chef", "bob@new.com", "Bobby")
         sheet.Columns.Add("Found", GetType(Boolean), "False")
@@ -307,7 +308,7 @@ Public Class ImportUpdatesTests
         Finally
             Db.Exec("DROP DATABASE " & other)
         End Try
-        Assert.Equal({"c1", ""}, found)
+        Assert.Equal({"c3", "c1", ""}, found)
         Assert.Equal({"Manager", "a@x.com"}, Db.Query("SELECT JobTitle, Email FROM Contacts WHERE ContactId='c1'").Rows(0).ItemArray)
         Assert.Equal("Cook", Db.Query("SELECT JobTitle FROM Contacts WHERE ContactId='c2'").Rows(0)(0))
         Assert.Equal({"Please check the data items for contact lookup", "Contacts with green dots were found in the database." & Environment.NewLine &
