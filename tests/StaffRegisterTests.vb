@@ -49,7 +49,7 @@ Public Class StaffRegisterTests
         Dim before = PreviousWeekday()
         Dim picked = Date.Today.AddDays(-10)
         Db.Exec("INSERT INTO StaffDays (StaffDailyId, UserId, Username, ItemDate, AttendanceStatus) VALUES ('s1','u1','ann',@p0,'Sickness')", before.AddHours(12))
-        Dim back, forward, selected As List(Of String)
+        Dim back, forward, selected, following As List(Of String)
         Dim backDay = ""
         OnDialog(Sub(f)
                      Find(Of Button)(f, "Button1").PerformClick()
@@ -63,6 +63,8 @@ Public Class StaffRegisterTests
                               End Sub)
                      CType(Field(f, "ToolStripButton2"), ToolStripItem).PerformClick()
                      selected = Shown(f)
+                     Find(Of Button)(f, "Button2").PerformClick()
+                     following = Shown(f)
                      Find(Of Button)(f, "Button3").PerformClick()
                  End Sub)
         ClickMenu("StaffRegister")
@@ -70,6 +72,7 @@ Public Class StaffRegisterTests
         Assert.Equal(before.ToString("dddd dd MMM yyyy"), backDay)
         Assert.Equal({"ann|Attended", "bob|Attended"}, forward)
         Assert.Equal({"ann|Attended", "bob|Attended"}, selected)
+        Assert.Equal({"ann|Attended", "bob|Attended"}, following)
         Assert.Equal(2, Saved(picked).Count)
     End Sub
 
