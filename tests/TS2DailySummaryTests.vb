@@ -83,6 +83,7 @@ Public Class TS2DailySummaryTests
         Dim copied As String = Nothing
         Run(Sub()
                 Dim f = WeekEnding()
+                Press(f, "Button8")
                 Press(f, "Button5")
                 Press(f, "Button7")
                 Press(f, "Button8")
