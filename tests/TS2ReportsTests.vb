@@ -60,6 +60,7 @@ Public Class TS2ReportsTests
         Days("c1", "op1", 1, "2024-03-05", "2024-03-05")
         Days("c2", "op2", 1, "2024-03-06", "2024-03-06")
         Days("c3", "op2", 1, "2024-03-06", "2024-03-06")
+        Db.Exec("INSERT INTO Availability (AvailabilityId, ContractId, OperativeId, StartDate, AllocatedTo) VALUES ('0','c2','op2','2024-03-01',1)") ' no EndDate: read first, adds no day
         Dim f = Open()
         Dim rows = Report(f, "BarButtonItem3", "Alpha")
         CloseTab()
@@ -96,10 +97,20 @@ Public Class TS2ReportsTests
         Booking("c2", "bo", "op2", "co1", "Daily", 200, 100)
         Days("c1", "op1", 1, "2024-03-04", "2024-03-04")
         Days("c2", "op2", 1, "2024-03-04", "2024-03-04")
-        Dim rows = Report(Open(), "BarButtonItem8")
+        Dim f = Open()
+        Dim rows = Report(f, "BarButtonItem8")
+        Dim copied As String = Nothing
+        Run(Sub()
+                Field(f, "BarButtonItem6").PerformClick()
+                Field(f, "BarButtonItem7").PerformClick()
+                copied = Clipboard.GetText()
+                Field(f, "BarButtonItem7").PerformClick() ' nothing selected now
+            End Sub)
         CloseTab()
         Assert.Equal({"res1"}, rows.Select(Function(r) r("Consultant")))
         Assert.Equal(40D, CDec(rows(0)("Margin")))
+        Assert.Equal(1D, CDec(rows(0)("Days")))
+        Assert.Contains("res1", copied)
     End Sub
 
     <Fact>
@@ -171,6 +182,7 @@ Public Class TS2ReportsTests
                 Field(f, "BarButtonItem6").PerformClick()
                 Field(f, "BarButtonItem7").PerformClick()
                 copied = Clipboard.GetText()
+                Field(f, "BarButtonItem7").PerformClick() ' nothing selected now
             End Sub)
         CloseTab()
         Assert.Contains("Operative", copied)
