@@ -64,6 +64,8 @@ Public Class TempStaffTests
         Dim main = Open()
         Dim titles As New List(Of String)
         Run(Sub() titles.AddRange(Find(Of TabControl)(main, "Tabs").TabPages.Cast(Of TabPage).Select(Function(p) p.Text)))
+        ' No placement runs this week: a double-click on the empty Placements grid does nothing.
+        Run(Sub() Raise(Find(Of DataGridView)(View(main, "Placements"), "DataGridView1"), "OnDoubleClick", EventArgs.Empty))
         CloseTab()
         Assert.Equal({"Week View", "Availability"}, titles.Take(2))
         Assert.Empty(Messages)
@@ -462,6 +464,9 @@ Public Class TempStaffTests
                 "VALUES ('c0','Old Ltd','op1','admin','Cook',@p0,@p1,1,1,1,1,1,1,0,0)",
                 Monday.AddDays(-60), Monday.AddDays(-30))
         Db.Exec("INSERT INTO RateInstances VALUES ('ri0','c0','r1','op1','2000-01-01','2030-01-01')")
+        Db.Exec("INSERT INTO Contracts2 (ContractId, CompanyName, OperativeId, Username, Description, StartDate, EndDate, PayPlan, WorkMon, WorkTue, WorkWed, WorkThu, WorkFri, WorkSat, WorkSun) " &
+                "VALUES ('c2','Null Ltd','op1','admin','Cook',@p0,NULL,1,1,1,1,1,1,0,0)", Monday.AddDays(-3))
+        Db.Exec("INSERT INTO RateInstances VALUES ('ri2','c2','r1','op1','2000-01-01','2030-01-01')")
         Dim main = Open()
         Dim rows As New List(Of String)
         Run(Sub()
@@ -471,7 +476,7 @@ Public Class TempStaffTests
                 Next
             End Sub)
         CloseTab()
-        Assert.Equal({"Acme Ltd|Ann Temp|Standard|" & 10D.ToString("c") & "|Open Ended"}, rows)
+        Assert.Equal({"Null Ltd|Ann Temp|Standard|" & 10D.ToString("c") & "|Open Ended", "Acme Ltd|Ann Temp|Standard|" & 10D.ToString("c") & "|Open Ended"}, rows)
     End Sub
 
     ''' <summary>Drops a contact on the pending list as the host's drag does ("0,contactId").</summary>
@@ -572,6 +577,16 @@ Public Class TempStaffTests
                      IO.File.ReadAllLines(sage).Skip(1))
         Assert.Contains("admin,Ann Temp,Nurse,Acme Ltd,Carl Client,,1.50,15.00,10.00,15.0000,22.50", IO.File.ReadAllText(sheet))
         Assert.Equal("Sage file is in Documents: " & IO.Path.GetFileName(sage), Messages.Single)
+        ' A name holding a comma stays one SERVICE_TEXT field.
+        Db.Exec("UPDATE Contacts SET DisplayName = 'Temp, Ann' WHERE ContactId = 'op1'")
+        main = Open()
+        Run(Sub()
+                Find(Of TabControl)(main, "Tabs").SelectedIndex = 4
+                Field(View(main, "Accounts"), "ToolStripButton2").PerformClick()
+            End Sub)
+        CloseTab()
+        Assert.Equal("ACME01,1," & Date.Today.ToString("dd/MM/yyyy") & ",IS,""w/c " & Monday.ToString("dd-MM-yyyy") & " - Temp, Ann"",15.00,1.50,RS Approved,,,4000,,,,Theatres0002",
+                     IO.File.ReadAllLines(sage)(1))
     End Sub
 
     <Fact>
