@@ -181,7 +181,7 @@ Public Class ReportsTests
         Run(Sub()
                 Dim watch As New Timer With {.Interval = 100}
                 AddHandler watch.Tick, Sub()
-                                           For Each d In System.Windows.Forms.Application.OpenForms.OfType(Of PrintPreviewDialog)().ToList
+                                           For Each d In System.Windows.Forms.Application.OpenForms.OfType(Of PrintPreviewDialog)().Where(Function(p) p.Tag IsNot Nothing).ToList ' once the form has hooked its Print button
                                                watch.Stop()
                                                shown = d.Document
                                                AddHandler d.Document.PrintPage, Sub() pages += 1
