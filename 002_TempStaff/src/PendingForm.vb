@@ -170,12 +170,12 @@ Public Class PendingForm
         If dataObj.GetDataPresent(DataFormats.CommaSeparatedValue, False) Then
             Dim InfoArray As String() = dataObj.GetData(DataFormats.CommaSeparatedValue, False).Split(",")
             If CInt(InfoArray(0)) = 0 Then    'type 0 is a contact
-                Dim CompanyName As String = ""
-                ' If no row is selected, ContactAdded gets an empty company name.
+                Dim PendingId As String = ""
+                ' If no row is selected, ContactAdded gets an empty pending id.
                 If DataGridView1.SelectedRows.Count > 0 Then
-                    CompanyName = BindingSource1(DataGridView1.SelectedRows(0).Index)(0).ToString
+                    PendingId = BindingSource1(DataGridView1.SelectedRows(0).Index)(0).ToString
                 End If
-                PendingControl1.ContactAdded(InfoArray(1), CompanyName)
+                PendingControl1.ContactAdded(InfoArray(1), PendingId)
                 DataGridView1.Rows(BindingSource1.Count - 1).Selected = True
             End If
         End If
