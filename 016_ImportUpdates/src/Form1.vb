@@ -214,7 +214,7 @@ Public Class Form1
                     If String.IsNullOrEmpty(dr(dc.ColumnName).ToString) Then Continue For
                     'skip if not in contacts table
                     If Not contactsCols.Contains(dc.ColumnName) Then Continue For
-                    sb.Append(dc.ColumnName & "= '" & dr(dc.ColumnName).ToString.ToString.Replace("'", "''") & "',")
+                    sb.Append(dc.ColumnName & "= '" & dr(dc.ColumnName).ToString.Replace("'", "''") & "',")
                 Next
                 'remove last comma
                 Dim i As Integer = sb.ToString.LastIndexOf(",")
