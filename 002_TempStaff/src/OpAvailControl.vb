@@ -271,7 +271,7 @@ Public Class OpAvailControl
         Dim op As Operative
         Dim contract As Contract
         Dim indx As Integer
-        Dim today As DateTime
+        Dim current As DateTime
         Dim start As DateTime = controller.WeekEnding.AddDays(-6)
         ' Indexed by DayOfWeek, where Sunday is 0, so Sun must stay first.
         Dim days() As String = {"Sun", "Mon", "Tue", "Wed", "Thu", "Fri", "Sat"}
@@ -280,28 +280,28 @@ Public Class OpAvailControl
             If Not dr.IsNull("ContactId") Then 'this is the op
                 op = Operatives(dr("ContactId"))
                 If op IsNot Nothing Then
-                    today = start
-                    Do While today <= controller.WeekEnding
-                        indx = CInt(today.DayOfWeek)
+                    current = start
+                    Do While current <= controller.WeekEnding
+                        indx = CInt(current.DayOfWeek)
                         For Each contract In op.Contracts
-                            If contract.Days(today) IsNot Nothing Then
+                            If contract.Days(current) IsNot Nothing Then
                                 dr(days(indx)) = contract.CompanyName
                             End If
                         Next
-                        If op.Personal(today) IsNot Nothing Then
+                        If op.Personal(current) IsNot Nothing Then
                             ' A week ending exactly today is neither past nor future. Personal
                             ' entries are shown in full and blanks are not filled.
                             If controller.WeekEnding < Date.Today Then
-                                Select Case op.Personal(today).Descriptor.ToLower 'don't show unavailable for past dated
+                                Select Case op.Personal(current).Descriptor.ToLower 'don't show unavailable for past dated
                                     Case "unknown", "available"
                                     Case Else
-                                        dr(days(indx)) = op.Personal(today).Descriptor
+                                        dr(days(indx)) = op.Personal(current).Descriptor
                                 End Select
                             Else
-                                dr(days(indx)) = op.Personal(today).Descriptor
+                                dr(days(indx)) = op.Personal(current).Descriptor
                             End If
                         End If
-                        today = today.AddDays(+1)
+                        current = current.AddDays(+1)
                     Loop
                     Dim days1() As String = {"Mon", "Tue", "Wed", "Thu", "Fri", "Sat", "Sun"}
                     If controller.WeekEnding > Date.Today Then

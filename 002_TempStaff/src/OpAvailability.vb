@@ -86,7 +86,7 @@ Public Class OpAvailability
 
 
             Dim myGridLineBrush As New SolidBrush(DataGridView1.GridColor)
-            Dim myGridLineColor As New Pen(myGridLineBrush)
+            Dim myGridLinePen As New Pen(myGridLineBrush)
             Dim myFontBrush As Brush
             Dim myFillColour As Color
             Dim myForeColor As Color
@@ -150,8 +150,8 @@ Public Class OpAvailability
 
             ' Setting Handled suppresses the default grid lines, so the bottom and right edges are
             ' redrawn here by hand.
-            e.Graphics.DrawLine(myGridLineColor, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
-            e.Graphics.DrawLine(myGridLineColor, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom)
+            e.Graphics.DrawLine(myGridLinePen, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
+            e.Graphics.DrawLine(myGridLinePen, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom)
 
             ' Draw the new Border
             e.Graphics.DrawRectangle(Pens.DimGray, borderRect)
@@ -160,7 +160,7 @@ Public Class OpAvailability
                 e.Graphics.DrawString(e.Value, e.CellStyle.Font, myFontBrush, e.CellBounds.X + 2, e.CellBounds.Y + 2, StringFormat.GenericDefault)
             End If
             myBackColorBrush.Dispose()
-            myGridLineColor.Dispose()
+            myGridLinePen.Dispose()
             myGridLineBrush.Dispose()
             ' Without this the default painting would draw over the custom fill and text.
             e.Handled = True

@@ -124,9 +124,7 @@ Public Class PlanControl
             If CBool(value) = True Then
                 ' check we Do not need to add availability
                 Cursor.Current = Cursors.WaitCursor
-                ' This holds the operative's ContactId, which CheckBooked and ClearAvailable
-                ' expect, not a contract id.
-                Dim existingContract As String = cr("ContactId")
+                Dim operativeId As String = cr("ContactId")
                 Dim forward As Date = weekEnd.AddDays(1)
                 ' Visits only the days one to five after the week ending; with a Sunday week
                 ' ending that is Monday to Friday of the following week.
@@ -137,65 +135,65 @@ Public Class PlanControl
                                 ' A clash on any day stops the extension before the end dates are
                                 ' written, but availability already cleared for earlier days in
                                 ' this loop stays deleted.
-                                If CheckBooked(existingContract, forward) Then
+                                If CheckBooked(operativeId, forward) Then
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(existingContract, forward)
+                                    ClearAvailable(operativeId, forward)
                                 End If
                             End If
                         Case DayOfWeek.Tuesday
                             If CBool(cr("WorkTue")) = True Then
-                                If CheckBooked(existingContract, forward) Then
+                                If CheckBooked(operativeId, forward) Then
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(existingContract, forward)
+                                    ClearAvailable(operativeId, forward)
                                 End If
                             End If
                         Case DayOfWeek.Wednesday
                             If CBool(cr("WorkWed")) = True Then
-                                If CheckBooked(existingContract, forward) Then
+                                If CheckBooked(operativeId, forward) Then
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(existingContract, forward)
+                                    ClearAvailable(operativeId, forward)
                                 End If
                             End If
                         Case DayOfWeek.Thursday
                             If CBool(cr("WorkThu")) = True Then
-                                If CheckBooked(existingContract, forward) Then
+                                If CheckBooked(operativeId, forward) Then
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(existingContract, forward)
+                                    ClearAvailable(operativeId, forward)
                                 End If
                             End If
                         Case DayOfWeek.Friday
                             If CBool(cr("WorkFri")) = True Then
-                                If CheckBooked(existingContract, forward) Then
+                                If CheckBooked(operativeId, forward) Then
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(existingContract, forward)
+                                    ClearAvailable(operativeId, forward)
                                 End If
                             End If
                         Case DayOfWeek.Saturday
                             If CBool(cr("WorkSat")) = True Then
-                                If CheckBooked(existingContract, forward) Then
+                                If CheckBooked(operativeId, forward) Then
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(existingContract, forward)
+                                    ClearAvailable(operativeId, forward)
                                 End If
                             End If
                         Case DayOfWeek.Sunday
                             If CBool(cr("WorkSun")) = True Then
-                                If CheckBooked(existingContract, forward) Then
+                                If CheckBooked(operativeId, forward) Then
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(existingContract, forward)
+                                    ClearAvailable(operativeId, forward)
                                 End If
                             End If
                     End Select

@@ -639,10 +639,10 @@ Public Class PlanModel
 
             ' Column 0 is the key. The new contract key is reused below for its availability and
             ' rate rows.
-            Dim ContractId_ As String = CStr(RSObjectModel.Application.Factory.GetStringKey)
+            Dim newContractId As String = CStr(RSObjectModel.Application.Factory.GetStringKey)
             Dim dr As DataRow
             dr = ds.Tables("Contracts2").Rows(0)
-            dr.Item(0) = ContractId_
+            dr.Item(0) = newContractId
             dr.Item("OperativeId") = candidateId
             ' The payroll number comes from the candidate's contact record, not from the copied
             ' booking.
@@ -667,7 +667,7 @@ Public Class PlanModel
             For Each dr In ds.Tables("Availability").Rows
                 dr.Item(0) = RSObjectModel.Application.Factory.GetStringKey
                 dr.Item("OperativeId") = candidateId
-                dr.Item("ContractId") = ContractId_
+                dr.Item("ContractId") = newContractId
                 dr.EndEdit()
                 dr.AcceptChanges()
                 ' Same Added treatment as the contract row, so each copied availability row is
@@ -685,7 +685,7 @@ Public Class PlanModel
             For Each dr In ds.Tables("RateInstances").Rows
                 dr.Item(0) = RSObjectModel.Application.Factory.GetStringKey
                 dr.Item("OperativeId") = candidateId
-                dr.Item("ContractId") = ContractId_
+                dr.Item("ContractId") = newContractId
                 dr.EndEdit()
                 dr.AcceptChanges()
                 ' Rate instances are re-keyed and marked Added the same way, so the copy gets its

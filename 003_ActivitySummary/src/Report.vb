@@ -62,12 +62,12 @@ Public Class Report
     ''' Children take the parent's UserId as LogLabel and the parent's MenuItem as ParentItem.
     ''' They go into columnsList, so a visible child also becomes a result column.
     ''' </summary>
-    Private Sub GetSubMenuItems(ByVal SettingsId As String, ByVal btnLabel As String, menuiItem As String)
+    Private Sub GetSubMenuItems(ByVal SettingsId As String, ByVal btnLabel As String, menuItem As String)
         Dim nestedMenuItems As DataRow() = CType(Application.CustomTables.Tables.Item("Settings"), DataTable).Select(String.Format("StrValue2='{0}'", SettingsId))
         Dim relatedNestedItem As ReportColumn
         For Each dr As DataRow In nestedMenuItems
             relatedNestedItem = New ReportColumn(btnLabel, dr("StrValue1").ToString, dr("IntValue1"), dr("BoolValue1"))
-            relatedNestedItem.ParentItem = menuiItem
+            relatedNestedItem.ParentItem = menuItem
             relatedNestedItem.IsChild = True
             columnsList.Add(relatedNestedItem)
         Next
@@ -79,62 +79,62 @@ Public Class Report
     ''' DuplicateNameException, so a setting cannot reuse a fixed name such as Meetings.
     ''' </summary>
     Private Sub CreateResultsTable()
-        Dim usernameColumn As New DataColumn
-        usernameColumn.DataType = Type.GetType("System.String")
-        usernameColumn.ColumnName = "Consultant"
-        dtResults.Columns.Add(usernameColumn)
+        Dim column As New DataColumn
+        column.DataType = Type.GetType("System.String")
+        column.ColumnName = "Consultant"
+        dtResults.Columns.Add(column)
         For Each col As ReportColumn In columnsList
             If col.IsVisible Then
-                usernameColumn = New DataColumn
-                usernameColumn.DataType = Type.GetType("System.Int32")
-                usernameColumn.ColumnName = col.MenuItem
-                dtResults.Columns.Add(usernameColumn)
+                column = New DataColumn
+                column.DataType = Type.GetType("System.Int32")
+                column.ColumnName = col.MenuItem
+                dtResults.Columns.Add(column)
             End If
         Next
-        usernameColumn = New DataColumn
-        usernameColumn.DataType = Type.GetType("System.Int32")
-        usernameColumn.ColumnName = "CVsReceived"
-        dtResults.Columns.Add(usernameColumn)
+        column = New DataColumn
+        column.DataType = Type.GetType("System.Int32")
+        column.ColumnName = "CVsReceived"
+        dtResults.Columns.Add(column)
 
-        usernameColumn = New DataColumn
-        usernameColumn.DataType = Type.GetType("System.Int32")
-        usernameColumn.ColumnName = "SpecCVs"
-        dtResults.Columns.Add(usernameColumn)
+        column = New DataColumn
+        column.DataType = Type.GetType("System.Int32")
+        column.ColumnName = "SpecCVs"
+        dtResults.Columns.Add(column)
 
-        usernameColumn = New DataColumn
-        usernameColumn.DataType = Type.GetType("System.Int32")
-        usernameColumn.ColumnName = "SpecDetails"
-        dtResults.Columns.Add(usernameColumn)
+        column = New DataColumn
+        column.DataType = Type.GetType("System.Int32")
+        column.ColumnName = "SpecDetails"
+        dtResults.Columns.Add(column)
 
-        usernameColumn = New DataColumn
-        usernameColumn.DataType = Type.GetType("System.Int32")
-        usernameColumn.ColumnName = "Meetings"
-        dtResults.Columns.Add(usernameColumn)
+        column = New DataColumn
+        column.DataType = Type.GetType("System.Int32")
+        column.ColumnName = "Meetings"
+        dtResults.Columns.Add(column)
 
-        usernameColumn = New DataColumn
-        usernameColumn.DataType = Type.GetType("System.Int32")
-        usernameColumn.ColumnName = "Interviews"
-        dtResults.Columns.Add(usernameColumn)
+        column = New DataColumn
+        column.DataType = Type.GetType("System.Int32")
+        column.ColumnName = "Interviews"
+        dtResults.Columns.Add(column)
 
-        usernameColumn = New DataColumn
-        usernameColumn.DataType = Type.GetType("System.Int32")
-        usernameColumn.ColumnName = "Starters"
-        dtResults.Columns.Add(usernameColumn)
+        column = New DataColumn
+        column.DataType = Type.GetType("System.Int32")
+        column.ColumnName = "Starters"
+        dtResults.Columns.Add(column)
 
-        usernameColumn = New DataColumn
-        usernameColumn.DataType = Type.GetType("System.Int32")
-        usernameColumn.ColumnName = "Roles"
-        dtResults.Columns.Add(usernameColumn)
+        column = New DataColumn
+        column.DataType = Type.GetType("System.Int32")
+        column.ColumnName = "Roles"
+        dtResults.Columns.Add(column)
 
-        usernameColumn = New DataColumn
-        usernameColumn.DataType = Type.GetType("System.Int32")
-        usernameColumn.ColumnName = "EmailsSent"
-        dtResults.Columns.Add(usernameColumn)
+        column = New DataColumn
+        column.DataType = Type.GetType("System.Int32")
+        column.ColumnName = "EmailsSent"
+        dtResults.Columns.Add(column)
 
-        usernameColumn = New DataColumn
-        usernameColumn.DataType = Type.GetType("System.Int32")
-        usernameColumn.ColumnName = "ShortListed"
-        dtResults.Columns.Add(usernameColumn)
+        column = New DataColumn
+        column.DataType = Type.GetType("System.Int32")
+        column.ColumnName = "ShortListed"
+        dtResults.Columns.Add(column)
 
     End Sub
 

@@ -113,10 +113,10 @@ Public Class Results
         End Set
     End Property
     Public Sub Show()
-        Dim team As String
+        Dim teamId As String
         Dim users As DataView
         Try
-            team = ""
+            teamId = ""
             If TeamName <> "" Then
                 Dim rows = RSObjectModel.Application.CustomTables.Tables("Teams").Select($"TeamName = '{TeamName.Replace("'", "''")}'")
                 If rows.Length = 0 Then
@@ -124,14 +124,14 @@ Public Class Results
                     ' results. The Finally block still restores the cursor.
                     Exit Sub
                 End If
-                team = rows(0)("TeamId").ToString()
+                teamId = rows(0)("TeamId").ToString()
             End If
             ' Rows are cleared but columns are kept, so the grid layout and the saved column
             ' visibility survive a rerun.
             dtResults.Clear()
             users = New DataView(RSObjectModel.Application.CustomTables.Tables("Users"))
             users.Sort = "Username ASC"
-            If team <> "" Then users.RowFilter = $"TeamId ='{team}'"
+            If teamId <> "" Then users.RowFilter = $"TeamId ='{teamId}'"
             Cursor.Current = Cursors.WaitCursor
             ProgressBar.Value = 0
             ProgressBar.Step = 1
