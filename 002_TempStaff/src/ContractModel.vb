@@ -239,7 +239,7 @@ Public Class ContractModel
             For Each ri As RateInstance In booking1.Rates
                 ' An empty RateInstanceId marks a rate that has no RateInstances row yet. Rates
                 ' that already have a row are left as they are.
-                If String.IsNullOrEmpty(ri.RateInstanceId.ToString) Then
+                If String.IsNullOrEmpty(ri.RateInstanceId) Then
                     ' Need to create one
                     ri.RateInstanceId = RSObjectModel.Application.Factory.GetStringKey
                     RSObjectModel.Application.DataService.Datasave.SQLNonQuery(String.Format(sqlRateInstance, ri.RateInstanceId,
@@ -438,7 +438,7 @@ Public Class ContractModel
         Try
 
             If Not String.IsNullOrEmpty(booking1.CompanyId) Then
-                dtCompany = RSObjectModel.Application.DataService.DataServer.SQLQuery(String.Format(sqlCompany, SqlText(booking1.CompanyId.ToString)))
+                dtCompany = RSObjectModel.Application.DataService.DataServer.SQLQuery(String.Format(sqlCompany, SqlText(booking1.CompanyId)))
             End If
 
 
@@ -458,7 +458,7 @@ Public Class ContractModel
             Else
                 sb.Append(booking1.CompanyName & Environment.NewLine)
             End If
-            sb.Append(Environment.NewLine & booking1.Description.ToString & Environment.NewLine)
+            sb.Append(Environment.NewLine & booking1.Description & Environment.NewLine)
             ' This needs at least one rate in Rates, or the outer handler reports a texting error
             ' and nothing is sent. C2 uses the current culture's currency with two decimals, so
             ' 12.5 shows as 12.50 with the local symbol.
@@ -468,15 +468,15 @@ Public Class ContractModel
             ' stored row keeps the empty value.
             If String.IsNullOrEmpty(booking1.WorkHours) Then booking1.WorkHours = "Hours not specified"
 
-            sb.Append(booking1.WorkHours.ToString & Environment.NewLine & Environment.NewLine)
-            If Not String.IsNullOrEmpty(booking1.Notes) Then sb.Append(booking1.Notes.ToString.Trim & Environment.NewLine & Environment.NewLine)
+            sb.Append(booking1.WorkHours & Environment.NewLine & Environment.NewLine)
+            If Not String.IsNullOrEmpty(booking1.Notes) Then sb.Append(booking1.Notes.Trim & Environment.NewLine & Environment.NewLine)
             sb.Append("Please reply to confirm receipt" & Environment.NewLine)
             ' all done. Send Text
 
             Dim response As String
 
             Try
-                response = Controller.SendText(booking1.OperativeId.ToString, sb.ToString)
+                response = Controller.SendText(booking1.OperativeId, sb.ToString)
 
             Catch ex As Exception
                 ' If sending fails, nothing is logged for this booking.

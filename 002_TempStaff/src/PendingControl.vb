@@ -105,8 +105,8 @@ Public Class PendingControl
         tempscount = f.TempsCounts
         position = f.JobRole
         shift = f.Shift
-        notes = CStr(f.Notes)
-        requester = CStr(f.RequestedBy)
+        notes = f.Notes
+        requester = f.RequestedBy
         f.Dispose()
 
         ' This check runs after the dialog has closed, so a zero head count discards everything

@@ -191,7 +191,7 @@ Public Class PendingForm
         RSObjectModel.Application.DataService.Datasave.SQLNonQuery( _
            String.Format("Insert Into Journal (EventId, EventDate, Event, Username, Text, Value,EntityId, Name) Values('{0}', '{1}',34, '{2}','{3}','{4}','{5}','{6}')", _
                       RSObjectModel.Application.Factory.GetStringKey, DateTime.Now.ToString("dd MMM yyyy"), _
-                      Replace(CStr(RSObjectModel.Application.LoginName), "'", "''"), _
+                      Replace(RSObjectModel.Application.LoginName, "'", "''"), _
                       BindingSource1.Item(PendingRow)("CompanyName").ToString.Replace("'", "''"), _
                          BindingSource1.Item(PendingRow)("PositionsCount").ToString.Replace("'", "''"), _
                          BindingSource1.Item(PendingRow)("ContactId").ToString.Replace("'", "''"), _

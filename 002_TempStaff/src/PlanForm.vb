@@ -292,7 +292,7 @@ Public Class PlanForm
             Dim currentCell = DataGridView1.Rows(e.RowIndex).Cells(e.ColumnIndex)
 
             If Me.PlanControl1.PlanModel.Operatives(Me.BindingSource1.Item(e.RowIndex)("ContactId").ToString).Contracts(Me.BindingSource1.Item(e.RowIndex)("ContractId").ToString).Days(currDate) IsNot Nothing Then
-                If Me.PlanControl1.PlanModel.Operatives(Me.BindingSource1.Item(e.RowIndex)("ContactId").ToString).Contracts(Me.BindingSource1.Item(e.RowIndex)("ContractId").ToString).Days(currDate).Descriptor.ToString = "Booked" Then
+                If Me.PlanControl1.PlanModel.Operatives(Me.BindingSource1.Item(e.RowIndex)("ContactId").ToString).Contracts(Me.BindingSource1.Item(e.RowIndex)("ContractId").ToString).Days(currDate).Descriptor = "Booked" Then
                     backColor = booked
                 End If
             End If
@@ -306,7 +306,7 @@ Public Class PlanForm
             If Me.PlanControl1.PlanModel.Operatives(Me.BindingSource1.Item(e.RowIndex)("ContactId").ToString).Personal IsNot Nothing Then
                 If Me.PlanControl1.PlanModel.Operatives(Me.BindingSource1.Item(e.RowIndex)("ContactId").ToString).Personal(currDate) IsNot Nothing Then
                     ' get non working info
-                    nonWorking = Me.PlanControl1.PlanModel.Operatives(Me.BindingSource1.Item(e.RowIndex)("ContactId").ToString).Personal(currDate).Descriptor.ToString
+                    nonWorking = Me.PlanControl1.PlanModel.Operatives(Me.BindingSource1.Item(e.RowIndex)("ContactId").ToString).Personal(currDate).Descriptor
                 End If
             End If
 

@@ -639,7 +639,7 @@ Public Class PlanModel
 
             ' Column 0 is the key. The new contract key is reused below for its availability and
             ' rate rows.
-            Dim newContractId As String = CStr(RSObjectModel.Application.Factory.GetStringKey)
+            Dim newContractId As String = RSObjectModel.Application.Factory.GetStringKey
             Dim dr As DataRow
             dr = ds.Tables("Contracts2").Rows(0)
             dr.Item(0) = newContractId

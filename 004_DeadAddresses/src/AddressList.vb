@@ -170,7 +170,7 @@ Public Class AddressList
                     Case Is > 3
                         Continue For
                     Case Else
-                        For iReturned = 0 To CInt(drValues.Length - 1)
+                        For iReturned = 0 To drValues.Length - 1
                             ' Addresses already marked with ! or ? are left alone so they are not
                             ' prefixed twice.
                             If drValues(iReturned)("Email").ToString.StartsWith("?") Or drValues(iReturned)("Email").ToString.StartsWith("!") Then
@@ -301,7 +301,7 @@ Public Class AddressList
 
                         iReturned = drValues.Length
                         timeStamp = DateTime.Today.ToString("yyyy-MM-dd")
-                        For iReturned = 0 To CInt(drValues.Length - 1)
+                        For iReturned = 0 To drValues.Length - 1
                             EntityId = drValues(iReturned)("ContactId")
                             ' Event 17 records the Descriptor from before it is set to 99, and the
                             ' date is stored as text, for example "2024-03-05".

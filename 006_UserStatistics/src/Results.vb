@@ -587,7 +587,7 @@ Public Class Results
                     ' A line reads "ColumnName,Value". The column is shown only when the value
                     ' starts with "T", and any other value hides it. A line without exactly one
                     ' comma is skipped.
-                    If cols(1).ToString.StartsWith("T") Then showCol = True
+                    If cols(1).StartsWith("T") Then showCol = True
                     ' Every name in the file that matches a grid column becomes a dictionary key,
                     ' and every key is applied to DataGridView1.Columns below.
                     If DataGridView1.Columns.Contains(cols(0)) Then columnsSelected(cols(0)) = showCol
