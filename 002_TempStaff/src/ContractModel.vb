@@ -368,13 +368,13 @@ Public Class ContractModel
                 rate.ChargeRate = CDec(dr("ChargeRate"))
             End If
             If dr.IsNull("StartDate") Then
-                rate.StartDate = Date.Parse("1 jan 2000")
+                rate.StartDate = startDate
             Else
                 rate.StartDate = CDate(dr("StartDate"))
             End If
 
             If dr.IsNull("ExpiryDate") Then
-                rate.EndDate = Date.Parse("1 jan 2030")
+                rate.EndDate = expiry
             Else
                 rate.EndDate = CDate(dr("ExpiryDate"))
             End If

@@ -10,9 +10,9 @@ Public Class Form1
         SetGrid()
 
         endDate = Date.Today
-        ' DayOfWeek 0 is Sunday, so this walks back to the latest Sunday. If today is Sunday,
-        ' today is kept. A Wednesday steps back three days.
-        While (Not endDate.DayOfWeek = 0)
+        ' This walks back to the latest Sunday. If today is Sunday, today is kept. A Wednesday
+        ' steps back three days.
+        While (Not endDate.DayOfWeek = DayOfWeek.Sunday)
             endDate = endDate.AddDays(-1)
         End While
         ' Six days before a Sunday gives the Monday, so the default range is seven days inclusive.
