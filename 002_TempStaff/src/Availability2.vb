@@ -114,7 +114,6 @@ Public Class Availability2
             Cursor.Current = Cursors.WaitCursor
 
             contactId = Id
-            Dim d As Date = Date.Parse("2014-01-01")
             ' The table is cleared before merging so that rows from a previous month or contact do
             ' not survive the Merge and get drawn again.
             dsData.Tables("Availability").Clear()

@@ -202,7 +202,6 @@ Public Class PlanModel
 
     Public Sub GetData()
 
-        Dim nullDate As Date = Date.Parse("2000-01-01")
         Dim dayCol As String
         Dim days() As String = {"Sun", "Mon", "Tue", "Wed", "Thu", "Fri", "Sat"}
         Dim username As String

@@ -355,7 +355,6 @@ Public Class Report
         results = {31, 32, 33}
         Dim sb As New StringBuilder
         sb.Append("(")
-        Dim relInsert As String
         For Each r As Integer In results
             sb.Append(String.Format("OR Tag = {0} ", r))
         Next
@@ -364,8 +363,7 @@ Public Class Report
         ' Replacing "(OR" with "(" drops the leading OR, giving "( Tag = 31 OR Tag = 32 OR Tag
         ' = 33 )".
         sb.Replace("(OR", "(")
-        relInsert = sb.ToString
-        dvLogs.RowFilter = String.Format("ShortUser= '{0}' AND {1}", shortUser, relInsert)
+        dvLogs.RowFilter = String.Format("ShortUser= '{0}' AND {1}", shortUser, sb.ToString)
         Return dvLogs.Count
     End Function
 

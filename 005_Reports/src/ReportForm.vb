@@ -641,7 +641,6 @@ Public Class ReportForm
         If DataGridView1.SelectedRows.Count = 0 Then Exit Sub
         ' BindingSource1.Current follows the grid's current row. With the grid bound to that
         ' source, it is the row that was double-clicked.
-        Dim iRowIndex As Integer = DataGridView1.SelectedRows(0).Index
         logItemId = BindingSource1.Current("LogItemId").ToString
         displayname = ""
         companyname = ""

@@ -41,9 +41,6 @@ Public Class WeekViewModel
     ''' is shown and Nothing is returned.
     ''' </summary>
     Public Function GetVacancyData(Id As String) As Vacancy
-        Dim sQuery As String
-        sQuery = String.Format("Select * from Vacancies Where JobNumber='{0}'", Id)
-
         Try
             Cursor.Current = Cursors.WaitCursor
 
