@@ -128,7 +128,7 @@ Public Class AddressList
     End Function
 
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
-        Dim drContacts As DataRow
+        Dim drInput As DataRow
         Dim drValues() As DataRow
         Dim iReturned As Integer
         Dim EntityId As String
@@ -154,13 +154,13 @@ Public Class AddressList
             End With
 
             Cursor.Current = Cursors.WaitCursor
-            For Each drContacts In dsInput.Tables(0).Rows
+            For Each drInput In dsInput.Tables(0).Rows
                 ProgressBar1.PerformStep()
-                If String.IsNullOrEmpty(drContacts(0).ToString.Trim) Then
+                If String.IsNullOrEmpty(drInput(0).ToString.Trim) Then
                     Continue For
                 End If
 
-                drValues = dtContacts.Select($"Email LIKE '{drContacts(0).ToString.Trim.Replace("'", "''")}*'")
+                drValues = dtContacts.Select($"Email LIKE '{drInput(0).ToString.Trim.Replace("'", "''")}*'")
 
                 Select Case drValues.Length
                     Case Is = 0 'can only be on record
@@ -183,10 +183,10 @@ Public Class AddressList
 
                             ' Log rows only go into dsData, which is written by Save and Close.
                             ' The Contacts update above is already in the database.
-                            CreateLog(drValues(iReturned)(0), drContacts)
+                            CreateLog(drValues(iReturned)(0), drInput)
                             ' Done is set only when at least one contact was actually updated for
                             ' this row.
-                            drContacts("Done") = True
+                            drInput("Done") = True
                             count += 1
                         Next
                 End Select
@@ -273,7 +273,7 @@ Public Class AddressList
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
 
-        Dim drContacts As DataRow
+        Dim drInput As DataRow
         Dim drValues() As DataRow
         Dim iReturned As Integer
         Dim timeStamp As Object
@@ -288,14 +288,14 @@ Public Class AddressList
                 MessageBox.Show("There is no data available")
                 Exit Sub
             End If
-            For Each drContacts In dsInput.Tables(0).Rows
-                If String.IsNullOrEmpty(drContacts(0).ToString.Trim) Then
+            For Each drInput In dsInput.Tables(0).Rows
+                If String.IsNullOrEmpty(drInput(0).ToString.Trim) Then
                     Continue For
                 End If
 
                 ' Special uses an exact match. Unlike Run, it has no upper limit on the number of
                 ' contacts.
-                drValues = dtContacts.Select($"Email = '{drContacts(0).ToString.Trim.Replace("'", "''")}'")
+                drValues = dtContacts.Select($"Email = '{drInput(0).ToString.Trim.Replace("'", "''")}'")
                 Select Case drValues.Length
                     Case Is <> 0 'They are processed. Mark the Descriptor=99
 
