@@ -37,7 +37,7 @@ Public Class DataPanel
     ''' </summary>
     Private Sub DataGridView1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.Click
         If DataGridView1.SelectedRows.Count() <> 0 Then
-            ObjectModel1.ShowData(CStr(DataGridView1.SelectedRows(0).Cells(0).Value), BindingSource1.DataMember.ToString)
+            ObjectModel1.ShowData(CStr(DataGridView1.SelectedRows(0).Cells(0).Value), BindingSource1.DataMember)
         End If
     End Sub
 

@@ -112,7 +112,7 @@ Public Class Form1
 
             ' Only the first entry is checked. A list that starts with "Any Status" adds no status
             ' filter.
-            If Not statusList(0).ToString.Equals("Any Status") Then
+            If Not statusList(0).Equals("Any Status") Then
                 SQL.Append(" AND (")
                 For Each status As String In statusList
                     ' Single quotes are doubled so that values containing quotes stay inside the

@@ -261,8 +261,8 @@ Public Class KPIReport
                     addToList = False
                     dataArray = lineOfData.Split(",")
                     If (dataArray.Length = 2) Then
-                        If (dataArray(1).ToString.StartsWith("T")) Then addToList = True
-                        If listOfColumns.ContainsKey(dataArray(0).ToString) Then listOfColumns(dataArray(0)) = addToList
+                        If (dataArray(1).StartsWith("T")) Then addToList = True
+                        If listOfColumns.ContainsKey(dataArray(0)) Then listOfColumns(dataArray(0)) = addToList
                     End If
                     lineOfData = reader.ReadLine()
                 End While
@@ -438,7 +438,7 @@ Public Class KPIReport
                     For Each user As TeamUser In TeamUserList.GetTeamUsers(team)
                         row = dtResults.NewRow
                         row.Item("IsTeamName") = False
-                        row.Item("Username") = user.User.ToString
+                        row.Item("Username") = user.User
                         username = row.Item("Username").ToString
                         'then get our details
                         row.Item("Clients") = GetClientCount(username)

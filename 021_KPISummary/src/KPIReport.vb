@@ -90,7 +90,7 @@ Public Class KPIReport
                 For Each nextUser2 As TeamUser In TeamUserList.GetTeamUsers(tm)
                     dr3 = dtResults.NewRow
                     dr3("IsTeamName") = False
-                    dr3("Username") = nextUser2.User.ToString()
+                    dr3("Username") = nextUser2.User
                     nextUser = dr3("Username").ToString
 
                     dr3("Clients") = GetClientCount(nextUser)
