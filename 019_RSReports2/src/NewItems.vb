@@ -205,7 +205,7 @@ Public Class NewItems
                 .RowsDefaultCellStyle.BackColor = Color.White
                 .AllowUserToAddRows = False
                 .AllowUserToDeleteRows = False
-                .GridColor = System.Drawing.Color.FromArgb(CType(CType(208, Byte), Integer), CType(CType(194, Byte), Integer), CType(CType(159, Byte), Integer))
+                .GridColor = System.Drawing.Color.FromArgb(208, 194, 159)
                 .MultiSelect = False
                 .ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
                 .Columns("UserName").HeaderText = "Consultant"
