@@ -136,8 +136,7 @@ Public Class Form1
         ' Earlier results are cleared before the query, so the no-vacancies exit leaves an empty
         ' grid.
         dtResults.Clear
-        Dim dt As DataTable = New DataTable()
-        dt = RSObjectModel.Application.DataService.DataServer.SQLQuery( _
+        Dim dt As DataTable = RSObjectModel.Application.DataService.DataServer.SQLQuery( _
           String.Format("Select JobNumber, Status, JobTitle, Company, RegDate, VacanciesCount From Vacancies Where Username='{0}' Order By RegDate", currentUser.Replace("'", "''")))
         ' This exit comes before SuspendBinding, so binding is never left suspended on this path.
         If dt.Rows.Count=0 Then
