@@ -314,43 +314,36 @@ Public Class NewItems
 
     End Sub
     Private Function GetClientCount(ByVal user As String) As Integer
-        Dim col As String = "Descriptor"
         ' The shared views keep the last RowFilter set. Each count function sets its own filter
         ' before reading Count, so call order does not matter.
-        dvContacts.RowFilter = String.Format("{0}=1 AND Username ='{1}'", col, EscapeSql(user))
+        dvContacts.RowFilter = String.Format("{0}=1 AND Username ='{1}'", "Descriptor", EscapeSql(user))
         Return dvContacts.Count
     End Function
     Private Function GetCandidateCount(ByVal user As String) As Integer
-        Dim col As String = "Descriptor"
-        dvContacts.RowFilter = String.Format("{0}=2 AND Username ='{1}'", col, EscapeSql(user))
+        dvContacts.RowFilter = String.Format("{0}=2 AND Username ='{1}'", "Descriptor", EscapeSql(user))
         Return dvContacts.Count
     End Function
     Private Function GetCompanyCount(ByVal user As String) As Integer
-        Dim col As String = "Owner"
-        dvCompanies.RowFilter = String.Format("{0} ='{1}'", col, EscapeSql(user))
+        dvCompanies.RowFilter = String.Format("{0} ='{1}'", "Owner", EscapeSql(user))
         Return dvCompanies.Count
     End Function
     Private Function GetVacancyCount(ByVal user As String) As Integer
-        Dim col As String = "Username"
-        dvVacancies.RowFilter = String.Format("{0} ='{1}'", col, EscapeSql(user))
+        dvVacancies.RowFilter = String.Format("{0} ='{1}'", "Username", EscapeSql(user))
         Return dvVacancies.Count
     End Function
     Private Function GetInterviewsCount(ByVal user As String) As Integer
-        Dim col As String = "RegDate"
         ' The raw interview rows match either InterviewDate or RegDate in the range. Only those
         ' registered in the range are counted. For example, an interview registered before
         ' StartDate but held inside the range is fetched but not counted.
-        dvInterviews.RowFilter = String.Format("{0} ='{1}' AND {2} >='{3}T00:00:00' AND {2} <= '{4}T23:59:59'", "Username", EscapeSql(user), col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
+        dvInterviews.RowFilter = String.Format("{0} ='{1}' AND {2} >='{3}T00:00:00' AND {2} <= '{4}T23:59:59'", "Username", EscapeSql(user), "RegDate", Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
         Return dvInterviews.Count
     End Function
     Private Function GetCVSentCountUnMan(ByVal user As String) As Integer
-        Dim evno As Integer = 9
-        dvJournal.RowFilter = String.Format("{0}={1} AND {2} ='{3}'", "Event", evno, "Username", EscapeSql(user))
+        dvJournal.RowFilter = String.Format("{0}={1} AND {2} ='{3}'", "Event", 9, "Username", EscapeSql(user))
         Return dvJournal.Count
     End Function
     Private Function GetCVSentCountMan(ByVal user As String) As Integer
-        Dim evno As Integer = 27
-        dvJournal.RowFilter = String.Format("{0}={1} AND {2} ='{3}'", "Event", evno, "Username", EscapeSql(user))
+        dvJournal.RowFilter = String.Format("{0}={1} AND {2} ='{3}'", "Event", 27, "Username", EscapeSql(user))
         Return dvJournal.Count
     End Function
 
@@ -359,10 +352,9 @@ Public Class NewItems
         Return dvPlacements.Count
     End Function
     Private Function GetMeetingsCount(ByVal user As String) As Integer
-        Dim col As String = "RegDate"
         ' This narrows the wider raw diary rows in the same way: only entries with RegDate in the
         ' range count, and Descriptor=1 keeps only client contacts.
-        dvDiary.RowFilter = String.Format("{0}=1 AND {1}='{2}' AND {3} >='{4}T00:00:00' AND {3} <= '{5}T23:59:59'", "Descriptor", "Username", EscapeSql(user), col, Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
+        dvDiary.RowFilter = String.Format("{0}=1 AND {1}='{2}' AND {3} >='{4}T00:00:00' AND {3} <= '{5}T23:59:59'", "Descriptor", "Username", EscapeSql(user), "RegDate", Controller.StartDate.ToString("yyyy-MM-dd"), Controller.EndDate.ToString("yyyy-MM-dd"))
         Return dvDiary.Count
     End Function
     Private Function GetSalesCallsOutcomes(ByVal user As String, ByVal tag As Integer) As Integer
