@@ -73,11 +73,9 @@ Public Class DALDARAComms
         ' The Subject column exists only once DataSource is set.
         .Columns("Subject").Width = 400
       End With
-      Dim s As String
-      s = "xxx"
       ' Details start filtered to the username xxx, so only rows for that name show until a
       ' consultant is clicked.
-      BindingSource1.Filter = String.Format("Username='{0}'", s)
+      BindingSource1.Filter = "Username='xxx'"
     End If
   End Sub
 
@@ -178,8 +176,7 @@ Public Class DALDARAComms
     Dim s As String = DataGridView2.Rows(index).Cells(0).Value
     ' Cell 0 is the consultant column; single quotes are doubled to keep the filter expression
     ' valid.
-    Dim f As String = String.Format("Username='{0}'", Replace(s, "'", "''"))
-    BindingSource1.Filter = f
+    BindingSource1.Filter = String.Format("Username='{0}'", Replace(s, "'", "''"))
   End Sub
 
   ''' <summary>

@@ -199,12 +199,7 @@ Public Class RecruitCampaign
                 .Show()
             End With
             '
-            Dim campaignOwner As String = "xxx"
-            '
-            '
-            Dim strFilter As String = String.Format("CampaignOwner='{0}'", campaignOwner)
-            '
-            BindingSource1.Filter = strFilter
+            BindingSource1.Filter = "CampaignOwner='xxx'"
         Catch e1 As Exception
             MessageBox.Show(e1.ToString)
         End Try
@@ -379,9 +374,7 @@ Public Class RecruitCampaign
         Dim idx As Integer
         idx = DataGridView2.SelectedRows(0).Index
         Dim campaignOwner As String = DataGridView2.Rows(idx).Cells(0).Value
-        Dim strFilter As String = String.Format("CampaignOwner='{0}'", Replace(campaignOwner, "'", "''"))
-        '
-        BindingSource1.Filter = strFilter
+        BindingSource1.Filter = String.Format("CampaignOwner='{0}'", Replace(campaignOwner, "'", "''"))
         '
     End Sub
 

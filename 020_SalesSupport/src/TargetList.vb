@@ -48,8 +48,7 @@ Public Class TargetList
                 .Show()
             End With
             ' Until a user is chosen, only rows whose Username equals this literal show.
-            Dim fltr As String = "xxx"
-            Me.BindingSource2.Filter = String.Format("Username='{0}'", fltr)
+            Me.BindingSource2.Filter = "Username='xxx'"
         End If
     End Sub
     ''' <summary>
