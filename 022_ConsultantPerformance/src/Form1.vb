@@ -55,9 +55,8 @@ Public Class Form1
             MessageBox.Show("Please select a Consultant")
             Exit Sub
         End If
-        Dim UserRow As DataRow = userRows(0)
         ' shortUser is needed only by the LogItems-based sections further down.
-        shortUser = UserRow("ShortUser").ToString
+        shortUser = userRows(0)("ShortUser").ToString
 
         selectedStartDate = DateTimePicker1.Value
         selectedEndDate = DateTimePicker2.Value
@@ -994,7 +993,6 @@ Public Class Form1
     Private Function ExcelOutput() As Excel.Worksheet
         'Force US Culture since Excel errors with DD/MM/YYYY dates if set to other date format
         Dim thread As Threading.Thread = Threading.Thread.CurrentThread
-        Dim culture As System.Globalization.CultureInfo = thread.CurrentCulture
         thread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
         Dim osheet As Excel.Worksheet
