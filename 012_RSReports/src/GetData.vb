@@ -100,14 +100,14 @@ Public Class GetData
       ' The period is inclusive: from midnight on the start date to 23:59:59 on the end date.
       ' The custom yyyy-MM-dd format keeps the text independent of the local date format.
       Dim ReqItem As String = String.Format("Select Count (*) From Contacts Where Descriptor={0} AND RegDate>='{1}T00:00:00' AND RegDate<= '{2}T23:59:59' AND Username='{3}'", descriptor.ToString, ObjectModel1.PeriodStarting.ToString("yyyy-MM-dd"), ObjectModel1.PeriodEnd.ToString("yyyy-MM-dd"), SqlText(user))
-      Dim vacCount As Integer = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
+      Dim contactCount As Integer = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
       ' A zero count adds no bar for this category.
-      If vacCount = 0 Then Exit Sub
+      If contactCount = 0 Then Exit Sub
       Dim dbRow As DataRow = dtChart.NewRow
 
       dbRow("BarIndex") = 0
       dbRow("Function") = 1
-      dbRow("Value") = vacCount
+      dbRow("Value") = contactCount
       If descriptor = 1 Then
         dbRow("Text") = "New Clients"
         dbRow("BarColourIndex") = 1
@@ -137,12 +137,12 @@ Public Class GetData
 
     dtChart = ObjectModel1.ActiveChartObject.ChartData
     Dim ReqItem As String = String.Format("Select Count (*) From Journal Where Event=9 AND EventDate>='{0}T00:00:00' AND EventDate<= '{1}T23:59:59' AND Username='{2}'", ObjectModel1.PeriodStarting.ToString("yyyy-MM-dd"), ObjectModel1.PeriodEnd.ToString("yyyy-MM-dd"), SqlText(user))
-    Dim vacCount As Integer = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
+    Dim cvCount As Integer = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
     Dim dbRow As DataRow = dtChart.NewRow
 
     dbRow("BarIndex") = 0
     dbRow("Function") = 1
-    dbRow("Value") = vacCount
+    dbRow("Value") = cvCount
     dbRow("Text") = "CVs Sent"
     dbRow("BarColourIndex") = 6
     If ObjectModel1.AllConsultants = True Then
@@ -164,14 +164,14 @@ Public Class GetData
     ' Across all consultants, one bar holds every interview regardless of InterviewNo.
     If ObjectModel1.AllConsultants = True Then
       Dim ReqItem As String = String.Format("Select Count (*) From Interviews Where RegDate>='{0}T00:00:00' AND RegDate<= '{1}T23:59:59' AND Username='{2}'", ObjectModel1.PeriodStarting.ToString("yyyy-MM-dd"), ObjectModel1.PeriodEnd.ToString("yyyy-MM-dd"), SqlText(user))
-      Dim vacCount As Integer = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
-      If vacCount = 0 Then Exit Sub
+      Dim interviewCount As Integer = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
+      If interviewCount = 0 Then Exit Sub
 
       Dim dbRow As DataRow = dtChart.NewRow
       dbRow.Item("Username") = user
       dbRow("BarIndex") = 0
       dbRow("Function") = 1
-      dbRow("Value") = vacCount
+      dbRow("Value") = interviewCount
       dbRow("Text") = "All Interviews"
       dbRow("BarLabel") = ObjectModel1.UserTable(user)
 
@@ -186,13 +186,13 @@ Public Class GetData
       ' a subsequent bar (InterviewNo>1). The second query runs only when there is at least one
       ' first interview.
       Dim ReqItem As String = String.Format("Select Count (*) From Interviews Where RegDate>='{0}T00:00:00' AND RegDate<= '{1}T23:59:59' AND Username='{2}' AND InterviewNo=1", ObjectModel1.PeriodStarting.ToString("yyyy-MM-dd"), ObjectModel1.PeriodEnd.ToString("yyyy-MM-dd"), SqlText(user))
-      Dim vacCount As Integer = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
-      If vacCount <> 0 Then
+      Dim interviewCount As Integer = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
+      If interviewCount <> 0 Then
 
         Dim dbRow As DataRow = dtChart.NewRow
         dbRow("BarIndex") = 0
         dbRow("Function") = 1
-        dbRow("Value") = vacCount
+        dbRow("Value") = interviewCount
         dbRow("Text") = "First Interviews"
 
         dbRow("BarLabel") = "1stIntv"
@@ -201,12 +201,12 @@ Public Class GetData
         dtChart.Rows.Add(dbRow)
 
         ReqItem = String.Format("Select Count (*) From Interviews Where RegDate>='{0}T00:00:00' AND RegDate<= '{1}T23:59:59' AND Username='{2}' AND InterviewNo>1", ObjectModel1.PeriodStarting.ToString("yyyy-MM-dd"), ObjectModel1.PeriodEnd.ToString("yyyy-MM-dd"), SqlText(user))
-        vacCount = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
+        interviewCount = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
 
         dbRow = dtChart.NewRow
         dbRow("BarIndex") = 0
         dbRow("Function") = 1
-        dbRow("Value") = vacCount
+        dbRow("Value") = interviewCount
         dbRow("Text") = "Subsequent Interviews"
 
         dbRow("BarLabel") = "2ndIntv"
@@ -245,7 +245,7 @@ Public Class GetData
   End Sub
 
   Public Sub GetStatusData(ByVal user As String)
-    Dim vacCount As Integer
+    Dim statusCount As Integer
 
     dtChart = ObjectModel1.ActiveChartObject.ChartData
     Dim drv As DataRow()
@@ -257,12 +257,12 @@ Public Class GetData
     For Each dr In drv
       ' Unlike most categories, a status with a zero count still gets a bar.
       Dim ReqItem As String = String.Format("Select Count (*) From Journal Where Event=23 AND Text = '{3}' AND EventDate>='{0}T00:00:00' AND EventDate<= '{1}T23:59:59' AND Username='{2}'", ObjectModel1.PeriodStarting.ToString("yyyy-MM-dd"), ObjectModel1.PeriodEnd.ToString("yyyy-MM-dd"), SqlText(user), SqlText(dr("StrValue1").ToString))
-      vacCount = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
+      statusCount = RSObjectModel.Application.DataService.DataProperties.GetCount(ReqItem)
       Dim dbRow As DataRow = dtChart.NewRow
 
       dbRow("BarIndex") = 0
       dbRow("Function") = 1
-      dbRow("Value") = vacCount
+      dbRow("Value") = statusCount
       dbRow("Text") = dr("StrValue2").ToString
       dbRow("BarColourIndex") = CInt(dr("IntValue1"))
 
