@@ -100,7 +100,7 @@ Public Class Form1
                 dr.Item("ContactId") = ""
                 dr.EndEdit()
             Next
-            itemList = GetWhereString()
+            itemList = GetLookupItems()
             If itemList Is Nothing Then Exit Sub
             If itemList.Count = 0 Then Exit Sub
             Dim sb As New StringBuilder
@@ -146,8 +146,8 @@ Public Class Form1
         
     End Sub
 
-    Private Function GetWhereString() As List(Of String)
-        'build an SQL where clause based on the selected items for update - also check for errors
+    Private Function GetLookupItems() As List(Of String)
+        'list the items selected for the contact lookup - also check for errors
         Dim lookupItems As List(Of String)
         If CheckBox1.Checked = False And CheckBox2.Checked = False And CheckBox3.Checked = False And CheckBox4.Checked = False Then
             MessageBox.Show("Please check the data items for contact lookup")
