@@ -762,11 +762,11 @@ Public Class KPIReport
     End Function
 
     Private Function GetCallsDuration(ByVal user As String) As Integer
-        Dim calls As Integer = 0
+        Dim duration As Integer = 0
         For Each row As DataRowView In BindingSource3
-            If Not row(1) Is DBNull.Value Then calls += CType(row(1), Integer)
+            If Not row(1) Is DBNull.Value Then duration += CType(row(1), Integer)
         Next
-        Return calls
+        Return duration
     End Function
 
     Private Function GetManagedVacanciesCount(ByVal user As String) As Integer
