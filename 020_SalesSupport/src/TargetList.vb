@@ -107,7 +107,7 @@ Public Class TargetList
     ''' Filters the detail grid to the user in the first cell of the selected side-list row. Nothing
     ''' changes when no row is selected.
     ''' </summary>
-    Private Sub DataGridView2_Click(sender As Object, e As EventArgs) Handles DataGridView1.Click
+    Private Sub DataGridView1_Click(sender As Object, e As EventArgs) Handles DataGridView1.Click
         If Me.DataGridView1.SelectedRows.Count <> 0 Then
             Dim rowIndex As Integer = Me.DataGridView1.SelectedRows.Item(0).Index
             Dim usr As String = CStr(Me.DataGridView1.Rows(rowIndex).Cells(0).Value)
