@@ -130,11 +130,11 @@ Public Class Report
     End Function
 
 
-    Private Function FirstInts(vacanyId As String, ByRef dtInts As DataTable) As Integer
+    Private Function FirstInts(vacancyId As String, ByRef dtInts As DataTable) As Integer
         Try
 
             Return dtInts.Select().Count(Function(x)
-                                             Return (x("VacancyId").ToString = vacanyId And CInt(x("InterviewNo")) = 1)
+                                             Return (x("VacancyId").ToString = vacancyId And CInt(x("InterviewNo")) = 1)
                                          End Function)
 
         Catch ex As Exception
@@ -144,11 +144,11 @@ Public Class Report
 
     End Function
 
-    Private Function SecondInts(vacanyId As String, ByRef dtInts As DataTable) As Integer
+    Private Function SecondInts(vacancyId As String, ByRef dtInts As DataTable) As Integer
         Try
 
             Return dtInts.Select().Count(Function(x)
-                                             Return (x("VacancyId").ToString = vacanyId And CInt(x("InterviewNo")) = 2)
+                                             Return (x("VacancyId").ToString = vacancyId And CInt(x("InterviewNo")) = 2)
                                          End Function)
 
         Catch ex As Exception
