@@ -54,9 +54,9 @@ Public Class Trials
         If trialsdt IsNot Nothing Then
             SetTrials(trialsdt)
             trialsdt.Dispose()
-            Dim inveriewsdt As DataTable = DataModel1.GetInterviews()
-            If inveriewsdt IsNot Nothing Then
-                SetInterviews(inveriewsdt)
+            Dim interviewsdt As DataTable = DataModel1.GetInterviews()
+            If interviewsdt IsNot Nothing Then
+                SetInterviews(interviewsdt)
                 ' The grid is bound only when both trial and interview data came back; otherwise
                 ' it is left as it was.
                 DataGridView1.DataSource = trialsList
