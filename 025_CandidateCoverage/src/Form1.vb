@@ -337,9 +337,8 @@ Public Class Form1
 
     Private Sub Button4_Activate(sender As Object, e As EventArgs) Handles Button4.Activate
         Dim uu = RSObjectModel.Application.Factory.GetUsersExplorer
-        ' A result of 2, the numeric value of DialogResult.Cancel, leaves the consultant filter
-        ' unchanged.
-        If CInt(uu.showdialog) = 2 Then
+        ' Cancel leaves the consultant filter unchanged.
+        If CInt(uu.showdialog) = DialogResult.Cancel Then
             uu.Dispose()
             Exit Sub
         End If
