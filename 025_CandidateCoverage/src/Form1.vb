@@ -336,17 +336,17 @@ Public Class Form1
     End Sub
 
     Private Sub Button4_Activate(sender As Object, e As EventArgs) Handles Button4.Activate
-        Dim uu = RSObjectModel.Application.Factory.GetUsersExplorer
+        Dim usersExplorer = RSObjectModel.Application.Factory.GetUsersExplorer
         ' Cancel leaves the consultant filter unchanged.
-        If CInt(uu.showdialog) = DialogResult.Cancel Then
-            uu.Dispose()
+        If CInt(usersExplorer.showdialog) = DialogResult.Cancel Then
+            usersExplorer.Dispose()
             Exit Sub
         End If
 
-        selectedConsultant = uu.SelectedUser
+        selectedConsultant = usersExplorer.SelectedUser
         WindowsComboBox4.ComboBox.Text = selectedConsultant
 
-        uu.Dispose()
+        usersExplorer.Dispose()
 
         ApplyFilter()
     End Sub
