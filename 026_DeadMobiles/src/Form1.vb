@@ -84,8 +84,7 @@ Public Class Form1
                     If obj IsNot Nothing Then
                         obj.Count += 1
                     Else
-                        Dim osmsobj As New SMSObj(row("destination").ToString, row("Status").ToString)
-                        SMSList.Add(osmsobj)
+                        SMSList.Add(New SMSObj(row("destination").ToString, row("Status").ToString))
                     End If
                 End If
             Next
