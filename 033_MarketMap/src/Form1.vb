@@ -175,8 +175,7 @@ Public Class Form1
         Dim obj As DataObject = e.Data
 
         Try
-            Dim fff As Boolean = obj.GetDataPresent(DataFormats.CommaSeparatedValue, False)
-            If fff = True Then
+            If obj.GetDataPresent(DataFormats.CommaSeparatedValue, False) = True Then
 
 
                 ' A CSV drop is read as "type,id", and type "0" opens the market-map editor for
