@@ -164,7 +164,7 @@ Public Class Form1
 
     Private Sub OnPeriodSelected()
 
-        If CDate(results.StartReport) > CDate(results.EndReport) Then
+        If results.StartReport > results.EndReport Then
             MessageBox.Show("The Start date is later than the End date")
             Exit Sub
         End If
