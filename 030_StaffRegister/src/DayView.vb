@@ -61,7 +61,7 @@ Public Class DayView
         ' To Return a Complex SubDataSet - add the Property Name here.
 
         tableList.Add("StaffDays")
-        dsData = RSObjectModel.Application.DataService.DataProperties.GetSubDataSet(DirectCast(tableList, System.Collections.ArrayList))
+        dsData = RSObjectModel.Application.DataService.DataProperties.GetSubDataSet(tableList)
 
         ' If database doesn't have this new table, then exit
         If dsData Is Nothing Then
