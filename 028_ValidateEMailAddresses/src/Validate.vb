@@ -84,7 +84,7 @@ Public Class Validate
         Dim drInvalid As DataRow
 
         Try
-            DataGridView2.Rows(0).SetValues(New Object() {"Start Time", String.Format("{0}", DateTime.Now.ToShortTimeString)})
+            DataGridView2.Rows(0).SetValues(New Object() {"Start Time", DateTime.Now.ToShortTimeString})
             ToolStripStatusLabel1.Text = "Inputting E-Mail addresses"
             If Not dtContacts Is Nothing Then
                 dtContacts.Dispose()
@@ -247,7 +247,7 @@ Public Class Validate
             Cursor.Current = Cursors.Default
         End Try
         ' This sits outside the Try, so an End Time is shown even when the scan throws.
-        DataGridView2.Rows(1).SetValues(New Object() {"End Time", String.Format("{0}", DateTime.Now.ToShortTimeString)})
+        DataGridView2.Rows(1).SetValues(New Object() {"End Time", DateTime.Now.ToShortTimeString})
     End Sub
 
     ''' <summary>
