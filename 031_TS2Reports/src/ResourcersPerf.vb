@@ -190,8 +190,7 @@ Public Class ResourcersPerf
         Try
             For Each row As PerformanceObj In performanceList
                 marginsCount = 0
-                Dim p = DataModel1.BookingsList.Where(Function(x) x.Consultant = row.Consultant)
-                For Each Entry As BookingObj In p
+                For Each Entry As BookingObj In DataModel1.BookingsList.Where(Function(x) x.Consultant = row.Consultant)
                     ' MarginAverage and TrueMarginAverage collect margin times days here; they are
                     ' divided by Days after the loop. Each row object is new for each Run, so
                     ' these start from zero.
