@@ -68,7 +68,7 @@ Public Class TSDataModel
                                                    INNER JOIN Contacts ON Contracts2.OperativeId = Contacts.ContactId ON Users.UserName = Contracts2.UserName 
                                                    Where "
         Dim query2 As String = "UPDATE Contracts2 SET Sector = Companies.Sector FROM Contracts2 INNER JOIN  Companies ON Contracts2.CompanyId = Companies.CompanyId"
-        Dim x As String
+        Dim criteria As String
 
         Try
             Cursor.Current = Cursors.WaitCursor
@@ -77,13 +77,13 @@ Public Class TSDataModel
             ' read below reflects the company. This writes to the database on every call.
             Call Application.DataService.Datasave.SQLNonQuery(query2)
             If bookType = 0 Then
-                x = allBookings
+                criteria = allBookings
             Else
-                x = newBookings
+                criteria = newBookings
             End If
             ' Quotes in Team are doubled before it goes into the LIKE. An empty Team matches every
             ' team. A Team of Nothing throws at Trim, and the error is shown by the Catch below.
-            ds = Application.DataService.DataServer.SQLQuery(String.Format(query1 & x, EndDate.ToString("yyyy-MM-dd"), StartDate.ToString("yyyy-MM-dd"), Team.Trim.Replace("'", "''")))
+            ds = Application.DataService.DataServer.SQLQuery(String.Format(query1 & criteria, EndDate.ToString("yyyy-MM-dd"), StartDate.ToString("yyyy-MM-dd"), Team.Trim.Replace("'", "''")))
             ' With no rows the list stays empty and no totals row is added. The Finally still
             ' restores the cursor.
             If ds.Rows.Count = 0 Then Exit Sub
