@@ -122,11 +122,11 @@ Public Class Form1
             Exit Sub
         End If
 
-        For Each drUser As DataRow In mytable.Rows
-            If drUser.IsNull("Restricted") Then
-                drUser.Item("Restricted") = False
+        For Each drContact As DataRow In mytable.Rows
+            If drContact.IsNull("Restricted") Then
+                drContact.Item("Restricted") = False
             End If
-            drUser.EndEdit()
+            drContact.EndEdit()
         Next
 
         Me.DataGridView1.Columns.Clear()
@@ -186,11 +186,11 @@ Public Class Form1
 
             ContextMenuStrip1.Items.Add("Cancel Filter", Nothing, AddressOf OnStatusSelected)
 
-            For Each drUser As DataRow In mytable.Rows
-                If drUser.IsNull("Restricted") Then
-                    drUser.Item("Restricted") = False
+            For Each drContact As DataRow In mytable.Rows
+                If drContact.IsNull("Restricted") Then
+                    drContact.Item("Restricted") = False
                 End If
-                drUser.EndEdit()
+                drContact.EndEdit()
             Next
 
             Me.DataGridView1.Columns.Clear()
@@ -242,11 +242,11 @@ Public Class Form1
             Exit Sub
         End If
 
-        For Each drUser As DataRow In mytable.Rows
-            If drUser.IsNull("Restricted") Then
-                drUser.Item("Restricted") = False
+        For Each drContact As DataRow In mytable.Rows
+            If drContact.IsNull("Restricted") Then
+                drContact.Item("Restricted") = False
             End If
-            drUser.EndEdit()
+            drContact.EndEdit()
         Next
 
         Me.DataGridView1.Columns.Clear()
@@ -289,11 +289,11 @@ Public Class Form1
             Exit Sub
         End If
 
-        For Each drUser As DataRow In mytable.Rows
-            If drUser.IsNull("Restricted") Then
-                drUser.Item("Restricted") = False
+        For Each drContact As DataRow In mytable.Rows
+            If drContact.IsNull("Restricted") Then
+                drContact.Item("Restricted") = False
             End If
-            drUser.EndEdit()
+            drContact.EndEdit()
         Next
 
         Me.DataGridView1.Columns.Clear()
@@ -334,11 +334,11 @@ Public Class Form1
                 Exit Sub
             End If
 
-            For Each drUser As DataRow In mytable.Rows
-                If drUser.IsNull("Restricted") Then
-                    drUser.Item("Restricted") = False
+            For Each drContact As DataRow In mytable.Rows
+                If drContact.IsNull("Restricted") Then
+                    drContact.Item("Restricted") = False
                 End If
-                drUser.EndEdit()
+                drContact.EndEdit()
             Next
 
             Me.DataGridView1.Columns.Clear()
@@ -419,11 +419,11 @@ Public Class Form1
             Exit Sub
         End If
 
-        For Each drUser As DataRow In mytable.Rows
-            If drUser.IsNull("Restricted") Then
-                drUser.Item("Restricted") = False
+        For Each drContact As DataRow In mytable.Rows
+            If drContact.IsNull("Restricted") Then
+                drContact.Item("Restricted") = False
             End If
-            drUser.EndEdit()
+            drContact.EndEdit()
         Next
 
         Me.DataGridView1.Columns.Clear()
@@ -465,11 +465,11 @@ Public Class Form1
             Exit Sub
         End If
 
-        For Each drUser As DataRow In mytable.Rows
-            If drUser.IsNull("Restricted") Then
-                drUser.Item("Restricted") = False
+        For Each drContact As DataRow In mytable.Rows
+            If drContact.IsNull("Restricted") Then
+                drContact.Item("Restricted") = False
             End If
-            drUser.EndEdit()
+            drContact.EndEdit()
         Next
 
 
@@ -509,11 +509,11 @@ Public Class Form1
             Exit Sub
         End If
 
-        For Each drUser As DataRow In mytable.Rows
-            If drUser.IsNull("Restricted") Then
-                drUser.Item("Restricted") = False
+        For Each drContact As DataRow In mytable.Rows
+            If drContact.IsNull("Restricted") Then
+                drContact.Item("Restricted") = False
             End If
-            drUser.EndEdit()
+            drContact.EndEdit()
         Next
 
         Me.DataGridView1.Columns.Clear()
