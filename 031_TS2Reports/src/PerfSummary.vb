@@ -148,8 +148,7 @@ Public Class PerfSummary
             ' consultant's first booking. Bookings without a consultant get no row, so they are
             ' left out of every total.
             If Not String.IsNullOrEmpty(p.Consultant) AndAlso performanceList.Where(Function(r) r.Consultant = p.Consultant).Count = 0 Then
-                Dim sp As New PerformanceObj With {.Consultant = p.Consultant, .Days = 0, .Margin = 0, .TrueMargin = 0, .Team = p.Team}
-                performanceList.Add(sp)
+                performanceList.Add(New PerformanceObj With {.Consultant = p.Consultant, .Days = 0, .Margin = 0, .TrueMargin = 0, .Team = p.Team})
             End If
         Next
     End Sub
