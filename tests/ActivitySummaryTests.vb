@@ -55,7 +55,7 @@ Public Class ActivitySummaryTests
         Dim f = Open()
         Dim shown As List(Of String) = Nothing, teams As List(Of Object) = Nothing
         Run(Sub()
-                teams = CObj(Field(f, "BarEditItem3")).Edit.Items
+                teams = Field(f, "BarEditItem3").Edit.Items
                 Field(f, "BarEditItem3").EditValue = "Alpha"
                 Field(f, "BarButtonItem1").PerformClick()
                 shown = Summary(f)
