@@ -95,7 +95,6 @@ Namespace RSObjectModel
             ' The page's controls go first, so the focus leaves it while it is still there: Mono's TabControl fails
             ' when the page removed holds the focus and was the last one.
             page.Controls.Clear()
-            ' Focus leaves the tab first: Mono's TabControl fails when the focused page is removed.
             ActiveControl = Nothing
             DocumentTabs.TabPages.Remove(page)
             Application.Tabs.Remove(tab)
