@@ -26,7 +26,7 @@ Friend Module RibbonUi
         Field(form, button).PerformActivate()
     End Sub
 
-    ''' <summary>Selects the grid row whose first visible cell (or the named column) holds text, then clicks (or double-clicks) the grid.</summary>
+    ''' <summary>Selects the grid row whose cell in the named column holds text, then clicks (or double-clicks) the grid.</summary>
     Public Sub ClickRow(grid As DataGridView, column As String, text As String, Optional method As String = "OnClick")
         grid.ClearSelection()
         grid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(column).Value.ToString = text).Selected = True
