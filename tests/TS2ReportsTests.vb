@@ -34,7 +34,7 @@ Public Class TS2ReportsTests
         Return f
     End Function
 
-    ''' <summary>Sets the period (and team), clicks a report button and reads the shown grid: a row a list of cell texts by column.</summary>
+    ''' <summary>Sets the period (and team), clicks a report button and reads the shown grid: each row its visible cells' texts by column name.</summary>
     Private Shared Function Report(f As Form, button As String, Optional team As String = Nothing) As List(Of Dictionary(Of String, String))
         Dim rows As New List(Of Dictionary(Of String, String))
         Run(Sub()
