@@ -129,8 +129,7 @@ Public Class ContractModel
     End Sub
     Public Function SaveData() As Boolean
         If booking1.IsNew Then
-            SaveNewBooking()
-            If Not newBookingSaved Then Return False
+            If Not SaveNewBooking() Then Return False
             ' Only new bookings are texted, and only after the insert code has run. Updates never
             ' send a text.
             If booking1.TextOperative Then ConfirmationTexts()
@@ -143,11 +142,8 @@ Public Class ContractModel
 
     End Function
 
-    Private newBookingSaved As Boolean
+    Private Function SaveNewBooking() As Boolean
 
-    Private Sub SaveNewBooking()
-
-        newBookingSaved = False
         Dim sql As New StringBuilder
         sql.Append("Insert Into Contracts2 (ContractId, CompanyName, CompanyId, ClientId, DisplayName,")
         sql.Append("StartDate, EndDate, PurchaseRef, Location, Username, PayPlan, ")
@@ -213,16 +209,17 @@ Public Class ContractModel
             ' availability change and the saved message.
             UpdateAvailability()
 
-            newBookingSaved = True
             MessageBox.Show("Booking saved")
+            Return True
         Catch ex As Exception
             MessageBox.Show("SaveNewBooking " & ex.ToString)
         Finally
             Cursor.Current = Cursors.Default
 
         End Try
+        Return False
 
-    End Sub
+    End Function
     ''' <summary>
     ''' These dates are the default validity window for new rate instances. GetRateInstances uses
     ''' the same dates when the columns are null.
