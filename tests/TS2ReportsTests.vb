@@ -34,6 +34,18 @@ Public Class TS2ReportsTests
         Return f
     End Function
 
+    ''' <summary>Clicks Select All and To Clipboard, reads the clipboard, then clicks To Clipboard again with nothing selected.</summary>
+    Private Shared Function SelectAllAndCopyTwice(f As Form) As String
+        Dim copied As String = Nothing
+        Run(Sub()
+                Field(f, "BarButtonItem6").PerformClick()
+                Field(f, "BarButtonItem7").PerformClick()
+                copied = Clipboard.GetText()
+                Field(f, "BarButtonItem7").PerformClick() ' nothing selected now
+            End Sub)
+        Return copied
+    End Function
+
     ''' <summary>Sets the period (and team), clicks a report button and reads the shown grid: each row its visible cells' texts by column name.</summary>
     Private Shared Function Report(f As Form, button As String, Optional team As String = Nothing) As List(Of Dictionary(Of String, String))
         Dim rows As New List(Of Dictionary(Of String, String))
@@ -99,13 +111,7 @@ Public Class TS2ReportsTests
         Days("c2", "op2", 1, "2024-03-04", "2024-03-04")
         Dim f = Open()
         Dim rows = Report(f, "BarButtonItem8")
-        Dim copied As String = Nothing
-        Run(Sub()
-                Field(f, "BarButtonItem6").PerformClick()
-                Field(f, "BarButtonItem7").PerformClick()
-                copied = Clipboard.GetText()
-                Field(f, "BarButtonItem7").PerformClick() ' nothing selected now
-            End Sub)
+        Dim copied = SelectAllAndCopyTwice(f)
         CloseTab()
         Assert.Equal({"res1"}, rows.Select(Function(r) r("Consultant")))
         Assert.Equal(40D, CDec(rows(0)("Margin")))
@@ -177,13 +183,7 @@ Public Class TS2ReportsTests
         Booking("c1", "jo", "op1", "co1", "Daily", 120, 80)
         Dim f = Open()
         Report(f, "BarButtonItem1")
-        Dim copied As String = Nothing
-        Run(Sub()
-                Field(f, "BarButtonItem6").PerformClick()
-                Field(f, "BarButtonItem7").PerformClick()
-                copied = Clipboard.GetText()
-                Field(f, "BarButtonItem7").PerformClick() ' nothing selected now
-            End Sub)
+        Dim copied = SelectAllAndCopyTwice(f)
         CloseTab()
         Assert.Contains("Operative", copied)
         Assert.Contains("Op One", copied)
