@@ -70,13 +70,20 @@ Public Class DeadAddressesTests
     Public Sub Browse_ShowsTheFirstSheetInTheGrid()
         Contacts()
         Dim cells As New List(Of String)
-        OpenWithSheet("DeadAddresses", "Button3", Xlsx({"Address", "Note"}, {"ann@example.com", "Bounced"}, {"bob@example.com", Nothing}),
-               Sub(f)
-                   For Each r As DataGridViewRow In Find(Of DataGridView)(f, "DataGridView1").Rows
-                       cells.Add(String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) If(c.Value, "").ToString)))
-                   Next
-               End Sub)
+        Dim read = Sub(f As Form)
+                       For Each r As DataGridViewRow In Find(Of DataGridView)(f, "DataGridView1").Rows
+                           cells.Add(String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) If(c.Value, "").ToString)))
+                       Next
+                   End Sub
+        OpenWithSheet("DeadAddresses", "Button3", Xlsx({"Address", "Note"}, {"ann@example.com", "Bounced"}, {"bob@example.com", Nothing}), read)
         Assert.Equal({"ann@example.com|Bounced|False", "bob@example.com||False"}, cells)
+
+        Dim csv = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N") & ".csv")
+        IO.File.WriteAllText(csv, "Address,Note" & vbCrLf & "ann@example.com,Bounced" & vbCrLf)
+        cells.Clear()
+        OpenWithSheet("DeadAddresses", "Button3", csv, read)
+        Assert.Equal({"ann@example.com|Bounced|False"}, cells)
+        Assert.Empty(Messages)
     End Sub
 
     <Fact>

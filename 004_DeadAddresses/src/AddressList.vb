@@ -106,7 +106,7 @@ Public Class AddressList
 
             Using stream = File.Open(filename, FileMode.Open, FileAccess.Read)
 
-                Using reader As IExcelDataReader = ExcelReaderFactory.CreateReader(stream)
+                Using reader As IExcelDataReader = If(fileType.ToLower = ".csv", ExcelReaderFactory.CreateCsvReader(stream), ExcelReaderFactory.CreateReader(stream))
                     ' UseHeaderRow makes the first sheet row the column names. Column 0 must hold
                     ' the address, and column 1 is optional log text.
                     dsInput = reader.AsDataSet(New ExcelDataSetConfiguration() With {
