@@ -224,6 +224,7 @@ Public Class ReportsTests
             Logs(consultant, 2, 2)
         Next
         Dim f = Open()
+        Run(Sub() Field(f, "Button2").PerformActivate()) ' before any report: prints nothing
         Dim legend As List(Of String) = Nothing
         Run(Sub()
                 ShowChart(f)

@@ -404,7 +404,7 @@ Public Class ReportForm
     End Sub
 
     Private Sub Button2_Activate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Activate
-        If DataGridView1.DataSource.Equals(dvSalesCalls) Then
+        If DataGridView1.DataSource IsNot Nothing AndAlso DataGridView1.DataSource.Equals(dvSalesCalls) Then
             PrintSalesCalls()
         Else
             'Print chart report
