@@ -541,6 +541,19 @@ Public Class TempStaffTests
         Assert.Empty(Db.Query("SELECT * FROM PendingContracts").Rows)
         Assert.Equal(New Object() {34, "admin", "Acme Ltd", 2, "cl1", "Porter", Date.Today},
                      Db.Query("SELECT Event, Username, Text, Value, EntityId, Name, EventDate FROM Journal").Rows(0).ItemArray)
+        ' A database without the pending table: the list is disabled and the workspace still closes.
+        Messages.Clear()
+        Db.Exec("RENAME TABLE PendingContracts TO PendingContractsOff")
+        Try
+            main = Open()
+            Dim enabled = True
+            Run(Sub() enabled = Find(Of DataGridView)(View(main, "Pending"), "DataGridView1").Enabled)
+            CloseTab()
+            Assert.False(enabled)
+            Assert.Equal({"You must update your database to use the Pending form"}, Messages)
+        Finally
+            Db.Exec("RENAME TABLE PendingContractsOff TO PendingContracts")
+        End Try
     End Sub
 
     <Fact>

@@ -15,8 +15,8 @@ Public Class PendingControl
         subtables.Add("Availability")
 
         ds = RSObjectModel.Application.DataService.DataProperties.GetSubDataSet(subtables)
-        ' When ds is Nothing, the refresh handler is never attached and the control asks to be
-        ' disabled.
+        ' When ds is Nothing, the refresh handler is never attached. The form listens only after
+        ' construction, so GetData asks again for the control to be disabled.
         If ds Is Nothing Then
             MessageBox.Show("You must update your database to use the Pending form")
             RaiseEvent DisablePending()
@@ -39,6 +39,7 @@ Public Class PendingControl
         End Get
     End Property
     Public Sub GetData()
+        If ds Is Nothing Then RaiseEvent DisablePending() : Return
         Try
             Cursor.Current = Cursors.WaitCursor
             ' Pending edits are saved first because the Clear below would otherwise discard rows
@@ -205,7 +206,7 @@ Public Class PendingControl
     ''' sent again on the next save.
     ''' </summary>
     Public Sub SaveChanges()
-        If ds.HasChanges Then
+        If ds IsNot Nothing AndAlso ds.HasChanges Then
             RSObjectModel.Application.DataService.Datasave.SaveData(ds.GetChanges)
             ds.AcceptChanges()
         End If

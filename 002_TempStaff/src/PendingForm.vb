@@ -44,7 +44,7 @@ Public Class PendingForm
     End Sub
     Private Sub OnDisablePending()
         DataGridView1.Enabled = False
-        PendingControl1.DataSet.Clear()
+        PendingControl1.DataSet?.Clear()
     End Sub
 
     ''' <summary>
