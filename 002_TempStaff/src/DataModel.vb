@@ -66,6 +66,9 @@ Public Class DataModel
         '3. Then add contracts to contract collection and availability-contract relationships
         'then return collection to user for operative pane and schedule
         Try
+            ' Pending edits are saved first because AcceptChanges below would otherwise mark them as
+            ' sent, and the next SaveData would send nothing.
+            SaveData()
             'clear any local variables here
             Operatives.Clear()
             dtOperatives.Clear()
