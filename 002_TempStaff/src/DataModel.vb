@@ -223,7 +223,7 @@ Public Class DataModel
                 DayAdd = New Day
                 DayAdd.OperativeId = dr("OperativeId").ToString
                 DayAdd.Descriptor = dr("Designator").ToString
-                DayAdd.DayDate = CDate(dr("StartDate")).Date
+                If Not dr.IsNull("StartDate") Then DayAdd.DayDate = CDate(dr("StartDate")).Date
                 ' AllocatedTo 0 is a personal day, 1 a day booked on one contract, 2 a weekly
                 ' pattern on a contract. Other values add nothing.
                 Select Case CInt(dr("AllocatedTo"))
