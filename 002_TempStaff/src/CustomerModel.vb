@@ -73,10 +73,13 @@ Public Class CustomerModel
     End Sub
     Private Sub ContractDeleted(ByVal ContractId As String)
         Dim dr As DataRow = Nothing
+        ' The list holds clients, so the contract's ClientId is looked up as OnBookingAdded does.
+        Dim dt As DataTable = RSObjectModel.Application.DataService.DataServer.SQLQuery(String.Format(getBooking, SqlText(ContractId)))
+        If dt Is Nothing OrElse dt.Rows.Count = 0 Then Exit Sub
         For Each r As DataRow In dtCustomers.Rows
             ' Rows already marked Deleted throw when their fields are read, so they are skipped.
             If r.RowState <> DataRowState.Deleted Then
-                If r.Item(0) = ContractId Then
+                If r.Item(0) = dt.Rows(0)("ClientId").ToString Then
                     dr = r
                     Exit For
                 End If
