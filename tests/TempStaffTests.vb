@@ -227,6 +227,9 @@ Public Class TempStaffTests
                 Dim calendar = CType(Field(View(main, "Calendar"), "Calendar1"), DataGridView)
                 Dim cell = calendar.Rows.Cast(Of DataGridViewRow).SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)).First(Function(c) CDate(CallByName(c, "StartTime", CallType.Get)) = drop)
                 Dim rect = calendar.GetCellDisplayRectangle(cell.ColumnIndex, cell.RowIndex, False)
+                ' Dropped on the day names above the cells, the booking changes nothing.
+                Cursor.Position = calendar.PointToScreen(New Point(rect.X + 5, calendar.ColumnHeadersHeight \ 2))
+                Raise(calendar, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.CommaSeparatedValue, "22,a1,c1,co1"), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
                 Cursor.Position = calendar.PointToScreen(New Point(rect.X + 5, rect.Y + 5))
                 Dim data As New DataObject(DataFormats.CommaSeparatedValue, "22,a1,c1,co1")
                 Raise(calendar, "OnDragDrop", New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))

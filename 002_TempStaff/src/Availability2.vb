@@ -440,6 +440,7 @@ Public Class Availability2
         Dim cal As Kobush.Windows.Forms.Calendar = CType(sender, Kobush.Windows.Forms.Calendar)
         Dim pt As Point = Control.MousePosition
         Dim hti As DataGridView.HitTestInfo = cal.HitTest(Calendar1.PointToClient(pt).X, Calendar1.PointToClient(pt).Y)
+        If hti.Type <> DataGridViewHitTestType.Cell Then Exit Sub
         Dim dataObj As DataObject = CType(e.Data, DataObject)
         If dataObj.GetDataPresent(DataFormats.CommaSeparatedValue, False) Then
             ' The first field picks the action. Values containing commas would spill into later
