@@ -296,6 +296,7 @@ Public Class TempStaffTests
         Seed()
         Booking()
         Dim main = Open()
+        Dim drawn = -1
         Try
             RSObjectModel.Application.Settings.IsManager = False
             Run(Sub()
@@ -304,8 +305,14 @@ Public Class TempStaffTests
                 End Sub)
             Assert.Equal(1, Db.Query("SELECT * FROM Contracts2").Rows.Count)
             RSObjectModel.Application.Settings.IsManager = True
+            Run(Sub() Raise(Plan(main), "OnCellDoubleClick", New DataGridViewCellEventArgs(3, 0)))
             Answers.Enqueue(DialogResult.Yes)
-            Run(Sub() Field(View(main, "Week View"), "ToolStripButton2").PerformClick())
+            Run(Sub()
+                    Field(View(main, "Week View"), "ToolStripButton2").PerformClick()
+                    ' The temp's open calendar, refreshed, no longer shows the deleted booking.
+                    Click(main, "Refresh")
+                    drawn = CType(CallByName(Field(View(main, "Calendar"), "Calendar1"), "CalendarEvents", CallType.Get), IList).Count
+                End Sub)
         Finally
             RSObjectModel.Application.Settings.IsManager = True
         End Try
@@ -314,6 +321,7 @@ Public Class TempStaffTests
         For Each table In {"Contracts2", "Availability", "RateInstances"}
             Assert.Empty(Db.Query("SELECT * FROM " & table).Rows)
         Next
+        Assert.Equal(0, drawn)
     End Sub
 
     <Fact>

@@ -139,11 +139,13 @@ Public Class Availability2
             ' The window is already fixed, so the selected date falls back to today.
             currentCellDate = Date.Today
 
-            ' With no rows, Populate is skipped, so the events from the previous load stay on
-            ' screen until ShowCalendar is called.
+            ' With no rows, Populate is skipped and ShowCalendar clears the events of the previous
+            ' load from the now empty Days list.
             If dsData.Tables("Availability").Rows.Count <> 0 Then
 
                 Populate()
+            Else
+                ShowCalendar()
             End If
         Catch ex As System.Net.Sockets.SocketException
             MessageBox.Show("Data Service unavailable")
@@ -588,8 +590,7 @@ Public Class Availability2
         End If
 
         OnOpenContact(contactId)
-        ' When the reload finds no rows, Populate does not run. This call then redraws from the
-        ' now empty Days list and clears what was left on screen.
+        ' The reload has already redrawn; this call draws the reloaded Days list once more.
         ShowCalendar()
     End Sub
     Private Sub DeleteBookingOnServer(ByVal contractId As String)
