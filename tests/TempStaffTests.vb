@@ -150,9 +150,10 @@ Public Class TempStaffTests
     Public Sub WeekPlan_ExtendMovesTheBookingAndItsCalendarRangeAWeekOnAndKeepsAnotherConsultantsBooking()
         Seed()
         Booking()
-        Db.Exec("UPDATE Contracts2 SET EndDate = @p0", WeekEnd)
+        Db.Exec("UPDATE Contracts2 SET EndDate = @p0, WorkSat = 1", WeekEnd)
         Db.Exec("UPDATE Availability SET EndDate = @p0", WeekEnd)
-        Db.Exec("INSERT INTO Availability (AvailabilityId, DateAvailable, Designator, OperativeId, StartDate, EndDate, AllocatedTo) VALUES ('a2',@p0,'Available','op1',@p0,@p0,0)", WeekEnd.AddDays(2))
+        Db.Exec("INSERT INTO Availability (AvailabilityId, DateAvailable, Designator, OperativeId, StartDate, EndDate, AllocatedTo) VALUES ('a2',@p0,'Available','op1',@p0,@p0,0), ('a4',@p1,'Available','op1',@p1,@p1,0)",
+                WeekEnd.AddDays(2), WeekEnd.AddDays(6))
         Db.Exec("INSERT INTO Contracts2 (ContractId, CompanyName, OperativeId, Username, StartDate, EndDate, PayPlan, WorkMon, WorkTue, WorkWed, WorkThu, WorkFri, WorkSat, WorkSun) " &
                 "VALUES ('c2','Other Ltd','op1','bob',@p0,@p1,1,1,1,1,1,1,0,0)", Monday.AddDays(-7), WeekEnd.AddDays(3))
         Db.Exec("INSERT INTO Availability (AvailabilityId, DateAvailable, Designator, ContactId, OperativeId, StartDate, EndDate, AllocatedTo, ContractId) VALUES ('a3',@p0,'Booked','op1','op1',@p0,@p0,2,'c2')", WeekEnd.AddDays(3))

@@ -126,9 +126,8 @@ Public Class PlanControl
                 Cursor.Current = Cursors.WaitCursor
                 Dim operativeId As String = cr("ContactId")
                 Dim forward As Date = weekEnd.AddDays(1)
-                ' Visits only the days one to five after the week ending; with a Sunday week
-                ' ending that is Monday to Friday of the following week.
-                Do While forward < weekEnd.AddDays(6)
+                ' Visits the seven days after the week ending: Monday to Sunday of the next week.
+                Do While forward <= weekEnd.AddDays(7)
                     Select Case forward.DayOfWeek
                         Case DayOfWeek.Monday
                             If CBool(cr("WorkMon")) = True Then
