@@ -157,7 +157,20 @@ Public Class TempStaffTests
         Db.Exec("INSERT INTO Contracts2 (ContractId, CompanyName, OperativeId, Username, StartDate, EndDate, PayPlan, WorkMon, WorkTue, WorkWed, WorkThu, WorkFri, WorkSat, WorkSun) " &
                 "VALUES ('c2','Other Ltd','op1','bob',@p0,@p1,1,1,1,1,1,1,0,0)", Monday.AddDays(-7), WeekEnd.AddDays(3))
         Db.Exec("INSERT INTO Availability (AvailabilityId, DateAvailable, Designator, ContactId, OperativeId, StartDate, EndDate, AllocatedTo, ContractId) VALUES ('a3',@p0,'Booked','op1','op1',@p0,@p0,2,'c2')", WeekEnd.AddDays(3))
+        ' Ann is booked next Thursday at Third Ltd: the extension is refused and none of her next week is cleared.
+        Db.Exec("INSERT INTO Contracts2 (ContractId, CompanyName, OperativeId, Username, StartDate, EndDate, PayPlan, WorkMon, WorkTue, WorkWed, WorkThu, WorkFri, WorkSat, WorkSun) " &
+                "VALUES ('c3','Third Ltd','op1','admin',@p0,@p0,1,0,0,0,1,0,0,0)", WeekEnd.AddDays(4))
+        Db.Exec("INSERT INTO Availability (AvailabilityId, DateAvailable, Designator, ContactId, OperativeId, StartDate, EndDate, AllocatedTo, ContractId) VALUES ('a5',@p0,'Booked','op1','op1',@p0,@p0,2,'c3')", WeekEnd.AddDays(4))
         Dim main = Open()
+        Run(Sub() Plan(main).Rows(0).Cells("Extend").Value = True)
+        CloseTab()
+        Assert.Equal({"There is already a booking for next week - please check calendar"}, Messages)
+        Assert.Equal(WeekEnd, Db.Query("SELECT EndDate FROM Contracts2 WHERE ContractId = 'c1'").Rows(0)(0))
+        Assert.Equal({"a1", "a2", "a3", "a4", "a5"}, Db.Query("SELECT AvailabilityId FROM Availability ORDER BY 1").Rows.Cast(Of DataRow).Select(Function(r) r(0)))
+        ' With that booking gone the extension goes through and clears her marks on next Tuesday and Saturday.
+        Db.Exec("DELETE FROM Contracts2 WHERE ContractId = 'c3'")
+        Db.Exec("DELETE FROM Availability WHERE AvailabilityId = 'a5'")
+        main = Open()
         Run(Sub() Plan(main).Rows(0).Cells("Extend").Value = True)
         CloseTab()
         Assert.Equal(WeekEnd.AddDays(7), Db.Query("SELECT EndDate FROM Contracts2 WHERE ContractId = 'c1'").Rows(0)(0))

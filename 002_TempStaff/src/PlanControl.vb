@@ -126,19 +126,19 @@ Public Class PlanControl
                 Cursor.Current = Cursors.WaitCursor
                 Dim operativeId As String = cr("ContactId")
                 Dim forward As Date = weekEnd.AddDays(1)
+                Dim clearDays As New List(Of Date)
                 ' Visits the seven days after the week ending: Monday to Sunday of the next week.
                 Do While forward <= weekEnd.AddDays(7)
                     Select Case forward.DayOfWeek
                         Case DayOfWeek.Monday
                             If CBool(cr("WorkMon")) = True Then
                                 ' A clash on any day stops the extension before the end dates are
-                                ' written, but availability already cleared for earlier days in
-                                ' this loop stays deleted.
+                                ' written or any availability is cleared.
                                 If CheckBooked(operativeId, forward) Then
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(operativeId, forward)
+                                    clearDays.Add(forward)
                                 End If
                             End If
                         Case DayOfWeek.Tuesday
@@ -147,7 +147,7 @@ Public Class PlanControl
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(operativeId, forward)
+                                    clearDays.Add(forward)
                                 End If
                             End If
                         Case DayOfWeek.Wednesday
@@ -156,7 +156,7 @@ Public Class PlanControl
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(operativeId, forward)
+                                    clearDays.Add(forward)
                                 End If
                             End If
                         Case DayOfWeek.Thursday
@@ -165,7 +165,7 @@ Public Class PlanControl
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(operativeId, forward)
+                                    clearDays.Add(forward)
                                 End If
                             End If
                         Case DayOfWeek.Friday
@@ -174,7 +174,7 @@ Public Class PlanControl
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(operativeId, forward)
+                                    clearDays.Add(forward)
                                 End If
                             End If
                         Case DayOfWeek.Saturday
@@ -183,7 +183,7 @@ Public Class PlanControl
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(operativeId, forward)
+                                    clearDays.Add(forward)
                                 End If
                             End If
                         Case DayOfWeek.Sunday
@@ -192,12 +192,13 @@ Public Class PlanControl
                                     MessageBox.Show("There is already a booking for next week - please check calendar")
                                     Return False
                                 Else
-                                    ClearAvailable(operativeId, forward)
+                                    clearDays.Add(forward)
                                 End If
                             End If
                     End Select
                     forward = forward.AddDays(1)
                 Loop
+                clearDays.ForEach(Sub(d) ClearAvailable(operativeId, d))
 
             End If
 
