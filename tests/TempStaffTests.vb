@@ -125,19 +125,32 @@ Public Class TempStaffTests
         Raise(calendar, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, rect.X + 5, rect.Y + 5, 0))
     End Sub
 
+    ''' <summary>Runs an action on the UI thread as on a German desktop, where a comma separates the decimals.</summary>
+    Private Shared Sub RunInGerman(action As Action)
+        Run(Sub()
+                Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+                Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.GetCultureInfo("de-DE")
+                Try
+                    action()
+                Finally
+                    Threading.Thread.CurrentThread.CurrentCulture = culture
+                End Try
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub WeekPlan_HoursEnteredForADayLandInTheTimeRegisterAtTheBookingsRates()
         Seed()
         Booking()
         Dim main = Open()
         Dim colour As Color
-        Run(Sub()
-                Dim grid = Plan(main)
-                grid.Rows(0).Cells("Tue").Value = 0.5D
-                grid.Rows(0).Cells("Tue").Value = 1D
-                Dim shown = grid.Rows(0).Cells("Mon").FormattedValue
-                colour = grid.Rows(0).Cells("Mon").Style.BackColor
-            End Sub)
+        RunInGerman(Sub()
+                        Dim grid = Plan(main)
+                        grid.Rows(0).Cells("Tue").Value = 0.5D
+                        grid.Rows(0).Cells("Tue").Value = 1D
+                        Dim shown = grid.Rows(0).Cells("Mon").FormattedValue
+                        colour = grid.Rows(0).Cells("Mon").Style.BackColor
+                    End Sub)
         CloseTab()
         Dim t = Db.Query("SELECT OperativeId, ContractId, RateId, StartTime, UnitsWorked, PayRate, ChargeRate, AllocateTimeTo FROM TimeRegister")
         Assert.Equal(1, t.Rows.Count)
@@ -472,13 +485,13 @@ Public Class TempStaffTests
         Booking()
         Db.Exec("UPDATE Companies SET PrePaidDays = 6")
         Dim main = Open()
-        Run(Sub()
-                Plan(main).Rows(0).Cells("Tue").Value = 1.5D
-                Plan(main).Rows(0).Cells("Tue").Value = 2D
-            End Sub)
+        RunInGerman(Sub()
+                        Plan(main).Rows(0).Cells("Tue").Value = 1.5D
+                        Plan(main).Rows(0).Cells("Tue").Value = 2D
+                    End Sub)
         CloseTab()
         Assert.Equal(4D, CDec(Db.Query("SELECT PrePaidDays FROM Companies").Rows(0)(0)))
-        Assert.Equal({"This company has " & 4.5D.ToString("F2") & " pre-Paid left", "This company has " & 4D.ToString("F2") & " pre-Paid left"}, Messages)
+        Assert.Equal({"This company has 4,50 pre-Paid left", "This company has 4,00 pre-Paid left"}, Messages)
     End Sub
 
     <Fact>

@@ -245,7 +245,7 @@ Public Class PlanControl
 
             ' Pay and charge rates are copied from RatesTable when the hours are entered, so later
             ' changes to the rate do not alter rows already written.
-            Application.DataService.Datasave.SQLNonQuery(String.Format("Insert Into TimeRegister(RegisterId,OPerativeId,ContractId,StartTime,UnitsWorked, " +
+            Application.DataService.Datasave.SQLNonQuery(String.Format(System.Globalization.CultureInfo.InvariantCulture, "Insert Into TimeRegister(RegisterId,OPerativeId,ContractId,StartTime,UnitsWorked, " +
             "PayRate, ChargeRate, AllocateTimeTo, RateId) Values('{0}','{1}','{2}','{3}',{4},{5},{6},0,'{7}')", Application.Factory.GetStringKey, Replace(cr.Item("ContactId").ToString, "'", "''"), Replace(contractId, "'", "''"), date1.ToString("yyyy-MM-dd"), CDec(value),
             CDec(rates(0)("PayRate")), CDec(rates(0)("ChargeRate")), Replace(RateId, "'", "''")))
             UpdatePrePaid(contractId, If(before.Rows.Count > 0, CDec(before.Rows(0)(0)), 0D), CDec(value))
@@ -278,7 +278,7 @@ Public Class PlanControl
             If existingValue > 0 Then changedValue = newValue - existingValue
             Try
                 Cursor.Current = Cursors.WaitCursor
-                Application.DataService.Datasave.SQLNonQuery(String.Format(strPrePaid, changedValue.ToString("F2"), Replace(ContractId, "'", "''")))
+                Application.DataService.Datasave.SQLNonQuery(String.Format(strPrePaid, changedValue.ToString("F2", System.Globalization.CultureInfo.InvariantCulture), Replace(ContractId, "'", "''")))
                 Dim table As DataTable = Application.DataService.DataServer.SQLQuery(String.Format(strRemainingPrePaid, Replace(ContractId, "'", "''")))
                 If table IsNot Nothing AndAlso table.Rows.Count > 0 Then
                     ' Companies with null PrePaidDays are skipped by the update's WHERE clause and
