@@ -628,16 +628,18 @@ Public Class TempStaffTests
                      IO.File.ReadAllLines(sage).Skip(1))
         Assert.Contains("admin,Ann Temp,Nurse,Acme Ltd,Carl Client,,1.50,15.00,10.00,15.0000,22.50", IO.File.ReadAllText(sheet))
         Assert.Equal("Sage file is in Documents: " & IO.Path.GetFileName(sage), Messages.Single)
-        ' A name holding a comma stays one SERVICE_TEXT field.
+        ' A name holding a comma stays one SERVICE_TEXT field. On a desktop writing decimal commas the
+        ' rates still group the hours, and the amounts keep their points.
         Db.Exec("UPDATE Contacts SET DisplayName = 'Temp, Ann' WHERE ContactId = 'op1'")
         main = Open()
-        Run(Sub()
-                Find(Of TabControl)(main, "Tabs").SelectedIndex = 4
-                Field(View(main, "Accounts"), "ToolStripButton2").PerformClick()
-            End Sub)
+        RunInGerman(Sub()
+                        Find(Of TabControl)(main, "Tabs").SelectedIndex = 4
+                        Field(View(main, "Accounts"), "ToolStripButton2").PerformClick()
+                    End Sub)
         CloseTab()
-        Assert.Equal("ACME01,1," & Date.Today.ToString("dd/MM/yyyy") & ",IS,""w/c " & Monday.ToString("dd-MM-yyyy") & " - Temp, Ann"",15.00,1.50,RS Approved,,,4000,,,,Theatres0002",
-                     IO.File.ReadAllLines(sage)(1))
+        Dim german = Globalization.CultureInfo.GetCultureInfo("de-DE")
+        Assert.Equal("ACME01,1," & Date.Today.ToString("dd/MM/yyyy", german) & ",IS,""w/c " & Monday.ToString("dd-MM-yyyy") & " - Temp, Ann"",15.00,1.50,RS Approved,,,4000,,,,Theatres0002",
+                     IO.File.ReadAllLines(IO.Path.Combine(docs, "Sage File " & Date.Today.ToString("dMMMyyyy", german) & ".csv"))(1))
     End Sub
 
     <Fact>
