@@ -590,8 +590,6 @@ Public Class Availability2
         End If
 
         OnOpenContact(contactId)
-        ' The reload has already redrawn; this call draws the reloaded Days list once more.
-        ShowCalendar()
     End Sub
     Private Sub DeleteBookingOnServer(ByVal contractId As String)
         Dim contractSQL As String = "Delete From Contracts2 Where ContractId='{0}'"
