@@ -118,7 +118,7 @@ Public Class AccountsControl
                 ' Rows are grouped by contract and both rates, so one contract at two pay or
                 ' charge rates gives two lines. For example, 8 and then 4 hours at pay 12.50 and
                 ' charge 18.00 become one line with Worked 12, TotalPay 150 and TotalCharge 216.
-                drFilter = Me.dtData.Select(String.Format(Globalization.CultureInfo.InvariantCulture, "ContractId = '{0}' AND PayRate = {1} AND ChargeRate = {2}",
+                drFilter = Me.dtData.Select(String.Format(System.Globalization.CultureInfo.InvariantCulture, "ContractId = '{0}' AND PayRate = {1} AND ChargeRate = {2}",
                                             CType(row.Item("ContractId"), String), CType(row.Item("PayRate"), Decimal),
                                             CType(row.Item("ChargeRate"), Decimal)))
 
@@ -362,7 +362,7 @@ Public Class AccountsControl
                 ' TotalCharge (18.00 × 12 = 216).
                 sw.WriteLine(CsvField(row.Item("ClientAccount").ToString) & "," & i.ToString & "," & Date.Today.ToString("dd/MM/yyyy") &
                              ",IS," & CsvField("w/c " & Me.weekEnding.AddDays(-6).ToString("dd-MM-yyyy") & " - " & row.Item("Operative").ToString) &
-                             "," & Convert.ToString(row.Item("ChargeRate"), Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(row.Item("Worked"), Globalization.CultureInfo.InvariantCulture) & ",RS Approved,,,4000,,,,Theatres0002")
+                             "," & Convert.ToString(row.Item("ChargeRate"), System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(row.Item("Worked"), System.Globalization.CultureInfo.InvariantCulture) & ",RS Approved,,,4000,,,,Theatres0002")
             End If
 
         Next
